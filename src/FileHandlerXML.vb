@@ -333,15 +333,18 @@ Friend Class FileHandlerXML
     End Function
 
     ''' <summary>
-    ''' Needs a root element already in place. Writes only the four bounds, mapfilename and
-    ''' sourcefilename1, so fields that ReadMaps reads besides these are lost in a write and read
-    ''' round trip.
+    ''' Needs a root element already in place. Writes the plan, the four bounds, mapfilename,
+    ''' sourcefilename1 and the objectives; category, season, region and zones are not written. An
+    ''' entry with the same plan is replaced.
     ''' </summary>
     Public Sub WriteMap(ByVal map As Map)
 
         Dim n1, element As XmlNode, elementbound As XmlNode
 
         n1 = _xmldoc.DocumentElement
+        For Each old As XmlNode In n1.SelectNodes("map[plan='" & map.Plan.Replace("'", "") & "']")
+            n1.RemoveChild(old)
+        Next
 
         element = _xmldoc.CreateElement("map")
         n1.AppendChild(element)
@@ -365,6 +368,21 @@ Friend Class FileHandlerXML
         element = _xmldoc.CreateElement("sourcefilename1")
         element.InnerText = map.SourceFilename1
         n1.AppendChild(element)
+
+        element = _xmldoc.CreateElement("plan")
+        element.InnerText = map.Plan
+        n1.AppendChild(element)
+
+        element = _xmldoc.CreateElement("objectives")
+        n1.AppendChild(element)
+        For Each objective As Point3D In map.Objectives
+            elementbound = _xmldoc.CreateElement("objective")
+            elementbound.InnerText = Local.FloatToString(objective.X) & " " & Local.FloatToString(objective.Y) & " " & Local.FloatToString(objective.Z)
+            Dim desc As XmlAttribute = _xmldoc.CreateAttribute("desc")
+            desc.Value = objective.Description
+            elementbound.Attributes.Append(desc)
+            element.AppendChild(elementbound)
+        Next
 
     End Sub
 
@@ -441,9 +459,9 @@ Friend Class FileHandlerXML
                             zone.Type = Convert.ToInt32(zones.Item(c1).Attributes("type").Value)
                         End If
                         ' Zones are stored at position c1, not appended.
-                        map.Zones.Item(c1) = zone
+                        map.Zones(c1) = zone
                     Else
-                        map.Zones.Item(c1) = Nothing
+                        map.Zones(c1) = Nothing
                     End If
                 Next
             Else

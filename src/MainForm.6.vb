@@ -25,7 +25,7 @@ Partial Class MainForm
 						pic.BorderStyle = BorderStyle.None
 									
 						
-						For g = 0 To 1
+						For g As Integer = 0 To 1
 							For m = 0 To mezzi_simulati(g).Count - 1
 								Dim mezzo_2() As String
 								mezzo_2 = mezzi_simulati(g)(m).Split (";")
@@ -96,7 +96,7 @@ Partial Class MainForm
 						   	
 						   	percorso_stringa = percorso_stringa.Substring(0, percorso_stringa.Length - 1)
                     	End If
-				       	For g = 0 To 1
+				       	For g As Integer = 0 To 1
 							For m = 0 To mezzi_simulati(g).Count - 1
 								Dim mezzo_2() As String
 								mezzo_2 = mezzi_simulati(g)(m).Split (";")
@@ -236,7 +236,7 @@ Partial Class MainForm
 			' added.
 			percorso_stringa = percorso_stringa.substring(0,percorso_stringa.length -1)
 			'cerca il percorso specifico per sostituirlo
-			For g = 0 To 1
+			For g As Integer = 0 To 1
 				For m = 0 To mezzi_simulati(g).Count - 1
 					Dim mezzo_2() As String
 					mezzo_2 = mezzi_simulati(g)(m).Split (";")

@@ -94,6 +94,43 @@ Partial Class Mission
         Return nuovo
     End Function
 
+    Public Function getFirstPlayer() As Player
+        Return CType(Me._players(0), Player)
+    End Function
+
+    Public Property FogOfWar() As Boolean
+        Get
+            Return _fogofwar
+        End Get
+        Set(ByVal Value As Boolean)
+            _fogofwar = Value
+        End Set
+    End Property
+    Public Property Capturetimeuman() As Integer
+        Get
+            Return _capturetimeuman
+        End Get
+        Set(ByVal Value As Integer)
+            _capturetimeuman = Value
+        End Set
+    End Property
+    Public Property Capturetimeai() As Integer
+        Get
+            Return _capturetimeai
+        End Get
+        Set(ByVal Value As Integer)
+            _capturetimeai = Value
+        End Set
+    End Property
+    Public Property LocalizedBriefingFilename() As String
+        Get
+            Return _localizedBriefingFilename
+        End Get
+        Set(ByVal Value As String)
+            _localizedBriefingFilename = Value
+        End Set
+    End Property
+
     Public Sub AddNewUnits(ByVal _gruppo_tattico As ArrayList) 'crea unita non previste dall'utente (logistica di supporto)
 
         'Se mi sono arrivati dei mezzi: sono gia stati computati dalla GT quindi non vanno reinseriti, ma devo recuperare gli obbiettivi di ognuno.
