@@ -50,7 +50,7 @@ Friend Class Logistic
                     tipol.Text = "Soldier"
                     elenco.Text = "Inventory"
                     manage.Text = "Soldiers"
-                    disloc.load(appdomain.currentdomain.basedirectory & "MODS\vanilla_mod_for_SPC\Infantry.xml")
+                    disloc.load(appdomain.currentdomain.basedirectory & "mods\vanilla_mod_for_SPC\Infantry.xml")
                     ' The first three letters of the nation, lowercased, give eng, usa, rus or
                     ' ger. These match the breed folder names.
                     path = "soldiers/soldier[starts-with(@id,'mp/" & Me.nazioni.SelectedItem.ToString.Substring(0,3).tolower() & "')]"
@@ -74,7 +74,7 @@ Friend Class Logistic
                     elenco.Text = "Members"
                     manage.Text = "Squads"
 
-                    disloc.load(appdomain.currentdomain.basedirectory & "MODS\vanilla_mod_for_SPC\Squads.xml")
+                    disloc.load(appdomain.currentdomain.basedirectory & "mods\vanilla_mod_for_SPC\Squads.xml")
                     Dim cats As Xml.XmlNodeList = disloc.SelectNodes("squads/categories/category")
                     For Each xi As Xml.XmlNode In cats
                         categorie.Add(xi.InnerText)
@@ -97,7 +97,7 @@ Friend Class Logistic
                         ' ...,assault '43". Split(",") later depends on the name holding no comma.
                         soldiers.Items.Add(soldatini & " '" & squadra.Substring(3, 2) & StrDup(50, " ") & "," & categorie.Item(CInt(squadra.Substring(1, 2))) & " '" & squadra.Substring(3, 2))
                     Next
-                    disloc.load(appdomain.currentdomain.basedirectory & "MODS\vanilla_mod_for_SPC\Infantry.xml")
+                    disloc.load(appdomain.currentdomain.basedirectory & "mods\vanilla_mod_for_SPC\Infantry.xml")
                     path = "soldiers/soldier[starts-with(@id,'mp/" & Me.nazioni.SelectedItem.ToString.Substring(0,3).tolower() & "')]"
                     nodes = disloc.SelectNodes(path)
                     For i = 0 To nodes.Count - 1
@@ -107,7 +107,7 @@ Friend Class Logistic
                     Next
                 Case " Vehicles Management "
                     Dim nodes As Xml.XmlNodeList
-                    disloc.load(appdomain.currentdomain.basedirectory & "MODS\vanilla_mod_for_SPC\Infantry.xml")
+                    disloc.load(appdomain.currentdomain.basedirectory & "mods\vanilla_mod_for_SPC\Infantry.xml")
                     path = "soldiers/soldier[starts-with(@id,'mp/" & Me.nazioni.SelectedItem.ToString.Substring(0,3).tolower() & "')]"
                     nodes = disloc.SelectNodes(path)
                     elenco_truppe.Items.Clear()
@@ -130,7 +130,7 @@ Friend Class Logistic
                     soldiers.Sorted = True
 
                     tipo_veic.Items.Clear()
-                    disloc.load(appdomain.currentdomain.basedirectory & "MODS\vanilla_mod_for_SPC\vehicles.xml")
+                    disloc.load(appdomain.currentdomain.basedirectory & "mods\vanilla_mod_for_SPC\Vehicles.xml")
                     Dim cats As Xml.XmlNodeList = disloc.SelectNodes("vehicles/categories/category")
                     For Each xi As Xml.XmlNode In cats
                         categorie.Add(xi.InnerText)
@@ -180,7 +180,7 @@ Friend Class Logistic
         Select Case logistica.Text
             Case " Soldiers Management "
                 If soldiers.SelectedIndex = -1 Then Exit Sub
-                disloc.load(appdomain.currentdomain.basedirectory & "MODS\vanilla_mod_for_SPC\Infantry.xml")
+                disloc.load(appdomain.currentdomain.basedirectory & "mods\vanilla_mod_for_SPC\Infantry.xml")
                 ' Soldier ids are "mp/" plus the first three letters of the nation in lower case
                 ' plus the lowercased member name. Children are read by position: 1 member, 2
                 ' inventory, 3 portrait.
@@ -211,7 +211,7 @@ Friend Class Logistic
                 End If
             Case " Squads Management "
                 If sender.selectedindex > -1 Then ' gestione eventuale eliminazione squadra
-                    disloc.load(appdomain.currentdomain.basedirectory & "MODS\vanilla_mod_for_SPC\squads.xml")
+                    disloc.load(appdomain.currentdomain.basedirectory & "mods\vanilla_mod_for_SPC\Squads.xml")
                     Dim raw() As String = soldiers.SelectedItem.split(",")
                     ' A category missing from categorie gives -1, which formats as "-01", so no
                     ' squad id matches.
@@ -251,7 +251,7 @@ Friend Class Logistic
                 End If
             Case " Vehicles Management "
                 If sender.selectedindex > -1 Then
-                    disloc.load(appdomain.currentdomain.basedirectory & "MODS\vanilla_mod_for_SPC\vehicles.xml")
+                    disloc.load(appdomain.currentdomain.basedirectory & "mods\vanilla_mod_for_SPC\Vehicles.xml")
                     Dim ii As String = (Me.nazioni.SelectedIndex + 1)
                     ' Rebuilds the vehicle id from the display text "#<category> '<2 chars>
                     ' <type>". For example, "#3 '12 sherman" with nation 2 gives "2" & "3" & "12"
@@ -439,7 +439,7 @@ Friend Class Logistic
 
         If soldiers.FindString(neosquad) <> -1 Then MessageBox.Show("Squad already present!") : Exit Sub
         soldiers.Items.Add(neosquad)
-        disloc.load(appdomain.currentdomain.basedirectory & "MODS\vanilla_mod_for_SPC\squads.xml")
+        disloc.load(appdomain.currentdomain.basedirectory & "mods\vanilla_mod_for_SPC\Squads.xml")
 
         Dim id As String = (Me.nazioni.SelectedIndex + 1)
 
@@ -516,7 +516,7 @@ Friend Class Logistic
             ' Puts the new squad before the first squad of the same nation. If there is none,
             ' oldNode is Nothing and InsertBefore appends the squad at the end of the root.
             disloc.DocumentElement.InsertBefore(node, oldNode)
-            disloc.Save(appdomain.currentdomain.basedirectory & "MODS\vanilla_mod_for_SPC\squads.xml")
+            disloc.Save(appdomain.currentdomain.basedirectory & "mods\vanilla_mod_for_SPC\Squads.xml")
             MessageBox.Show("Squad ADDED successfully")
 
         ElseIf ris = MsgBoxResult.No Then
@@ -572,7 +572,7 @@ Friend Class Logistic
                 Next
             End If
             disloc.DocumentElement.ReplaceChild(node, oldNode)
-            disloc.Save(appdomain.currentdomain.basedirectory & "MODS\vanilla_mod_for_SPC\squads.xml")
+            disloc.Save(appdomain.currentdomain.basedirectory & "mods\vanilla_mod_for_SPC\Squads.xml")
             MessageBox.Show("Squad updated successfully")
         End If
         ' Re-runs the nation handler with nazioni as sender to rebuild the lists from the saved
@@ -580,7 +580,7 @@ Friend Class Logistic
         NazioniSelectedIndexChanged(nazioni,Nothing)
 
         ' Reloads the squad list held by MainForm so other forms see the change.
-        Dim FileXMLR As FileHandlerXML = New FileHandlerXML(System.AppDomain.CurrentDomain.BaseDirectory & "MODS\vanilla_mod_for_SPC\Squads.xml")
+        Dim FileXMLR As FileHandlerXML = New FileHandlerXML(System.AppDomain.CurrentDomain.BaseDirectory & "mods\vanilla_mod_for_SPC\Squads.xml")
         ' read XML
         If (FileXMLR.ReadXML() = True) Then
             ' put new values in application
@@ -593,7 +593,7 @@ Friend Class Logistic
     Sub Del_sqClick(ByVal sender As Object, ByVal e As System.EventArgs)
         If soldiers.SelectedIndex = -1 Then MessageBox.Show("Select a Squad") : Exit Sub
         If MessageBox.Show("Operation confirmed?", "", MessageBoxButtons.YesNo) = DialogResult.No Then Exit Sub
-        disloc.load(appdomain.currentdomain.basedirectory & "MODS\vanilla_mod_for_SPC\squads.xml")
+        disloc.load(appdomain.currentdomain.basedirectory & "mods\vanilla_mod_for_SPC\Squads.xml")
 
         Dim raw() As String = soldiers.SelectedItem.split(",")
         Dim id As String = (Me.nazioni.SelectedIndex + 1)
@@ -605,10 +605,10 @@ Friend Class Logistic
         If Not node Is Nothing Then
             soldiers.Items.RemoveAt(soldiers.SelectedIndex)
             disloc.DocumentElement.RemoveChild(node)
-            disloc.Save(appdomain.currentdomain.basedirectory & "MODS\vanilla_mod_for_SPC\squads.xml")
+            disloc.Save(appdomain.currentdomain.basedirectory & "mods\vanilla_mod_for_SPC\Squads.xml")
             NazioniSelectedIndexChanged(nazioni,Nothing)
 
-            Dim FileXMLR As FileHandlerXML = New FileHandlerXML(System.AppDomain.CurrentDomain.BaseDirectory & "MODS\vanilla_mod_for_SPC\Squads.xml")
+            Dim FileXMLR As FileHandlerXML = New FileHandlerXML(System.AppDomain.CurrentDomain.BaseDirectory & "mods\vanilla_mod_for_SPC\Squads.xml")
             ' read XML
             If (FileXMLR.ReadXML() = True) Then
                 ' put new values in application
@@ -630,7 +630,7 @@ Friend Class Logistic
         End If
         Dim nome As String = InputBox("New Name for this Squad", "")
         If nome <> "" Then
-            disloc.load(appdomain.currentdomain.basedirectory & "MODS\vanilla_mod_for_SPC\squads.xml")
+            disloc.load(appdomain.currentdomain.basedirectory & "mods\vanilla_mod_for_SPC\Squads.xml")
             Dim id As String = (Me.nazioni.SelectedIndex + 1)
             tipo2 = Format(categorie.IndexOf(raw(1).ToString.Substring(0,raw(1).ToString.IndexOf(" "))), "00")
             Dim datai As String = raw(1).ToString.Substring((raw(1).ToString.IndexOf("'") + 1))
@@ -639,10 +639,10 @@ Friend Class Logistic
             Dim node As Xml.XmlNode = disloc.SelectSingleNode(path)
             ' Child 2 is the name, after category and nation, the order Crea_sq writes.
             node.ChildNodes.Item(2).InnerText = nome
-            disloc.Save(appdomain.currentdomain.basedirectory & "MODS\vanilla_mod_for_SPC\squads.xml")
+            disloc.Save(appdomain.currentdomain.basedirectory & "mods\vanilla_mod_for_SPC\Squads.xml")
             NazioniSelectedIndexChanged(nazioni,Nothing)
 
-            Dim FileXMLR As FileHandlerXML = New FileHandlerXML(System.AppDomain.CurrentDomain.BaseDirectory & "MODS\vanilla_mod_for_SPC\Squads.xml")
+            Dim FileXMLR As FileHandlerXML = New FileHandlerXML(System.AppDomain.CurrentDomain.BaseDirectory & "mods\vanilla_mod_for_SPC\Squads.xml")
             ' read XML
             If (FileXMLR.ReadXML() = True) Then
                 ' put new values in application
@@ -663,7 +663,7 @@ Friend Class Logistic
     Sub Save_membClick(ByVal sender As Object, ByVal e As System.EventArgs)
         If soldiers.SelectedIndex = -1 Then MessageBox.Show("Select a Squad") : Exit Sub
         Me.Cursor = Cursors.WaitCursor
-        disloc.load(appdomain.currentdomain.basedirectory & "MODS\vanilla_mod_for_SPC\squads.xml")
+        disloc.load(appdomain.currentdomain.basedirectory & "mods\vanilla_mod_for_SPC\Squads.xml")
 
         Dim id As String = (Me.nazioni.SelectedIndex + 1)
         Dim raw() As String = soldiers.SelectedItem.split(",")
@@ -687,7 +687,7 @@ Friend Class Logistic
                     node.AppendChild(nodo)
                 Next
             End If
-            disloc.Save(appdomain.currentdomain.basedirectory & "MODS\vanilla_mod_for_SPC\squads.xml")
+            disloc.Save(appdomain.currentdomain.basedirectory & "mods\vanilla_mod_for_SPC\Squads.xml")
             Me.Cursor = Cursors.Arrow
 
             MessageBox.Show("Members saved in the SQUAD.XML file")
@@ -721,14 +721,14 @@ Friend Class Logistic
         For i As Integer = 0 To categories.Items.Count - 1
             If categorie.Contains(Me.categories.Items.Item(i)) = False Then ' se non c'è
                 categorie.Add(Me.categories.Items.Item(i))
-                disloc.load(appdomain.currentdomain.basedirectory & "MODS\vanilla_mod_for_SPC\squads.xml")
+                disloc.load(appdomain.currentdomain.basedirectory & "mods\vanilla_mod_for_SPC\Squads.xml")
                 Dim node As Xml.XmlNode = disloc.CreateNode(Xml.XmlNodeType.Element, "category", "")
                 Dim att As Xml.XmlAttribute = disloc.CreateAttribute("id")
                 node.InnerText = Me.categories.Items.Item(i)
                 att.Value = i
                 node.Attributes.Append(att)
                 disloc.SelectSingleNode("squads/categories").AppendChild(node)
-                disloc.Save(appdomain.currentdomain.basedirectory & "MODS\vanilla_mod_for_SPC\squads.xml")
+                disloc.Save(appdomain.currentdomain.basedirectory & "mods\vanilla_mod_for_SPC\Squads.xml")
 
                 MessageBox.Show("New Category saved")
                 Exit Sub
@@ -754,7 +754,7 @@ Friend Class Logistic
         If soldiers.SelectedIndex > -1 Then
 
             Me.Cursor = Cursors.WaitCursor
-            disloc.load(appdomain.currentdomain.basedirectory & "MODS\vanilla_mod_for_SPC\Infantry.xml")
+            disloc.load(appdomain.currentdomain.basedirectory & "mods\vanilla_mod_for_SPC\Infantry.xml")
 
             ' The lowercased id must match the one AllineaClick wrote.
             Dim soldatoxml As String = "mp/" & Me.nazioni.SelectedItem.ToString.Substring(0,3).tolower() & "/" & soldiers.SelectedItem.ToString.ToLower
@@ -789,7 +789,7 @@ Friend Class Logistic
                 cmd.InnerText = nodes.Item(3).InnerText
                 nodo.AppendChild(cmd)
                 disloc.DocumentElement.ReplaceChild(nodo, node)
-                disloc.Save(appdomain.currentdomain.basedirectory & "MODS\vanilla_mod_for_SPC\infantry.xml")
+                disloc.Save(appdomain.currentdomain.basedirectory & "mods\vanilla_mod_for_SPC\Infantry.xml")
 
             End If
             ' breedpath.Text was set when the soldier was selected. The file is overwritten in
@@ -996,7 +996,7 @@ Friend Class Logistic
 
         ' This reads vehicles.xml from the active mod folder. The list was loaded from
         ' vanilla_mod_for_SPC.
-        disloc.load(appdomain.currentdomain.basedirectory & "MODS\" & _active_mod & "\vehicles.xml")
+        disloc.load(appdomain.currentdomain.basedirectory & "mods\" & _active_mod & "\Vehicles.xml")
         Dim path2 As String = "vehicles/vehicle[@id='" & soldiers.Tag & "']"
         Dim node As Xml.XmlNode = disloc.SelectSingleNode(path2)
 
@@ -1075,7 +1075,7 @@ Friend Class Logistic
                 End If
             End If
             disloc.DocumentElement.ReplaceChild(node2, node)
-            disloc.Save(appdomain.currentdomain.basedirectory & "MODS\" & _active_mod & "\vehicles.xml")
+            disloc.Save(appdomain.currentdomain.basedirectory & "mods\" & _active_mod & "\Vehicles.xml")
             Me.Cursor = Cursors.Arrow
 
             MessageBox.Show("Vehicle saved")
@@ -1105,7 +1105,7 @@ Friend Class Logistic
                     Dim Impost As New XmlWriterSettings
                     Impost.Indent = True
                     Impost.NewLineOnAttributes = False
-                    Using writer As XmlWriter = XmlWriter.Create(appdomain.currentdomain.basedirectory & "MODS\vanilla_mod_for_SPC\Infantry.xml", Impost)
+                    Using writer As XmlWriter = XmlWriter.Create(appdomain.currentdomain.basedirectory & "mods\vanilla_mod_for_SPC\Infantry.xml", Impost)
                         writer.WriteStartElement("soldiers")
                         For Each cartultima As String In Directory.GetDirectories(_Mowfolder & "\mods\vanilla_mod_for_SPC\resource\set\breed\mp")
                             Dim nazione As String = Nothing
@@ -1172,7 +1172,7 @@ Friend Class Logistic
     ''' </summary>
     Sub TipiSelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs)
         If tipi.SelectedIndex = -1 Then Exit Sub
-        disloc.load(appdomain.currentdomain.basedirectory & "MODS\vanilla_mod_for_SPC\Infantry.xml")
+        disloc.load(appdomain.currentdomain.basedirectory & "mods\vanilla_mod_for_SPC\Infantry.xml")
         Dim path As String = "soldiers/soldier[@id='mp/" & Me.nazioni.SelectedItem.ToString.Substring(0,3).tolower() & "/" & tipi.SelectedItem & "']"
         Dim nodes As Xml.XmlNodeList = disloc.SelectSingleNode(path).ChildNodes
         Dim node As Xml.XmlNodeList = nodes.Item(2).ChildNodes

@@ -67,7 +67,7 @@ Partial Friend Class MainForm
             End If
         Next
         Dim mappa As Map = _mapmanager._maps(_mappabloccata)
-        Dim minimap As String = _mowfolder & "\MODS\" & _active_mod & "\resource\map\multi\" & mappa.Plan & "\minimap."
+        Dim minimap As String = _mowfolder & "\mods\" & _active_mod & "\resource\map\multi\" & mappa.Plan & "\minimap."
         If IO.File.Exists(minimap & "dds") Then minimap &= "dds" Else minimap &= "jpg"
         panel4.BackgroundImage = DevIL.DevIL.LoadBitmap(minimap)
         panel4.Width = panel4.BackgroundImage.Width * panel4.Tag

@@ -17,12 +17,12 @@ Partial Class MainForm
 
                 ' If the file is still missing after the settings dialog, End terminates the whole
                 ' application. Maps.xml further down is only checked for existence, not parsed.
-                Dim cercavehicles As New FileHandlerXML(AppDomain.CurrentDomain.BaseDirectory & "MODS\" & _active_mod & "\Vehicles.xml")
+                Dim cercavehicles As New FileHandlerXML(AppDomain.CurrentDomain.BaseDirectory & "mods\" & _active_mod & "\Vehicles.xml")
                 If cercavehicles.ReadXML Then
                 Else
                     MsgBox("VEHICLES.XML not found for " & _active_mod & "." & vbCr & "Clic 'Scan\Edit Mods' button.")
                     settingsDialog()
-                    cercavehicles = New FileHandlerXML(AppDomain.CurrentDomain.BaseDirectory & "MODS\" & _active_mod & "\Vehicles.xml")
+                    cercavehicles = New FileHandlerXML(AppDomain.CurrentDomain.BaseDirectory & "mods\" & _active_mod & "\Vehicles.xml")
                     If cercavehicles.ReadXML Then
                     Else
                         MsgBox("VEHICLES.XML not created. Impossible to simulate!")
@@ -36,12 +36,12 @@ Partial Class MainForm
                 vehicletypes = cercavehicles.getEntityTypes("/vehicles/vehicle")
 
 
-                Dim cercarmi As New FileHandlerXML(AppDomain.CurrentDomain.BaseDirectory & "MODS\" & _active_mod & "\Squads.xml")
+                Dim cercarmi As New FileHandlerXML(AppDomain.CurrentDomain.BaseDirectory & "mods\" & _active_mod & "\Squads.xml")
                 If cercarmi.ReadXML Then
                 Else
                     MsgBox("SQUADS.XML not found for " & _active_mod & "." & vbCr & "Clic 'Scan\Edit Mods' button.")
                     settingsDialog()
-                    cercarmi = New FileHandlerXML(AppDomain.CurrentDomain.BaseDirectory & "MODS\" & _active_mod & "\Squads.xml")
+                    cercarmi = New FileHandlerXML(AppDomain.CurrentDomain.BaseDirectory & "mods\" & _active_mod & "\Squads.xml")
                     If cercarmi.ReadXML Then
                     Else
                         MsgBox("SQUADS.XML not created. Impossible to simulate!")
@@ -52,74 +52,74 @@ Partial Class MainForm
                 _squadtypes.Clear()
                 _squadtypes = cercarmi.getEntityTypes("/squads/squad")
 
-                If IO.File.Exists(AppDomain.CurrentDomain.BaseDirectory & "MODS\" & _active_mod & "\maps.xml") Then
+                If IO.File.Exists(AppDomain.CurrentDomain.BaseDirectory & "mods\" & _active_mod & "\Maps.xml") Then
                 Else
                     MsgBox("MAPS.XML not found for " & _active_mod & "." & vbCr & "Clic 'Scan\Edit Mods' button.")
                     settingsDialog()
-                    If IO.File.Exists(AppDomain.CurrentDomain.BaseDirectory & "MODS\" & _active_mod & "\maps.xml") Then
+                    If IO.File.Exists(AppDomain.CurrentDomain.BaseDirectory & "mods\" & _active_mod & "\Maps.xml") Then
                     Else
                         MsgBox("MAPS.XML not created. Impossible to simulate!")
                         End
                     End If
                 End If
 
-                If Not IO.Directory.Exists(_mowfolder & "\MODS\" & _active_mod & "\localization\mission\single\SPC") Then
-                    IO.Directory.CreateDirectory(_mowfolder & "\MODS\" & _active_mod & "\localization\mission\single\SPC")
+                If Not IO.Directory.Exists(_mowfolder & "\mods\" & _active_mod & "\localization\mission\single\SPC") Then
+                    IO.Directory.CreateDirectory(_mowfolder & "\mods\" & _active_mod & "\localization\mission\single\SPC")
                 End If
 
                 IO.File.Copy(AppDomain.CurrentDomain.BaseDirectory & "special\campaign.lng", _
-                    _mowfolder & "\MODS\" & _active_mod & "\localization\mission\single\SPC\campaign.lng", True)
+                    _mowfolder & "\mods\" & _active_mod & "\localization\mission\single\SPC\campaign.lng", True)
 
 
-                If Not IO.Directory.Exists(_mowfolder & "\MODS\" & _active_mod & "\resource\map\single\SPC\SPCmission") Then
-                    IO.Directory.CreateDirectory(_mowfolder & "\MODS\" & _active_mod & "\resource\map\single\SPC\SPCmission")
+                If Not IO.Directory.Exists(_mowfolder & "\mods\" & _active_mod & "\resource\map\single\SPC\SPCmission") Then
+                    IO.Directory.CreateDirectory(_mowfolder & "\mods\" & _active_mod & "\resource\map\single\SPC\SPCmission")
                 End If
 
                 ' Only the first location found is renamed. If an SPC_ file is already there from
                 ' a run that was not cleaned up, Move throws and the Catch opens the settings
                 ' dialog.
-                If IO.File.Exists(_mowfolder & "\MODS\" & _active_mod & "\localization\#dlg_frontend.lng") = True Then
-                    IO.File.Move(_mowfolder & "\MODS\" & _active_mod & "\localization\#dlg_frontend.lng", _
-                                 _mowfolder & "\MODS\" & _active_mod & "\localization\SPC_#dlg_frontend.lng")
-                ElseIf IO.File.Exists(_mowfolder & "\MODS\" & _active_mod & "\resource\interface\text\#dlg_frontend.lng") = True Then
-                    IO.File.Move(_mowfolder & "\MODS\" & _active_mod & "\resource\interface\text\#dlg_frontend.lng", _
-                                 _mowfolder & "\MODS\" & _active_mod & "\resource\interface\text\SPC_#dlg_frontend.lng")
+                If IO.File.Exists(_mowfolder & "\mods\" & _active_mod & "\localization\#dlg_frontend.lng") = True Then
+                    IO.File.Move(_mowfolder & "\mods\" & _active_mod & "\localization\#dlg_frontend.lng", _
+                                 _mowfolder & "\mods\" & _active_mod & "\localization\SPC_#dlg_frontend.lng")
+                ElseIf IO.File.Exists(_mowfolder & "\mods\" & _active_mod & "\resource\interface\text\#dlg_frontend.lng") = True Then
+                    IO.File.Move(_mowfolder & "\mods\" & _active_mod & "\resource\interface\text\#dlg_frontend.lng", _
+                                 _mowfolder & "\mods\" & _active_mod & "\resource\interface\text\SPC_#dlg_frontend.lng")
                 End If
 
-                If IO.File.Exists(_mowfolder & "\MODS\" & _active_mod & "\localization\#dlg_ingame.lng") = True Then
-                    IO.File.Move(_mowfolder & "\MODS\" & _active_mod & "\localization\#dlg_ingame.lng", _
-                                 _mowfolder & "\MODS\" & _active_mod & "\localization\SPC_#dlg_ingame.lng")
-                ElseIf IO.File.Exists(_mowfolder & "\MODS\" & _active_mod & "\resource\interface\text\#dlg_ingame.lng") = True Then
-                    IO.File.Move(_mowfolder & "\MODS\" & _active_mod & "\resource\interface\text\#dlg_ingame.lng", _
-                                 _mowfolder & "\MODS\" & _active_mod & "\resource\interface\text\SPC_#dlg_ingame.lng")
+                If IO.File.Exists(_mowfolder & "\mods\" & _active_mod & "\localization\#dlg_ingame.lng") = True Then
+                    IO.File.Move(_mowfolder & "\mods\" & _active_mod & "\localization\#dlg_ingame.lng", _
+                                 _mowfolder & "\mods\" & _active_mod & "\localization\SPC_#dlg_ingame.lng")
+                ElseIf IO.File.Exists(_mowfolder & "\mods\" & _active_mod & "\resource\interface\text\#dlg_ingame.lng") = True Then
+                    IO.File.Move(_mowfolder & "\mods\" & _active_mod & "\resource\interface\text\#dlg_ingame.lng", _
+                                 _mowfolder & "\mods\" & _active_mod & "\resource\interface\text\SPC_#dlg_ingame.lng")
                 End If
 
-                If IO.File.Exists(_mowfolder & "\MODS\" & _active_mod & "\localization\#dlg_mp.lng") = True Then
-                    IO.File.Move(_mowfolder & "\MODS\" & _active_mod & "\localization\#dlg_mp.lng", _
-                                 _mowfolder & "\MODS\" & _active_mod & "\localization\SPC_#dlg_mp.lng")
-                ElseIf IO.File.Exists(_mowfolder & "\MODS\" & _active_mod & "\resource\interface\text\#dlg_mp.lng") = True Then
-                    IO.File.Move(_mowfolder & "\MODS\" & _active_mod & "\resource\interface\text\#dlg_mp.lng", _
-                                 _mowfolder & "\MODS\" & _active_mod & "\resource\interface\text\SPC_#dlg_mp.lng")
+                If IO.File.Exists(_mowfolder & "\mods\" & _active_mod & "\localization\#dlg_mp.lng") = True Then
+                    IO.File.Move(_mowfolder & "\mods\" & _active_mod & "\localization\#dlg_mp.lng", _
+                                 _mowfolder & "\mods\" & _active_mod & "\localization\SPC_#dlg_mp.lng")
+                ElseIf IO.File.Exists(_mowfolder & "\mods\" & _active_mod & "\resource\interface\text\#dlg_mp.lng") = True Then
+                    IO.File.Move(_mowfolder & "\mods\" & _active_mod & "\resource\interface\text\#dlg_mp.lng", _
+                                 _mowfolder & "\mods\" & _active_mod & "\resource\interface\text\SPC_#dlg_mp.lng")
                 End If
 
-                If IO.File.Exists(_mowfolder & "\MODS\" & _active_mod & "\resource\interface\pages\main\logo.tga") Then
-                    IO.File.Move(_mowfolder & "\MODS\" & _active_mod & "\resource\interface\pages\main\logo.tga", _
-                                 _mowfolder & "\MODS\" & _active_mod & "\resource\interface\pages\main\SPC_logo.tga")
+                If IO.File.Exists(_mowfolder & "\mods\" & _active_mod & "\resource\interface\pages\main\logo.tga") Then
+                    IO.File.Move(_mowfolder & "\mods\" & _active_mod & "\resource\interface\pages\main\logo.tga", _
+                                 _mowfolder & "\mods\" & _active_mod & "\resource\interface\pages\main\SPC_logo.tga")
                 End If
 
 
-                If Not IO.Directory.Exists(_mowfolder & "\MODS\" & _active_mod & "\resource\entity\-vehicle\airborne\yak-6") Then
-                    IO.Directory.CreateDirectory(_mowfolder & "\MODS\" & _active_mod & "\resource\entity\-vehicle\airborne\yak-6")
+                If Not IO.Directory.Exists(_mowfolder & "\mods\" & _active_mod & "\resource\entity\-vehicle\airborne\yak-6") Then
+                    IO.Directory.CreateDirectory(_mowfolder & "\mods\" & _active_mod & "\resource\entity\-vehicle\airborne\yak-6")
                 End If
                 ' Overwrite is True, so a repeated run replaces files copied earlier.
                 My.Computer.FileSystem.CopyDirectory(AppDomain.CurrentDomain.BaseDirectory & "-vehicle\airborne\yak-6", _
-                    _mowfolder & "\MODS\" & _active_mod & "\resource\entity\-vehicle\airborne\yak-6", True)
+                    _mowfolder & "\mods\" & _active_mod & "\resource\entity\-vehicle\airborne\yak-6", True)
 
-                If Not IO.Directory.Exists(_mowfolder & "\MODS\" & _active_mod & "\resource\entity\service\flagstaff") Then
-                    IO.Directory.CreateDirectory(_mowfolder & "\MODS\" & _active_mod & "\resource\entity\service\flagstaff")
+                If Not IO.Directory.Exists(_mowfolder & "\mods\" & _active_mod & "\resource\entity\service\flagstaff") Then
+                    IO.Directory.CreateDirectory(_mowfolder & "\mods\" & _active_mod & "\resource\entity\service\flagstaff")
                 End If
                 My.Computer.FileSystem.CopyDirectory(AppDomain.CurrentDomain.BaseDirectory & "service\flagstaff", _
-                    _mowfolder & "\MODS\" & _active_mod & "\resource\entity\service\flagstaff", True)
+                    _mowfolder & "\mods\" & _active_mod & "\resource\entity\service\flagstaff", True)
 
                 ' This mod keeps its own vision set, and pulisce_mod finds no SPC_vision to
                 ' restore for it.
@@ -127,24 +127,24 @@ Partial Class MainForm
                 Else
                     ' The original is saved only when no SPC_vision exists yet. This keeps a
                     ' second run from overwriting the saved original with the generated set.
-                    If Not IO.Directory.Exists(_mowfolder & "\MODS\" & _active_mod & "\resource\set\SPC_vision") Then
-                        If IO.Directory.Exists(_mowfolder & "\MODS\" & _active_mod & "\resource\set\vision") Then
-                            IO.Directory.Move(_mowfolder & "\MODS\" & _active_mod & "\resource\set\vision", _
-                                _mowfolder & "\MODS\" & _active_mod & "\resource\set\SPC_vision")
+                    If Not IO.Directory.Exists(_mowfolder & "\mods\" & _active_mod & "\resource\set\SPC_vision") Then
+                        If IO.Directory.Exists(_mowfolder & "\mods\" & _active_mod & "\resource\set\vision") Then
+                            IO.Directory.Move(_mowfolder & "\mods\" & _active_mod & "\resource\set\vision", _
+                                _mowfolder & "\mods\" & _active_mod & "\resource\set\SPC_vision")
                         End If
                         ' Recreates the folder emptied by the move so the two .inc files have a
                         ' target. If vision did not exist before, this is the first time it is
                         ' made.
-                        IO.Directory.CreateDirectory(_mowfolder & "\MODS\" & _active_mod & "\resource\set\vision")
+                        IO.Directory.CreateDirectory(_mowfolder & "\mods\" & _active_mod & "\resource\set\vision")
                     End If
                     IO.File.Copy(AppDomain.CurrentDomain.BaseDirectory & "special\single.inc", _
-                        _mowfolder & "\MODS\" & _active_mod & "\resource\set\vision\single.inc", True)
+                        _mowfolder & "\mods\" & _active_mod & "\resource\set\vision\single.inc", True)
                     IO.File.Copy(AppDomain.CurrentDomain.BaseDirectory & "special\generic.inc", _
-                        _mowfolder & "\MODS\" & _active_mod & "\resource\set\vision\generic.inc", True)
+                        _mowfolder & "\mods\" & _active_mod & "\resource\set\vision\generic.inc", True)
                 End If
 
                 My.Computer.FileSystem.CopyDirectory(AppDomain.CurrentDomain.BaseDirectory & "environment\SPC", _
-                    _mowfolder & "\MODS\" & _active_mod & "\resource\set\environment\SPC", True)
+                    _mowfolder & "\mods\" & _active_mod & "\resource\set\environment\SPC", True)
 
                 environment.Items.Clear()
                 Dim dir1 As New System.IO.DirectoryInfo(AppDomain.CurrentDomain.BaseDirectory & "environment\SPC")
@@ -194,63 +194,63 @@ Partial Class MainForm
     ''' anything the mod had there besides the SPC content.
     ''' </summary>
     Public Sub pulisce_mod()
-        If IO.Directory.Exists(_mowfolder & "\MODS\" & _active_mod & "\localization\mission") = True Then IO.Directory.Delete(_mowfolder & "\MODS\" & _active_mod & "\localization\mission", True)
-        If IO.Directory.Exists(_mowfolder & "\MODS\" & _active_mod & "\resource\map\single") = True Then IO.Directory.Delete(_mowfolder & "\MODS\" & _active_mod & "\resource\map\single", True)
-        If IO.File.Exists(_mowfolder & "\MODS\" & _active_mod & "\localization\SPC_#dlg_frontend.lng") = True Then
-            IO.File.Move(_mowfolder & "\MODS\" & _active_mod & "\localization\SPC_#dlg_frontend.lng", _
-                        _mowfolder & "\MODS\" & _active_mod & "\localization\#dlg_frontend.lng")
-        ElseIf IO.File.Exists(_mowfolder & "\MODS\" & _active_mod & "\resource\interface\text\SPC_#dlg_frontend.lng") = True Then
-            IO.File.Move(_mowfolder & "\MODS\" & _active_mod & "\resource\interface\text\SPC_#dlg_frontend.lng", _
-                        _mowfolder & "\MODS\" & _active_mod & "\resource\interface\text\#dlg_frontend.lng")
+        If IO.Directory.Exists(_mowfolder & "\mods\" & _active_mod & "\localization\mission") = True Then IO.Directory.Delete(_mowfolder & "\mods\" & _active_mod & "\localization\mission", True)
+        If IO.Directory.Exists(_mowfolder & "\mods\" & _active_mod & "\resource\map\single") = True Then IO.Directory.Delete(_mowfolder & "\mods\" & _active_mod & "\resource\map\single", True)
+        If IO.File.Exists(_mowfolder & "\mods\" & _active_mod & "\localization\SPC_#dlg_frontend.lng") = True Then
+            IO.File.Move(_mowfolder & "\mods\" & _active_mod & "\localization\SPC_#dlg_frontend.lng", _
+                        _mowfolder & "\mods\" & _active_mod & "\localization\#dlg_frontend.lng")
+        ElseIf IO.File.Exists(_mowfolder & "\mods\" & _active_mod & "\resource\interface\text\SPC_#dlg_frontend.lng") = True Then
+            IO.File.Move(_mowfolder & "\mods\" & _active_mod & "\resource\interface\text\SPC_#dlg_frontend.lng", _
+                        _mowfolder & "\mods\" & _active_mod & "\resource\interface\text\#dlg_frontend.lng")
         End If
 
-        If IO.File.Exists(_mowfolder & "\MODS\" & _active_mod & "\localization\SPC_#dlg_ingame.lng") = True Then
-            IO.File.Move(_mowfolder & "\MODS\" & _active_mod & "\localization\SPC_#dlg_ingame.lng", _
-                        _mowfolder & "\MODS\" & _active_mod & "\localization\#dlg_ingame.lng")
-        ElseIf IO.File.Exists(_mowfolder & "\MODS\" & _active_mod & "\resource\interface\text\SPC_#dlg_ingame.lng") = True Then
-            IO.File.Move(_mowfolder & "\MODS\" & _active_mod & "\resource\interface\text\SPC_#dlg_ingame.lng", _
-                        _mowfolder & "\MODS\" & _active_mod & "\resource\interface\text\#dlg_ingame.lng")
+        If IO.File.Exists(_mowfolder & "\mods\" & _active_mod & "\localization\SPC_#dlg_ingame.lng") = True Then
+            IO.File.Move(_mowfolder & "\mods\" & _active_mod & "\localization\SPC_#dlg_ingame.lng", _
+                        _mowfolder & "\mods\" & _active_mod & "\localization\#dlg_ingame.lng")
+        ElseIf IO.File.Exists(_mowfolder & "\mods\" & _active_mod & "\resource\interface\text\SPC_#dlg_ingame.lng") = True Then
+            IO.File.Move(_mowfolder & "\mods\" & _active_mod & "\resource\interface\text\SPC_#dlg_ingame.lng", _
+                        _mowfolder & "\mods\" & _active_mod & "\resource\interface\text\#dlg_ingame.lng")
         End If
 
-        If IO.File.Exists(_mowfolder & "\MODS\" & _active_mod & "\localization\SPC_#dlg_mp.lng") = True Then
-            IO.File.Move(_mowfolder & "\MODS\" & _active_mod & "\localization\SPC_#dlg_mp.lng", _
-                        _mowfolder & "\MODS\" & _active_mod & "\localization\#dlg_mp.lng")
-        ElseIf IO.File.Exists(_mowfolder & "\MODS\" & _active_mod & "\resource\interface\text\SPC_#dlg_mp.lng") = True Then
-            IO.File.Move(_mowfolder & "\MODS\" & _active_mod & "\resource\interface\text\SPC_#dlg_mp.lng", _
-                        _mowfolder & "\MODS\" & _active_mod & "\resource\interface\text\#dlg_mp.lng")
+        If IO.File.Exists(_mowfolder & "\mods\" & _active_mod & "\localization\SPC_#dlg_mp.lng") = True Then
+            IO.File.Move(_mowfolder & "\mods\" & _active_mod & "\localization\SPC_#dlg_mp.lng", _
+                        _mowfolder & "\mods\" & _active_mod & "\localization\#dlg_mp.lng")
+        ElseIf IO.File.Exists(_mowfolder & "\mods\" & _active_mod & "\resource\interface\text\SPC_#dlg_mp.lng") = True Then
+            IO.File.Move(_mowfolder & "\mods\" & _active_mod & "\resource\interface\text\SPC_#dlg_mp.lng", _
+                        _mowfolder & "\mods\" & _active_mod & "\resource\interface\text\#dlg_mp.lng")
         End If
 
-        If IO.File.Exists(_mowfolder & "\MODS\" & _active_mod & "\resource\interface\pages\main\SPC_logo.tga") Then
-            IO.File.Move(_mowfolder & "\MODS\" & _active_mod & "\resource\interface\pages\main\SPC_logo.tga", _
-                        _mowfolder & "\MODS\" & _active_mod & "\resource\interface\pages\main\logo.tga")
+        If IO.File.Exists(_mowfolder & "\mods\" & _active_mod & "\resource\interface\pages\main\SPC_logo.tga") Then
+            IO.File.Move(_mowfolder & "\mods\" & _active_mod & "\resource\interface\pages\main\SPC_logo.tga", _
+                        _mowfolder & "\mods\" & _active_mod & "\resource\interface\pages\main\logo.tga")
         End If
 
-        If IO.Directory.Exists(_mowfolder & "\MODS\" & _active_mod & "\resource\entity\-vehicle\airborne\yak-6") = True Then
-            IO.Directory.Delete(_mowfolder & "\MODS\" & _active_mod & "\resource\entity\-vehicle\airborne\yak-6", True)
+        If IO.Directory.Exists(_mowfolder & "\mods\" & _active_mod & "\resource\entity\-vehicle\airborne\yak-6") = True Then
+            IO.Directory.Delete(_mowfolder & "\mods\" & _active_mod & "\resource\entity\-vehicle\airborne\yak-6", True)
             Dim directories() As String
             ' The parent is removed only when no subfolders remain. Loose files in it are deleted
             ' with it.
-            directories = System.IO.Directory.GetDirectories(_mowfolder & "\MODS\" & _active_mod & "\resource\entity\-vehicle\airborne")
-            If directories.Length = 0 Then IO.Directory.Delete(_mowfolder & "\MODS\" & _active_mod & "\resource\entity\-vehicle\airborne", True)
+            directories = System.IO.Directory.GetDirectories(_mowfolder & "\mods\" & _active_mod & "\resource\entity\-vehicle\airborne")
+            If directories.Length = 0 Then IO.Directory.Delete(_mowfolder & "\mods\" & _active_mod & "\resource\entity\-vehicle\airborne", True)
         End If
-        If IO.Directory.Exists(_mowfolder & "\MODS\" & _active_mod & "\resource\entity\service\flagstaff") = True Then
-            IO.Directory.Delete(_mowfolder & "\MODS\" & _active_mod & "\resource\entity\service\flagstaff", True)
+        If IO.Directory.Exists(_mowfolder & "\mods\" & _active_mod & "\resource\entity\service\flagstaff") = True Then
+            IO.Directory.Delete(_mowfolder & "\mods\" & _active_mod & "\resource\entity\service\flagstaff", True)
             Dim directories() As String
-            directories = System.IO.Directory.GetDirectories(_mowfolder & "\MODS\" & _active_mod & "\resource\entity\service")
-            If directories.Length = 0 Then IO.Directory.Delete(_mowfolder & "\MODS\" & _active_mod & "\resource\entity\service", True)
+            directories = System.IO.Directory.GetDirectories(_mowfolder & "\mods\" & _active_mod & "\resource\entity\service")
+            If directories.Length = 0 Then IO.Directory.Delete(_mowfolder & "\mods\" & _active_mod & "\resource\entity\service", True)
         End If
 
         ' Failures here are ignored. If deleting vision fails, the original set stays under
         ' SPC_vision.
         Try
-            If IO.Directory.Exists(_mowfolder & "\MODS\" & _active_mod & "\resource\set\SPC_vision") Then
+            If IO.Directory.Exists(_mowfolder & "\mods\" & _active_mod & "\resource\set\SPC_vision") Then
                 ' Directory.Move throws when the target exists, so the generated vision folder
                 ' must go first.
-                IO.Directory.Delete(_mowfolder & "\MODS\" & _active_mod & "\resource\set\vision", True)
-                IO.Directory.Move(_mowfolder & "\MODS\" & _active_mod & "\resource\set\SPC_vision", _
-                    _mowfolder & "\MODS\" & _active_mod & "\resource\set\vision")
+                IO.Directory.Delete(_mowfolder & "\mods\" & _active_mod & "\resource\set\vision", True)
+                IO.Directory.Move(_mowfolder & "\mods\" & _active_mod & "\resource\set\SPC_vision", _
+                    _mowfolder & "\mods\" & _active_mod & "\resource\set\vision")
             End If
-            IO.Directory.Delete(_mowfolder & "\MODS\" & _active_mod & "\resource\set\environment\SPC", True)
+            IO.Directory.Delete(_mowfolder & "\mods\" & _active_mod & "\resource\set\environment\SPC", True)
         Catch
         End Try
 
@@ -347,7 +347,7 @@ Partial Class MainForm
         map = _mapmanager.getRandomMap()
 
         ' SPCmission was created in caricamento_mod. This path is also the export source below.
-        mission = New Mission(_mowfolder & "\MODS\" & _active_mod & "\resource\map\single\SPC\SPCmission\0.mi", map, _date, vehicletypes)
+        mission = New Mission(_mowfolder & "\mods\" & _active_mod & "\resource\map\single\SPC\SPCmission\0.mi", map, _date, vehicletypes)
         mission.FogOfWar = _fogofwar
         mission.Capturetimeuman = _capturetimeuman
         mission.Capturetimeai = _capturetimeai
@@ -374,7 +374,7 @@ Partial Class MainForm
         umanobj = mission._objectives.Count
 
 
-        Dim missfile As String = _mowfolder & "\MODS\" & _active_mod & "\localization\mission\single\SPC\SPCmission.lng"
+        Dim missfile As String = _mowfolder & "\mods\" & _active_mod & "\localization\mission\single\SPC\SPCmission.lng"
         mission.LocalizedBriefingFilename = missfile
         mission.WriteMission()
         mission.WriteLocalizedBriefing(player.Tactics, computer.Tactics)
@@ -386,7 +386,7 @@ Partial Class MainForm
             End If
             ' Copies into export under the selected map's name, overwriting an earlier export of
             ' the same name.
-            My.Computer.FileSystem.CopyDirectory(_mowfolder & "\MODS\" & _active_mod & "\resource\map\single\SPC\SPCmission", AppDomain.CurrentDomain.BaseDirectory & "export\" + mappe.SelectedItem, True)
+            My.Computer.FileSystem.CopyDirectory(_mowfolder & "\mods\" & _active_mod & "\resource\map\single\SPC\SPCmission", AppDomain.CurrentDomain.BaseDirectory & "export\" + mappe.SelectedItem, True)
         End If
     End Sub
 

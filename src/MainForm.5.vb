@@ -18,18 +18,18 @@ Partial Class MainForm
                 ' Icon lookup order: mod dds, mod dds with a faction suffix, local jpg, local jpg
                 ' with the suffix, then the ebm descriptor. For example, type "t1" with a faction
                 ' item starting "xyz" tries "t1_01.dds", then "t1(xyz)_01.dds".
-                If System.IO.File.Exists(_mowfolder & "\MODS\" & _active_mod & "\resource\interface\scene\unit_icon\" & descr(1) & "_01.dds") Then
-                    icon = DevIL.DevIL.LoadBitmap(_mowfolder & "\MODS\" & _active_mod & "\resource\interface\scene\unit_icon\" & descr(1) & "_01.dds")
-                ElseIf System.IO.File.Exists(_mowfolder & "\MODS\" & _active_mod & "\resource\interface\scene\unit_icon\" & descr(1) & "(" & fazione.SelectedItem.substring(0, 3) + ")_01.dds") Then
-                    icon = DevIL.DevIL.LoadBitmap(_mowfolder & "\MODS\" & _active_mod & "\resource\interface\scene\unit_icon\" & descr(1) & "(" & fazione.SelectedItem.substring(0, 3) + ")_01.dds")
+                If System.IO.File.Exists(_mowfolder & "\mods\" & _active_mod & "\resource\interface\scene\unit_icon\" & descr(1) & "_01.dds") Then
+                    icon = DevIL.DevIL.LoadBitmap(_mowfolder & "\mods\" & _active_mod & "\resource\interface\scene\unit_icon\" & descr(1) & "_01.dds")
+                ElseIf System.IO.File.Exists(_mowfolder & "\mods\" & _active_mod & "\resource\interface\scene\unit_icon\" & descr(1) & "(" & fazione.SelectedItem.substring(0, 3) + ")_01.dds") Then
+                    icon = DevIL.DevIL.LoadBitmap(_mowfolder & "\mods\" & _active_mod & "\resource\interface\scene\unit_icon\" & descr(1) & "(" & fazione.SelectedItem.substring(0, 3) + ")_01.dds")
                 ElseIf System.IO.File.Exists(System.AppDomain.CurrentDomain.BaseDirectory & "icon\" & descr(1) & "_01.jpg") Then
                     icon = DevIL.DevIL.LoadBitmap(System.AppDomain.CurrentDomain.BaseDirectory & "icon\" & descr(1) & "_01.jpg")
                 ElseIf System.IO.File.Exists(System.AppDomain.CurrentDomain.BaseDirectory & "icon\" & descr(1) & "(" & fazione.SelectedItem.substring(0, 3) + ")_01.jpg") Then
                     icon = DevIL.DevIL.LoadBitmap(System.AppDomain.CurrentDomain.BaseDirectory & "icon\" & descr(1) & "(" & fazione.SelectedItem.substring(0, 3) + ")_01.jpg")
                 Else
-                    If System.IO.File.Exists(_mowfolder & "\MODS\" & _active_mod & "\resource\interface\scene\unit_icon\" & descr(1) & ".ebm") Then
+                    If System.IO.File.Exists(_mowfolder & "\mods\" & _active_mod & "\resource\interface\scene\unit_icon\" & descr(1) & ".ebm") Then
 
-                        Dim sr As StreamReader = New StreamReader(_mowfolder & "\MODS\" & _active_mod & "\resource\interface\scene\unit_icon\" & descr(1) & ".ebm")
+                        Dim sr As StreamReader = New StreamReader(_mowfolder & "\mods\" & _active_mod & "\resource\interface\scene\unit_icon\" & descr(1) & ".ebm")
                         Dim testo As String = sr.ReadToEnd
                         sr.Close()
                         ' Skips past the first "{frame" marker, then keeps the text from the next
@@ -47,14 +47,14 @@ Partial Class MainForm
                             ' Drops the opening quote and the last five characters; the kept text
                             ' must end in a dot, because "dds" or "jpg" is appended without one.
                             icon_text = icon_text.Substring(1, icon_text.Length - 6)
-                            If System.IO.File.Exists(_mowfolder & "\MODS\" & _active_mod & "\resource\interface\scene\unit_icon\" & icon_text & "dds") Then
-                                icon = DevIL.DevIL.LoadBitmap(_mowfolder & "\MODS\" & _active_mod & "\resource\interface\scene\unit_icon\" & icon_text & "dds")
+                            If System.IO.File.Exists(_mowfolder & "\mods\" & _active_mod & "\resource\interface\scene\unit_icon\" & icon_text & "dds") Then
+                                icon = DevIL.DevIL.LoadBitmap(_mowfolder & "\mods\" & _active_mod & "\resource\interface\scene\unit_icon\" & icon_text & "dds")
                             ElseIf System.IO.File.Exists(System.AppDomain.CurrentDomain.BaseDirectory & "icon\" & icon_text & "jpg") Then
                                 icon = DevIL.DevIL.LoadBitmap(System.AppDomain.CurrentDomain.BaseDirectory & "icon\" & icon_text & "jpg")
                             End If
                         End If
-                    ElseIf System.IO.File.Exists(_mowfolder & "\MODS\" & _active_mod & "\resource\interface\scene\unit_icon\" & descr(1) & "(" & fazione.SelectedItem.substring(0, 3) + ").ebm") Then
-                        Dim file As String = _mowfolder & "\MODS\" & _active_mod & "\resource\interface\scene\unit_icon\" & descr(1) & "(" & fazione.SelectedItem.substring(0, 3) + ").ebm"
+                    ElseIf System.IO.File.Exists(_mowfolder & "\mods\" & _active_mod & "\resource\interface\scene\unit_icon\" & descr(1) & "(" & fazione.SelectedItem.substring(0, 3) + ").ebm") Then
+                        Dim file As String = _mowfolder & "\mods\" & _active_mod & "\resource\interface\scene\unit_icon\" & descr(1) & "(" & fazione.SelectedItem.substring(0, 3) + ").ebm"
 
                         Dim sr As StreamReader = New StreamReader(file)
                         ' In this icon file variant the icon reference is read from the third line
@@ -71,8 +71,8 @@ Partial Class MainForm
 
                             icon_text = icon_text.Substring(icon_text.IndexOf(Chr(34)))
                             icon_text = icon_text.Substring(1, icon_text.Length - 6)
-                            If System.IO.File.Exists(_mowfolder & "\MODS\" & _active_mod & "\resource\interface\scene\unit_icon\" & icon_text & "dds") Then
-                                icon = DevIL.DevIL.LoadBitmap(_mowfolder & "\MODS\" & _active_mod & "\resource\interface\scene\unit_icon\" & icon_text & "dds")
+                            If System.IO.File.Exists(_mowfolder & "\mods\" & _active_mod & "\resource\interface\scene\unit_icon\" & icon_text & "dds") Then
+                                icon = DevIL.DevIL.LoadBitmap(_mowfolder & "\mods\" & _active_mod & "\resource\interface\scene\unit_icon\" & icon_text & "dds")
                             ElseIf System.IO.File.Exists(System.AppDomain.CurrentDomain.BaseDirectory & "icon\" & icon_text & "jpg") Then
                                 icon = DevIL.DevIL.LoadBitmap(System.AppDomain.CurrentDomain.BaseDirectory & "icon\" & icon_text & "jpg")
                             End If

@@ -86,16 +86,16 @@ Partial Friend Class MainForm
 				p.Tag = a(0) & vbCr & a(1) & vbCr & a(2) & vbCr & a(3)
 				' Icon lookup order: mod .dds, mod .dds with the first three characters of field 1
 				' in parentheses, local .jpg, the same with the suffix, then the two .ebm forms.
-				If File.Exists(_mowfolder & "\MODS\" & _active_mod & "\resource\interface\scene\unit_icon\" & a(4) & "_01.dds") Then
-					bmp = DevIL.DevIL.LoadBitmap(_mowfolder & "\MODS\" & _active_mod & "\resource\interface\scene\unit_icon\" & a(4) & "_01.dds")
-				ElseIf File.Exists(_mowfolder & "\MODS\" & _active_mod & "\resource\interface\scene\unit_icon\" & a(4) & "(" & a(1).Substring(0, 3) & ")" & "_01.dds") Then
-					bmp = DevIL.DevIL.LoadBitmap(_mowfolder & "\MODS\" & _active_mod & "\resource\interface\scene\unit_icon\" & a(4) & "(" & a(1).Substring(0, 3) & ")" & "_01.dds")
+				If File.Exists(_mowfolder & "\mods\" & _active_mod & "\resource\interface\scene\unit_icon\" & a(4) & "_01.dds") Then
+					bmp = DevIL.DevIL.LoadBitmap(_mowfolder & "\mods\" & _active_mod & "\resource\interface\scene\unit_icon\" & a(4) & "_01.dds")
+				ElseIf File.Exists(_mowfolder & "\mods\" & _active_mod & "\resource\interface\scene\unit_icon\" & a(4) & "(" & a(1).Substring(0, 3) & ")" & "_01.dds") Then
+					bmp = DevIL.DevIL.LoadBitmap(_mowfolder & "\mods\" & _active_mod & "\resource\interface\scene\unit_icon\" & a(4) & "(" & a(1).Substring(0, 3) & ")" & "_01.dds")
 				ElseIf File.Exists(AppDomain.CurrentDomain.BaseDirectory & "icon\" & a(4) & "_01" & ".jpg") Then
 					bmp = DevIL.DevIL.LoadBitmap(AppDomain.CurrentDomain.BaseDirectory & "icon\" & a(4) & "_01" & ".jpg")
 				ElseIf File.Exists(AppDomain.CurrentDomain.BaseDirectory & "icon\" & a(4) & "(" & a(1).Substring(0, 3) & ")" & "_01" & ".jpg") Then
 					bmp = DevIL.DevIL.LoadBitmap(AppDomain.CurrentDomain.BaseDirectory & "icon\" & a(4) & "(" & a(1).Substring(0, 3) & ")" & "_01" & ".jpg")
-				ElseIf File.Exists(_mowfolder & "\MODS\" & _active_mod & "\resource\interface\scene\unit_icon\" & a(4) & ".ebm") Then
-					Dim a1 As New StreamReader(_mowfolder & "\MODS\" & _active_mod & "\resource\interface\scene\unit_icon\" & a(4) & ".ebm")
+				ElseIf File.Exists(_mowfolder & "\mods\" & _active_mod & "\resource\interface\scene\unit_icon\" & a(4) & ".ebm") Then
+					Dim a1 As New StreamReader(_mowfolder & "\mods\" & _active_mod & "\resource\interface\scene\unit_icon\" & a(4) & ".ebm")
 					Dim line2 As String = a1.ReadLine
 					line2 = a1.ReadLine
 					line2 = a1.ReadLine
@@ -108,14 +108,14 @@ Partial Friend Class MainForm
 						' "tank.tga") that leaves "tank.", and "dds" or "jpg" is appended below to
 						' give "tank.dds" or "tank.jpg".
 						line2 = line2.Substring(1, line2.Length - 6)
-						If File.Exists(_mowfolder & "\MODS\" & _active_mod & "\resource\interface\scene\unit_icon\" & line2 & "dds") Then
-							bmp = DevIL.DevIL.LoadBitmap(_mowfolder & "\MODS\" & _active_mod & "\resource\interface\scene\unit_icon\" & line2 & "dds")
+						If File.Exists(_mowfolder & "\mods\" & _active_mod & "\resource\interface\scene\unit_icon\" & line2 & "dds") Then
+							bmp = DevIL.DevIL.LoadBitmap(_mowfolder & "\mods\" & _active_mod & "\resource\interface\scene\unit_icon\" & line2 & "dds")
 						ElseIf File.Exists(AppDomain.CurrentDomain.BaseDirectory & "icon\" & line2 & "jpg") Then
 							bmp = DevIL.DevIL.LoadBitmap(AppDomain.CurrentDomain.BaseDirectory & "icon\" & line2 & "jpg")
 						End If
 					End If
-				ElseIf File.Exists(_mowfolder & "\MODS\" & _active_mod & "\resource\interface\scene\unit_icon\" & a(4) & "(" & a(1).Substring(0, 3) & ")" & ".ebm") Then
-					Dim a1 As New StreamReader(_mowfolder & "\MODS\" & _active_mod & "\resource\interface\scene\unit_icon\" & a(4) & "(" & a(1).Substring(0, 3) & ")" & ".ebm")
+				ElseIf File.Exists(_mowfolder & "\mods\" & _active_mod & "\resource\interface\scene\unit_icon\" & a(4) & "(" & a(1).Substring(0, 3) & ")" & ".ebm") Then
+					Dim a1 As New StreamReader(_mowfolder & "\mods\" & _active_mod & "\resource\interface\scene\unit_icon\" & a(4) & "(" & a(1).Substring(0, 3) & ")" & ".ebm")
 					Dim line2 As String = a1.ReadLine
 					line2 = a1.ReadLine
 					line2 = a1.ReadLine
@@ -123,8 +123,8 @@ Partial Friend Class MainForm
 					If line2 <> Nothing Then
 						line2 = line2.Substring(line2.IndexOf(""""c))
 						line2 = line2.Substring(1, line2.Length - 6)
-						If File.Exists(_mowfolder & "\MODS\" & _active_mod & "\resource\interface\scene\unit_icon\" & line2 & "dds") Then
-							bmp = DevIL.DevIL.LoadBitmap(_mowfolder & "\MODS\" & _active_mod & "\resource\interface\scene\unit_icon\" & line2 & "dds")
+						If File.Exists(_mowfolder & "\mods\" & _active_mod & "\resource\interface\scene\unit_icon\" & line2 & "dds") Then
+							bmp = DevIL.DevIL.LoadBitmap(_mowfolder & "\mods\" & _active_mod & "\resource\interface\scene\unit_icon\" & line2 & "dds")
 						ElseIf File.Exists(AppDomain.CurrentDomain.BaseDirectory & "icon\" & line2 & "jpg") Then
 							bmp = DevIL.DevIL.LoadBitmap(AppDomain.CurrentDomain.BaseDirectory & "icon\" & line2 & "jpg")
 						End If

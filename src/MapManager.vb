@@ -43,38 +43,38 @@ Class Map
     Public Sub CopyMap()
         ' Every copy targets the fixed SPCmission folder, so each call replaces the previous
         ' mission's map. map, map.net and map.ply must exist in the source, or File.Copy throws.
-        File.Copy(_mowfolder + "\MODS\" + _active_mod + "\resource\map\multi\" + Plan + "\map", _mowfolder + "\MODS\" + _active_mod + "\resource\map\single\SPC\SPCmission\map", True)
+        File.Copy(_mowfolder + "\mods\" + _active_mod + "\resource\map\multi\" + Plan + "\map", _mowfolder + "\mods\" + _active_mod + "\resource\map\single\SPC\SPCmission\map", True)
         ' The target is deleted first because the following copy passes no overwrite flag and
         ' would throw on an existing file.
-        If File.Exists(_mowfolder + "\MODS\" + _active_mod + "\resource\map\single\SPC\SPCmission\map.grs") Then File.Delete(_mowfolder + "\MODS\" + _active_mod + "\resource\map\single\SPC\SPCmission\map.grs")
-        If File.Exists(_mowfolder + "\MODS\" + _active_mod + "\resource\map\multi\" + Plan + "\map.grs") Then File.Copy(_mowfolder + "\MODS\" + _active_mod + "\resource\map\multi\" + Plan + "\map.grs", _mowfolder + "\MODS\" + _active_mod + "\resource\map\single\SPC\SPCmission\map.grs")
-        File.Copy(_mowfolder + "\MODS\" + _active_mod + "\resource\map\multi\" + Plan + "\map.net", _mowfolder + "\MODS\" + _active_mod + "\resource\map\single\SPC\SPCmission\map.net", True)
-        File.Copy(_mowfolder + "\MODS\" + _active_mod + "\resource\map\multi\" + Plan + "\map.ply", _mowfolder + "\MODS\" + _active_mod + "\resource\map\single\SPC\SPCmission\map.ply", True)
+        If File.Exists(_mowfolder + "\mods\" + _active_mod + "\resource\map\single\SPC\SPCmission\map.grs") Then File.Delete(_mowfolder + "\mods\" + _active_mod + "\resource\map\single\SPC\SPCmission\map.grs")
+        If File.Exists(_mowfolder + "\mods\" + _active_mod + "\resource\map\multi\" + Plan + "\map.grs") Then File.Copy(_mowfolder + "\mods\" + _active_mod + "\resource\map\multi\" + Plan + "\map.grs", _mowfolder + "\mods\" + _active_mod + "\resource\map\single\SPC\SPCmission\map.grs")
+        File.Copy(_mowfolder + "\mods\" + _active_mod + "\resource\map\multi\" + Plan + "\map.net", _mowfolder + "\mods\" + _active_mod + "\resource\map\single\SPC\SPCmission\map.net", True)
+        File.Copy(_mowfolder + "\mods\" + _active_mod + "\resource\map\multi\" + Plan + "\map.ply", _mowfolder + "\mods\" + _active_mod + "\resource\map\single\SPC\SPCmission\map.ply", True)
 
-        If File.Exists(_mowfolder + "\MODS\" + _active_mod + "\resource\map\single\SPC\SPCmission\minimap.dds") Then File.Delete(_mowfolder + "\MODS\" + _active_mod + "\resource\map\single\SPC\SPCmission\minimap.dds")
+        If File.Exists(_mowfolder + "\mods\" + _active_mod + "\resource\map\single\SPC\SPCmission\minimap.dds") Then File.Delete(_mowfolder + "\mods\" + _active_mod + "\resource\map\single\SPC\SPCmission\minimap.dds")
         ' .dds is preferred over .jpg.
-        If File.Exists(_mowfolder + "\MODS\" + _active_mod + "\resource\map\multi\" + Plan + "\minimap.dds") Then
-            File.Copy(_mowfolder + "\MODS\" + _active_mod + "\resource\map\multi\" + Plan + "\minimap.dds", _mowfolder + "\MODS\" + _active_mod + "\resource\map\single\SPC\SPCmission\minimap.dds")
-        ElseIf File.Exists(_mowfolder + "\MODS\" + _active_mod + "\resource\map\multi\" + Plan + "\minimap.jpg") Then
-            File.Copy(_mowfolder + "\MODS\" + _active_mod + "\resource\map\multi\" + Plan + "\minimap.jpg", _mowfolder + "\MODS\" + _active_mod + "\resource\map\single\SPC\SPCmission\minimap.jpg", True)
+        If File.Exists(_mowfolder + "\mods\" + _active_mod + "\resource\map\multi\" + Plan + "\minimap.dds") Then
+            File.Copy(_mowfolder + "\mods\" + _active_mod + "\resource\map\multi\" + Plan + "\minimap.dds", _mowfolder + "\mods\" + _active_mod + "\resource\map\single\SPC\SPCmission\minimap.dds")
+        ElseIf File.Exists(_mowfolder + "\mods\" + _active_mod + "\resource\map\multi\" + Plan + "\minimap.jpg") Then
+            File.Copy(_mowfolder + "\mods\" + _active_mod + "\resource\map\multi\" + Plan + "\minimap.jpg", _mowfolder + "\mods\" + _active_mod + "\resource\map\single\SPC\SPCmission\minimap.jpg", True)
         End If
 
-        If File.Exists(_mowfolder + "\MODS\" + _active_mod + "\resource\map\single\SPC\SPCmission\preview.dds") Then File.Delete(_mowfolder + "\MODS\" + _active_mod + "\resource\map\single\SPC\SPCmission\preview.dds")
-        If File.Exists(_mowfolder + "\MODS\" + _active_mod + "\resource\map\multi\" + Plan + "\preview.dds") Then
-            File.Copy(_mowfolder + "\MODS\" + _active_mod + "\resource\map\multi\" + Plan + "\preview.dds", _mowfolder + "\MODS\" + _active_mod + "\resource\map\single\SPC\SPCmission\preview.dds")
-        ElseIf File.Exists(_mowfolder + "\MODS\" + _active_mod + "\resource\map\multi\" + Plan + "\preview.jpg") Then
-            File.Copy(_mowfolder + "\MODS\" + _active_mod + "\resource\map\multi\" + Plan + "\preview.jpg", _mowfolder + "\MODS\" + _active_mod + "\resource\map\single\SPC\SPCmission\preview.jpg", True)
+        If File.Exists(_mowfolder + "\mods\" + _active_mod + "\resource\map\single\SPC\SPCmission\preview.dds") Then File.Delete(_mowfolder + "\mods\" + _active_mod + "\resource\map\single\SPC\SPCmission\preview.dds")
+        If File.Exists(_mowfolder + "\mods\" + _active_mod + "\resource\map\multi\" + Plan + "\preview.dds") Then
+            File.Copy(_mowfolder + "\mods\" + _active_mod + "\resource\map\multi\" + Plan + "\preview.dds", _mowfolder + "\mods\" + _active_mod + "\resource\map\single\SPC\SPCmission\preview.dds")
+        ElseIf File.Exists(_mowfolder + "\mods\" + _active_mod + "\resource\map\multi\" + Plan + "\preview.jpg") Then
+            File.Copy(_mowfolder + "\mods\" + _active_mod + "\resource\map\multi\" + Plan + "\preview.jpg", _mowfolder + "\mods\" + _active_mod + "\resource\map\single\SPC\SPCmission\preview.jpg", True)
         End If
 
-        If File.Exists(_mowfolder + "\MODS\" + _active_mod + "\resource\map\single\SPC\SPCmission\background.dds") Then File.Delete(_mowfolder + "\MODS\" + _active_mod + "\resource\map\single\SPC\SPCmission\background.dds")
-        If File.Exists(_mowfolder + "\MODS\" + _active_mod + "\resource\map\multi\" + Plan + "\background.dds") Then
-            File.Copy(_mowfolder + "\MODS\" + _active_mod + "\resource\map\multi\" + Plan + "\background.dds", _mowfolder + "\MODS\" + _active_mod + "\resource\map\single\SPC\SPCmission\background.dds")
-        ElseIf File.Exists(_mowfolder + "\MODS\" + _active_mod + "\resource\map\multi\" + Plan + "\background.jpg") Then
-            File.Copy(_mowfolder + "\MODS\" + _active_mod + "\resource\map\multi\" + Plan + "\background.jpg", _mowfolder + "\MODS\" + _active_mod + "\resource\map\single\SPC\SPCmission\background.jpg", True)
+        If File.Exists(_mowfolder + "\mods\" + _active_mod + "\resource\map\single\SPC\SPCmission\background.dds") Then File.Delete(_mowfolder + "\mods\" + _active_mod + "\resource\map\single\SPC\SPCmission\background.dds")
+        If File.Exists(_mowfolder + "\mods\" + _active_mod + "\resource\map\multi\" + Plan + "\background.dds") Then
+            File.Copy(_mowfolder + "\mods\" + _active_mod + "\resource\map\multi\" + Plan + "\background.dds", _mowfolder + "\mods\" + _active_mod + "\resource\map\single\SPC\SPCmission\background.dds")
+        ElseIf File.Exists(_mowfolder + "\mods\" + _active_mod + "\resource\map\multi\" + Plan + "\background.jpg") Then
+            File.Copy(_mowfolder + "\mods\" + _active_mod + "\resource\map\multi\" + Plan + "\background.jpg", _mowfolder + "\mods\" + _active_mod + "\resource\map\single\SPC\SPCmission\background.jpg", True)
         Else
             ' With no background in the source, the application's icon\background.dds is used, so
             ' the mission always gets one.
-            File.Copy(AppDomain.CurrentDomain.BaseDirectory + "icon\background.dds", _mowfolder + "\MODS\" + _active_mod + "\resource\map\single\SPC\SPCmission\background.dds")
+            File.Copy(AppDomain.CurrentDomain.BaseDirectory + "icon\background.dds", _mowfolder + "\mods\" + _active_mod + "\resource\map\single\SPC\SPCmission\background.dds")
         End If
     End Sub
     Public Sub LoadMap()
@@ -449,7 +449,7 @@ Class MapManager
     Public Sub LoadMaps()
         ' Maps.xml is read from the application's own MODS folder; when it is missing, _maps stays
         ' empty without error.
-        Dim path As String = AppDomain.CurrentDomain.BaseDirectory & "MODS\" + _active_mod
+        Dim path As String = AppDomain.CurrentDomain.BaseDirectory & "mods\" + _active_mod
         ' maps
         path = path & "\Maps.xml"
         If File.Exists(path) Then

@@ -94,7 +94,7 @@ Partial Class Mission
 
             ' The campaign file always goes to the same fixed path under the active mod's
             ' localization folder.
-            nfile2 = New FileHandler(_mowfolder + "\MODS\" + _active_mod + "\localization\mission\single\SPC\campaign.lng")
+            nfile2 = New FileHandler(_mowfolder + "\mods\" + _active_mod + "\localization\mission\single\SPC\campaign.lng")
             nfile2.FileArray.Add("{tags")
             nfile2.FileArray.Add("	{""title"" ""On Mod " + _active_mod + """}")
             nfile2.FileArray.Add("	{""name"" ""Single Player Creator""}")

@@ -522,7 +522,7 @@ Partial Class frmSettings
                 If mods_list.FindString(mod_path.Name) = -1 Then
                     Dim msgRisp As MsgBoxResult = MsgBox("This MOD is present in your mod folder of Men of War:" & Chr(13) & "Do you want add it to SPC?", MsgBoxStyle.YesNo, mod_path.Name)
                     If msgRisp = MsgBoxResult.Yes Then
-                        mods_list.Items.Add(mod_path.ToString)
+                        mods_list.Items.Add(mod_path.Name)
                         ' The local folder and crea_xml run only when the folder does not exist
                         ' yet. A mod added again with its folder in place is just listed.
                         If Not Directory.Exists(AppDomain.CurrentDomain.BaseDirectory & "mods\" & mod_path.Name) Then
@@ -543,11 +543,11 @@ Partial Class frmSettings
                                 ' The mod becomes active only when maps.xml, vehicles.xml and
                                 ' squads.xml all exist. Missing any one leaves _active_mod as
                                 ' Nothing.
-                                If Not System.IO.File.Exists(AppDomain.CurrentDomain.BaseDirectory & "mods\" & Module1.MODS & "\maps.xml") Then
+                                If Not System.IO.File.Exists(AppDomain.CurrentDomain.BaseDirectory & "mods\" & Module1.MODS & "\Maps.xml") Then
                                     _active_mod = Nothing
-                                ElseIf Not System.IO.File.Exists(AppDomain.CurrentDomain.BaseDirectory & "mods\" & Module1.MODS & "\vehicles.xml") Then
+                                ElseIf Not System.IO.File.Exists(AppDomain.CurrentDomain.BaseDirectory & "mods\" & Module1.MODS & "\Vehicles.xml") Then
                                     _active_mod = Nothing
-                                ElseIf Not System.IO.File.Exists(AppDomain.CurrentDomain.BaseDirectory & "mods\" & Module1.MODS & "\squads.xml") Then
+                                ElseIf Not System.IO.File.Exists(AppDomain.CurrentDomain.BaseDirectory & "mods\" & Module1.MODS & "\Squads.xml") Then
                                     _active_mod = Nothing
                                 Else
                                     _active_mod = Module1.MODS

@@ -6,7 +6,7 @@ Partial Friend Class frmSettings
   ''' answered for the one before, so one call can show up to three prompts.
   ''' </summary>
   Public Sub crea_xml()
-      If IO.File.Exists(System.AppDomain.CurrentDomain.BaseDirectory & "mods\" & MODS & "\maps.xml") Then
+      If IO.File.Exists(System.AppDomain.CurrentDomain.BaseDirectory & "mods\" & MODS & "\Maps.xml") Then
           Dim risps As New MsgBoxResult
           risps = MsgBox("MAPS.XML for this mod already exist." & vbCr & "Do you want to edit MAPS.XML?", MsgBoxStyle.YesNo, MODS)
           ' The value 6 is MsgBoxResult.Yes. Any other answer leaves the file as it is.
@@ -44,7 +44,7 @@ Partial Friend Class frmSettings
               End If
           End If
       End If
-      If IO.File.Exists(System.AppDomain.CurrentDomain.BaseDirectory & "mods\" & MODS & "\vehicles.xml") Then
+      If IO.File.Exists(System.AppDomain.CurrentDomain.BaseDirectory & "mods\" & MODS & "\Vehicles.xml") Then
           Dim risps As New MsgBoxResult
           risps = MsgBox("VEHICLES.XML for this mod already exist." & vbCr & "Do you want to recreate VEHICLES.XML?", MsgBoxStyle.YesNo, MODS)
           If risps = 6 Then
@@ -63,7 +63,7 @@ Partial Friend Class frmSettings
               End If
           End If
       End If
-      If IO.File.Exists(System.AppDomain.CurrentDomain.BaseDirectory & "mods\" & MODS & "\squads.xml") Then
+      If IO.File.Exists(System.AppDomain.CurrentDomain.BaseDirectory & "mods\" & MODS & "\Squads.xml") Then
           Dim risps As New MsgBoxResult
           risps = MsgBox("SQUADS.XML for this mod already exist." & vbCr & "Do you want to recreate SQUADS.XML?", MsgBoxStyle.YesNo, MODS)
           If risps = 6 Then

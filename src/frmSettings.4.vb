@@ -85,7 +85,7 @@ Partial Class frmSettings
         ' already exist, or the StreamWriter throws.
         veicoli_scritti_set_collection.Sort()
         veicoli_scritti_individual_set.Sort()
-        Dim scrittura_semplice As New IO.StreamWriter(System.AppDomain.CurrentDomain.BaseDirectory & "MODS\" & MODS & "\veicoli_del_mod.txt")
+        Dim scrittura_semplice As New IO.StreamWriter(System.AppDomain.CurrentDomain.BaseDirectory & "mods\" & MODS & "\veicoli_del_mod.txt")
         For Each temp1 As String In veicoli_scritti_set_collection
             scrittura_semplice.WriteLine(temp1)
         Next
@@ -96,9 +96,9 @@ Partial Class frmSettings
         settings.Indent = True
         'imposto ad xml così da poter scrivere child elements by the parent.. . 
         settings.NewLineOnAttributes = False
-        Dim lista_veicoli_in_set_file As New IO.StreamReader(System.AppDomain.CurrentDomain.BaseDirectory & "MODS\" & MODS & "\veicoli_del_mod.txt")
-        Dim anomalies As New IO.StreamWriter(System.AppDomain.CurrentDomain.BaseDirectory & "MODS\" & MODS & "\anomalies.txt")
-        Dim new_vehicles As New IO.StreamWriter(System.AppDomain.CurrentDomain.BaseDirectory & "MODS\" & MODS & "\vehic_new.txt")
+        Dim lista_veicoli_in_set_file As New IO.StreamReader(System.AppDomain.CurrentDomain.BaseDirectory & "mods\" & MODS & "\veicoli_del_mod.txt")
+        Dim anomalies As New IO.StreamWriter(System.AppDomain.CurrentDomain.BaseDirectory & "mods\" & MODS & "\anomalies.txt")
+        Dim new_vehicles As New IO.StreamWriter(System.AppDomain.CurrentDomain.BaseDirectory & "mods\" & MODS & "\vehic_new.txt")
         Dim ha_airborne As Boolean = False
         Dim ha_trasporto_aereo As Boolean = False
         Dim trucks_scritti As New ArrayList
@@ -116,7 +116,7 @@ Partial Class frmSettings
         For Each node_xml In nodes_truckers
             trucks_name.Add(node_xml.InnerText)
         Next
-        Using writer As Xml.XmlWriter = Xml.XmlWriter.Create(System.AppDomain.CurrentDomain.BaseDirectory & "MODS\" & MODS & "\Vehicles.xml", settings)
+        Using writer As Xml.XmlWriter = Xml.XmlWriter.Create(System.AppDomain.CurrentDomain.BaseDirectory & "mods\" & MODS & "\Vehicles.xml", settings)
             writer.WriteStartElement("vehicles")
             writer.WriteStartElement("categories")
             writer.WriteEndElement()
@@ -130,7 +130,7 @@ Partial Class frmSettings
             Dim nationLetter_imposto_qui As String = Nothing
             Dim nazionina_letta As String = Nothing
 
-            arr_dir(0) = _mowfolder & "\MODS\" & MODS & "\resource\entity\-vehicle\"
+            arr_dir(0) = _mowfolder & "\mods\" & MODS & "\resource\entity\-vehicle\"
             arr_dir(1) = System.AppDomain.CurrentDomain.BaseDirectory
 
             Do Until lista_veicoli_in_set_file.EndOfStream
@@ -845,7 +845,7 @@ ritorno:
             writer.WriteEndElement()
         End Using
         Dim doc_vehicles As New Xml.XmlDocument
-        doc_vehicles.Load(System.AppDomain.CurrentDomain.BaseDirectory & "MODS\" & MODS & "\Vehicles.xml")
+        doc_vehicles.Load(System.AppDomain.CurrentDomain.BaseDirectory & "mods\" & MODS & "\Vehicles.xml")
         doc_truckers = New Xml.XmlDocument
         doc_truckers.Load(System.AppDomain.CurrentDomain.BaseDirectory & "truckers.xml")
         nodes_truckers = doc_truckers.SelectNodes("//vehicle")
@@ -954,7 +954,7 @@ ritorno:
         importedNode.InnerText = "Airborne"
         xpathMyElement.AppendChild(importedNode)
 
-        doc_vehicles.Save(System.AppDomain.CurrentDomain.BaseDirectory & "MODS\" & MODS & "\Vehicles.xml")
+        doc_vehicles.Save(System.AppDomain.CurrentDomain.BaseDirectory & "mods\" & MODS & "\Vehicles.xml")
 
         ' The cursor reset and completion message happen only for mods other than
         ' vanilla_mod_for_SPC.

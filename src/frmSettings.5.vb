@@ -57,7 +57,7 @@ Partial Friend Class frmSettings
 		settings.NewLineOnAttributes = False
 		
 		
-		Using writer As XmlWriter = XmlWriter.Create(System.AppDomain.CurrentDomain.BaseDirectory & "MODS\" & MODS & "\Squads.xml", settings)
+		Using writer As XmlWriter = XmlWriter.Create(System.AppDomain.CurrentDomain.BaseDirectory & "mods\" & MODS & "\Squads.xml", settings)
 			writer.WriteStartElement("squads")
 			writer.WriteStartElement("categories")
 			writer.WriteEndElement()
@@ -285,7 +285,7 @@ Partial Friend Class frmSettings
 		Dim squad_doc As XmlDocument = New XmlDocument()
 		' With no resolver, loading does not fetch external DTDs or entities.
 		squad_doc.XmlResolver = Nothing
-		squad_doc.Load(System.AppDomain.CurrentDomain.BaseDirectory & "MODS\" & MODS & "\Squads.xml")
+		squad_doc.Load(System.AppDomain.CurrentDomain.BaseDirectory & "mods\" & MODS & "\Squads.xml")
 
 
 		Dim para_doc As XmlDocument = New XmlDocument()
@@ -326,7 +326,7 @@ Partial Friend Class frmSettings
 			node_categories.AppendChild(node_category)
 			node_category = squad_doc.CreateNode(XmlNodeType.Element, "category", "")
 		Next
-		squad_doc.Save(System.AppDomain.CurrentDomain.BaseDirectory & "MODS\" & MODS & "\Squads.xml")
+		squad_doc.Save(System.AppDomain.CurrentDomain.BaseDirectory & "mods\" & MODS & "\Squads.xml")
 		' No message is shown for vanilla_mod_for_SPC.
 		If MODS <> "vanilla_mod_for_SPC" Then
 			MsgBox("SQUADS.XML create!!")
@@ -343,7 +343,7 @@ Partial Friend Class frmSettings
 		settings.NewLineOnAttributes = False
 		Dim infantrydir As String
 		
-		Using writer As XmlWriter = XmlWriter.Create(System.AppDomain.CurrentDomain.BaseDirectory & "MODS\vanilla_mod_for_SPC\Infantry.xml", settings)
+		Using writer As XmlWriter = XmlWriter.Create(System.AppDomain.CurrentDomain.BaseDirectory & "mods\vanilla_mod_for_SPC\Infantry.xml", settings)
 			writer.WriteStartElement("soldiers")
 		
 			For Each infantrydir In System.IO.Directory.GetDirectories(_mowfolder & "\mods\vanilla_mod_for_SPC\resource\set\breed\mp") ' seleziona file per cartella 
@@ -411,13 +411,13 @@ Partial Friend Class frmSettings
 	Public Sub Mods_listSelectedIndexChanged(sender As Object, e As EventArgs)
 		' a cambiare mod ricarica le tre modalità dell'editor.
 		
-		If System.IO.File.Exists(System.AppDomain.CurrentDomain.BaseDirectory & "mods\" & mods_list.SelectedItem & "\maps.xml") = False Then
+		If System.IO.File.Exists(System.AppDomain.CurrentDomain.BaseDirectory & "mods\" & mods_list.SelectedItem & "\Maps.xml") = False Then
 			MsgBox("MAPS.XML not found for " & mods_list.SelectedItem & "." & Chr(13) & "Clic 'Scan\Edit Mods' button.")
 			_active_mod = Nothing
-		ElseIf System.IO.File.Exists(System.AppDomain.CurrentDomain.BaseDirectory & "mods\" & mods_list.SelectedItem & "\vehicles.xml") = False Then
+		ElseIf System.IO.File.Exists(System.AppDomain.CurrentDomain.BaseDirectory & "mods\" & mods_list.SelectedItem & "\Vehicles.xml") = False Then
 			MsgBox("VEHICLES.XML not found for " & mods_list.SelectedItem & "." & Chr(13) & "Clic 'Scan\Edit Mods' button.")
 			_active_mod = Nothing
-		ElseIf System.IO.File.Exists(System.AppDomain.CurrentDomain.BaseDirectory & "mods\" & mods_list.SelectedItem & "\squads.xml") = False Then
+		ElseIf System.IO.File.Exists(System.AppDomain.CurrentDomain.BaseDirectory & "mods\" & mods_list.SelectedItem & "\Squads.xml") = False Then
 			MsgBox("SQUADS.XML not found for " & mods_list.SelectedItem & "." & Chr(13) & "Clic 'Scan\Edit Mods' button.")
 			_active_mod = Nothing
 		Else
@@ -479,7 +479,7 @@ Partial Friend Class frmSettings
 				Catch
 				End Try
 				Try
-				System.IO.Directory.Delete(System.AppDomain.CurrentDomain.BaseDirectory & "MODS\" & mods_list.SelectedItem, True)
+				System.IO.Directory.Delete(System.AppDomain.CurrentDomain.BaseDirectory & "mods\" & mods_list.SelectedItem, True)
 				Catch
 				End Try
 				' Only the vanilla mod is also removed from the game's mods folder, which matches
@@ -508,13 +508,13 @@ Partial Friend Class frmSettings
 
 				' These are the same three catalogue checks as on selection. The form closes only
 				' when maps, vehicles and squads xml all exist.
-				If System.IO.File.Exists(System.AppDomain.CurrentDomain.BaseDirectory & "mods\" & mods_list.SelectedItem & "\maps.xml") = False Then
+				If System.IO.File.Exists(System.AppDomain.CurrentDomain.BaseDirectory & "mods\" & mods_list.SelectedItem & "\Maps.xml") = False Then
 					MsgBox("MAPS.XML not found for " & mods_list.SelectedItem & "." & Chr(13) & "Clic 'Scan\Edit Mods' button.")
 					_active_mod = Nothing
-				ElseIf System.IO.File.Exists(System.AppDomain.CurrentDomain.BaseDirectory & "mods\" & mods_list.SelectedItem & "\vehicles.xml") = False Then
+				ElseIf System.IO.File.Exists(System.AppDomain.CurrentDomain.BaseDirectory & "mods\" & mods_list.SelectedItem & "\Vehicles.xml") = False Then
 					MsgBox("VEHICLES.XML not found for " & mods_list.SelectedItem & "." & Chr(13) & "Clic 'Scan\Edit Mods' button.")
 					_active_mod = Nothing
-				ElseIf System.IO.File.Exists(System.AppDomain.CurrentDomain.BaseDirectory & "mods\" & mods_list.SelectedItem & "\squads.xml") = False Then
+				ElseIf System.IO.File.Exists(System.AppDomain.CurrentDomain.BaseDirectory & "mods\" & mods_list.SelectedItem & "\Squads.xml") = False Then
 					MsgBox("SQUADS.XML not found for " & mods_list.SelectedItem & "." & Chr(13) & "Clic 'Scan\Edit Mods' button.")
 					_active_mod = Nothing
 				Else
@@ -541,7 +541,7 @@ Partial Friend Class frmSettings
 					' Names already listed are skipped, so showing the form again does not add
 					' duplicates.
 					If mods_list.FindString(tmpDir.Name) = -1 Then
-						mods_list.Items.Add(tmpDir.ToString())
+						mods_list.Items.Add(tmpDir.Name)
 					End If
 				Next
 				If mods_list.Items.Count > 0 And _active_mod <> "" Then

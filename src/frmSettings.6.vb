@@ -65,7 +65,7 @@ Partial Friend Class frmSettings
 				' FindString matches items that start with the name, ignoring case. A folder is
 				' skipped when any existing item already begins with its name.
 				If mods_list.FindString(Dir.Name) = -1 Then
-					mods_list.Items.Add(Dir.ToString)
+					mods_list.Items.Add(Dir.Name)
 				End If
 			Next
 		End If
@@ -86,15 +86,15 @@ Partial Friend Class frmSettings
 		Text = "Single Player Creator - Structure creation..."
 		
 		'creazione directory
-		System.IO.Directory.CreateDirectory(_mowfolder & "\MODS\vanilla_mod_for_SPC\localization\mission\single\SPC")
-		System.IO.File.Copy(AppDomain.CurrentDomain.BaseDirectory & "special\campaign.lng", _mowfolder & "\MODS\vanilla_mod_for_SPC\localization\mission\single\SPC\campaign.lng", True)
-		System.IO.Directory.CreateDirectory(_mowfolder & "\MODS\vanilla_mod_for_SPC\resource\map\single\SPC\SPCmission")
-		System.IO.Directory.CreateDirectory(_mowfolder & "\MODS\vanilla_mod_for_SPC\resource\entity\-vehicle\airborne\yak-6")
-		My.Computer.FileSystem.CopyDirectory(AppDomain.CurrentDomain.BaseDirectory & "-vehicle\airborne\yak-6", _mowfolder & "\MODS\vanilla_mod_for_SPC\resource\entity\-vehicle\airborne\yak-6", True)
-		System.IO.Directory.CreateDirectory(_mowfolder & "\MODS\vanilla_mod_for_SPC\resource\entity\service\flagstaff")
-		My.Computer.FileSystem.CopyDirectory(AppDomain.CurrentDomain.BaseDirectory & "service\flagstaff", _mowfolder & "\MODS\vanilla_mod_for_SPC\resource\entity\service\flagstaff", True)
-		My.Computer.FileSystem.CopyDirectory(AppDomain.CurrentDomain.BaseDirectory & "environment\SPC", _mowfolder & "\MODS\vanilla_mod_for_SPC\resource\set\environment\SPC", True)
-		System.IO.File.Copy(AppDomain.CurrentDomain.BaseDirectory & "special\mod.info", _mowfolder & "\MODS\vanilla_mod_for_SPC\mod.info", True)
+		System.IO.Directory.CreateDirectory(_mowfolder & "\mods\vanilla_mod_for_SPC\localization\mission\single\SPC")
+		System.IO.File.Copy(AppDomain.CurrentDomain.BaseDirectory & "special\campaign.lng", _mowfolder & "\mods\vanilla_mod_for_SPC\localization\mission\single\SPC\campaign.lng", True)
+		System.IO.Directory.CreateDirectory(_mowfolder & "\mods\vanilla_mod_for_SPC\resource\map\single\SPC\SPCmission")
+		System.IO.Directory.CreateDirectory(_mowfolder & "\mods\vanilla_mod_for_SPC\resource\entity\-vehicle\airborne\yak-6")
+		My.Computer.FileSystem.CopyDirectory(AppDomain.CurrentDomain.BaseDirectory & "-vehicle\airborne\yak-6", _mowfolder & "\mods\vanilla_mod_for_SPC\resource\entity\-vehicle\airborne\yak-6", True)
+		System.IO.Directory.CreateDirectory(_mowfolder & "\mods\vanilla_mod_for_SPC\resource\entity\service\flagstaff")
+		My.Computer.FileSystem.CopyDirectory(AppDomain.CurrentDomain.BaseDirectory & "service\flagstaff", _mowfolder & "\mods\vanilla_mod_for_SPC\resource\entity\service\flagstaff", True)
+		My.Computer.FileSystem.CopyDirectory(AppDomain.CurrentDomain.BaseDirectory & "environment\SPC", _mowfolder & "\mods\vanilla_mod_for_SPC\resource\set\environment\SPC", True)
+		System.IO.File.Copy(AppDomain.CurrentDomain.BaseDirectory & "special\mod.info", _mowfolder & "\mods\vanilla_mod_for_SPC\mod.info", True)
 		
 		Text = "Single Player Creator - Maps extraction..."
 		' Extraction runs on the UI thread; DoEvents lets the new title paint and also processes
@@ -102,24 +102,24 @@ Partial Friend Class frmSettings
 		System.Windows.Forms.Application.DoEvents()
 		
 		'estrazione mappe per il runtime
-		AddZipNewMap.ExtractFolder(_mowfolder & "\resource\game.pak", _mowfolder & "\MODS\vanilla_mod_for_SPC\resource\")
+		AddZipNewMap.ExtractFolder(_mowfolder & "\resource\game.pak", _mowfolder & "\mods\vanilla_mod_for_SPC\resource\")
 		
 		'estrazione file extra per editor
 		System.IO.Directory.CreateDirectory(_mowfolder & "\mods\vanilla_mod_for_SPC\resource\set\multiplayer\units")
-		AddZipNewMap.ExtractFolder2(_mowfolder & "\resource\game.pak", _mowfolder & "\MODS\vanilla_mod_for_SPC\resource\")
+		AddZipNewMap.ExtractFolder2(_mowfolder & "\resource\game.pak", _mowfolder & "\mods\vanilla_mod_for_SPC\resource\")
 		
 		'estrazione file extra per editor
 		System.IO.Directory.CreateDirectory(_mowfolder & "\mods\vanilla_mod_for_SPC\resource\set\breed\mp")
-		AddZipNewMap.ExtractFolder22(_mowfolder & "\resource\game.pak", _mowfolder & "\MODS\vanilla_mod_for_SPC\resource\")
+		AddZipNewMap.ExtractFolder22(_mowfolder & "\resource\game.pak", _mowfolder & "\mods\vanilla_mod_for_SPC\resource\")
 		
 		'Estrazione file critici runtime
-		AddZipNewMap.ExtractFolder3(_mowfolder & "\localization.pak", _mowfolder & "\MODS\vanilla_mod_for_SPC\localization\")
+		AddZipNewMap.ExtractFolder3(_mowfolder & "\localization.pak", _mowfolder & "\mods\vanilla_mod_for_SPC\localization\")
 		
 		Text = "Single Player Creator - Entities extraction..."
 		System.Windows.Forms.Application.DoEvents()
 		
 		'Estrazione file critici runtime
-		AddZipNewMap.ExtractFolder4(_mowfolder & "\resource\entity\e1.pak", _mowfolder & "\MODS\vanilla_mod_for_SPC\resource\entity\")
+		AddZipNewMap.ExtractFolder4(_mowfolder & "\resource\entity\e1.pak", _mowfolder & "\mods\vanilla_mod_for_SPC\resource\entity\")
 		
 		Text = "Single Player Creator - Patches addition..."
 		System.Windows.Forms.Application.DoEvents()
@@ -136,28 +136,28 @@ Partial Friend Class frmSettings
 		retVal = dir.GetFiles("*.pat")
 		For Each sFile In retVal
 			
-			AddZipNewMap.ExtractFolder(sFile.DirectoryName & "\" & sFile.Name, _mowfolder & "\MODS\vanilla_mod_for_SPC\resource\")
-			AddZipNewMap.ExtractFolder2(sFile.DirectoryName & "\" & sFile.Name, _mowfolder & "\MODS\vanilla_mod_for_SPC\resource\")
-			AddZipNewMap.ExtractFolder22(sFile.DirectoryName & "\" & sFile.Name, _mowfolder & "\MODS\vanilla_mod_for_SPC\resource\")
-			AddZipNewMap.ExtractFolder4(sFile.DirectoryName & "\" & sFile.Name, _mowfolder & "\MODS\vanilla_mod_for_SPC\resource\")
+			AddZipNewMap.ExtractFolder(sFile.DirectoryName & "\" & sFile.Name, _mowfolder & "\mods\vanilla_mod_for_SPC\resource\")
+			AddZipNewMap.ExtractFolder2(sFile.DirectoryName & "\" & sFile.Name, _mowfolder & "\mods\vanilla_mod_for_SPC\resource\")
+			AddZipNewMap.ExtractFolder22(sFile.DirectoryName & "\" & sFile.Name, _mowfolder & "\mods\vanilla_mod_for_SPC\resource\")
+			AddZipNewMap.ExtractFolder4(sFile.DirectoryName & "\" & sFile.Name, _mowfolder & "\mods\vanilla_mod_for_SPC\resource\")
 			
 		Next
 		
 		' File.Copy does not create folders, so breed\mp\eng, usa, rus and ger must already exist
 		' from the ExtractFolder22 runs above.
-		System.IO.File.Copy(AppDomain.CurrentDomain.BaseDirectory & "special\eng_marconist.set", _mowfolder & "\MODS\vanilla_mod_for_SPC\resource\set\breed\mp\eng\eng_marconist.set", True)
-		System.IO.File.Copy(AppDomain.CurrentDomain.BaseDirectory & "special\usa_marconist.set", _mowfolder & "\MODS\vanilla_mod_for_SPC\resource\set\breed\mp\usa\usa_marconist.set", True)
-		System.IO.File.Copy(AppDomain.CurrentDomain.BaseDirectory & "special\rus_marconist.set", _mowfolder & "\MODS\vanilla_mod_for_SPC\resource\set\breed\mp\rus\rus_marconist.set", True)
-		System.IO.File.Copy(AppDomain.CurrentDomain.BaseDirectory & "special\ger_marconist.set", _mowfolder & "\MODS\vanilla_mod_for_SPC\resource\set\breed\mp\ger\ger_marconist.set", True)
+		System.IO.File.Copy(AppDomain.CurrentDomain.BaseDirectory & "special\eng_marconist.set", _mowfolder & "\mods\vanilla_mod_for_SPC\resource\set\breed\mp\eng\eng_marconist.set", True)
+		System.IO.File.Copy(AppDomain.CurrentDomain.BaseDirectory & "special\usa_marconist.set", _mowfolder & "\mods\vanilla_mod_for_SPC\resource\set\breed\mp\usa\usa_marconist.set", True)
+		System.IO.File.Copy(AppDomain.CurrentDomain.BaseDirectory & "special\rus_marconist.set", _mowfolder & "\mods\vanilla_mod_for_SPC\resource\set\breed\mp\rus\rus_marconist.set", True)
+		System.IO.File.Copy(AppDomain.CurrentDomain.BaseDirectory & "special\ger_marconist.set", _mowfolder & "\mods\vanilla_mod_for_SPC\resource\set\breed\mp\ger\ger_marconist.set", True)
 		
-		If System.IO.Directory.Exists(_mowfolder & "\MODS\vanilla_mod_for_SPC\resource\set\vision") = False Then
-			System.IO.Directory.CreateDirectory(_mowfolder & "\MODS\vanilla_mod_for_SPC\resource\set\vision")
+		If System.IO.Directory.Exists(_mowfolder & "\mods\vanilla_mod_for_SPC\resource\set\vision") = False Then
+			System.IO.Directory.CreateDirectory(_mowfolder & "\mods\vanilla_mod_for_SPC\resource\set\vision")
 		End If
-		My.Computer.FileSystem.CopyDirectory(AppDomain.CurrentDomain.BaseDirectory & "special\vision", _mowfolder & "\MODS\vanilla_mod_for_SPC\resource\set\vision", True)
+		My.Computer.FileSystem.CopyDirectory(AppDomain.CurrentDomain.BaseDirectory & "special\vision", _mowfolder & "\mods\vanilla_mod_for_SPC\resource\set\vision", True)
 		Dim subDir As IO.DirectoryInfo
 		' GetDirectories throws if resource\map\multi was not produced by the extraction. Every
 		' multi map folder without a minimap.* file is deleted.
-		Dir2 = New IO.DirectoryInfo(_mowfolder & "\MODS\vanilla_mod_for_SPC\resource\map\multi")
+		Dir2 = New IO.DirectoryInfo(_mowfolder & "\mods\vanilla_mod_for_SPC\resource\map\multi")
 		dirs2 = Dir2.GetDirectories
 		
 		For Each subDir In dirs2
@@ -188,14 +188,14 @@ Partial Friend Class frmSettings
 
         If MsgBox("Do you confirm the cloning of this Mod?", MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
             Me.Cursor = Cursors.WaitCursor
-            If System.IO.Directory.Exists(_mowfolder & "\MODS\" & mods_list.SelectedItem & "_clone") = True Then System.IO.Directory.Delete(_mowfolder & "\MODS\" & mods_list.SelectedItem & "_clone", True)
-            System.IO.Directory.CreateDirectory(_mowfolder & "\MODS\" & mods_list.SelectedItem & "_clone")
-            My.Computer.FileSystem.CopyDirectory(_mowfolder & "\MODS\" & mods_list.SelectedItem, _mowfolder & "\MODS\" & mods_list.SelectedItem & "_clone", True)
+            If System.IO.Directory.Exists(_mowfolder & "\mods\" & mods_list.SelectedItem & "_clone") = True Then System.IO.Directory.Delete(_mowfolder & "\mods\" & mods_list.SelectedItem & "_clone", True)
+            System.IO.Directory.CreateDirectory(_mowfolder & "\mods\" & mods_list.SelectedItem & "_clone")
+            My.Computer.FileSystem.CopyDirectory(_mowfolder & "\mods\" & mods_list.SelectedItem, _mowfolder & "\mods\" & mods_list.SelectedItem & "_clone", True)
 
             Dim percorso As String
             ' Overwrites the copied mod.info. Cloning "vanilla_mod_for_SPC" writes name
             ' "vanilla_mod_for_SPC_clone" and desc "vanilla_mod_for_SPC clone".
-            percorso = _mowfolder & "\MODS\" & mods_list.SelectedItem & "_clone\mod.info"
+            percorso = _mowfolder & "\mods\" & mods_list.SelectedItem & "_clone\mod.info"
             Dim fileout As New System.IO.StreamWriter(percorso)
             fileout.WriteLine("{mod")
             fileout.WriteLine("" + ControlChars.Tab + "{name " & Chr(34) & mods_list.SelectedItem & "_clone" & Chr(34) & "}")
@@ -223,7 +223,7 @@ Partial Friend Class frmSettings
                     If System.IO.File.Exists(folderBrowser.SelectedPath & "\minimap.dds") = True Or System.IO.File.Exists(folderBrowser.SelectedPath & "\minimap.jpg") = True Or System.IO.File.Exists(folderBrowser.SelectedPath & "\minimap.jpg.dds") = True Or System.IO.File.Exists(folderBrowser.SelectedPath & "\minimap.jpg.jpg") = True Then
                         ' Substring without +1 keeps the backslash: "D:\maps\dunes" gives "\dunes"
                         ' here, while the +1 below gives "dunes".
-                        My.Computer.FileSystem.CopyDirectory(folderBrowser.SelectedPath, _mowfolder & "\MODS\" & mods_list.SelectedItem & "\resource\map\multi\" & folderBrowser.SelectedPath.Substring(folderBrowser.SelectedPath.LastIndexOf("\")), True)
+                        My.Computer.FileSystem.CopyDirectory(folderBrowser.SelectedPath, _mowfolder & "\mods\" & mods_list.SelectedItem & "\resource\map\multi\" & folderBrowser.SelectedPath.Substring(folderBrowser.SelectedPath.LastIndexOf("\")), True)
                         ' mappa_add stays True through the Mapper confirmation and the map reload,
                         ' and is cleared before the message.
                         mappa_add = True

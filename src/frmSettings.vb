@@ -175,7 +175,7 @@ Partial Friend Class frmSettings
     End Sub
     Sub SoldiersClick(ByVal sender As System.Object, ByVal e As System.EventArgs)
         ' Infantry.xml is created before the management window opens if it is missing.
-        If System.IO.File.Exists(System.AppDomain.CurrentDomain.BaseDirectory + "MODS\vanilla_mod_for_SPC\Infantry.xml") = False Then crea_fanteria()
+        If System.IO.File.Exists(System.AppDomain.CurrentDomain.BaseDirectory + "mods\vanilla_mod_for_SPC\Infantry.xml") = False Then crea_fanteria()
         Dim frm As New mow.Logistic
         frm.logistica.Text = " Soldiers Management "
         ' The same Logistic form serves soldiers, squads and vehicles. Only the soldiers view

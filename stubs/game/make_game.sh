@@ -30,17 +30,11 @@ map village "0 0 3000 2000" "800 900|Church" "2200 1100|Bridge"
 
 u=$stage/pak/set/multiplayer/units
 mkdir -p "$u"
-cat > "$u/vehicles.set" <<'SET'
-; stand-in multiplayer vehicles: {"type" (cost) s(side)}, guns with their tractor as ("gun" side() c1(truck) c2(gun))
-{"ba64" (100) s(rus)}
-{"t34" (300) s(rus)}
-{"is2" (500) s(rus)}
-("zis3" side(rus) c1(zis5) c2(zis3))
-{"sdkfz251" (150) s(ger)}
-{"pz4" (300) s(ger)}
-{"tiger" (600) s(ger)}
-("pak40" side(ger) c1(opel) c2(pak40))
-SET
+# fields are separated by tabs, as the program's readers split them
+printf '%s\n' '; stand-in multiplayer vehicles: {"type" (cost) s(side)}, guns with their tractor: ("gun" side() c1(truck) c2(gun))' \
+  '{"ba64"	(100)	s(rus)}' '{"t34"	(300)	s(rus)}' '{"is2"	(500)	s(rus)}' '("zis3"	side(rus)	c1(zis5)	c2(zis3))' \
+  '{"sdkfz251"	(150)	s(ger)}' '{"pz4"	(300)	s(ger)}' '{"tiger"	(600)	s(ger)}' '("pak40"	side(ger)	c1(opel)	c2(pak40))' \
+  | sed 's/\\t/\t/g' > "$u/vehicles.set"
 cat > "$u/squads.set" <<'SET'
 ; stand-in multiplayer squads: name(), side(), then c1(commander:count) c2(member:count)
 {squad name(rifle) side(rus) c1(sergeant:1) c2(rifleman:3) }
@@ -56,6 +50,9 @@ breed() { # side, soldier, portrait, items...
   { echo '{breed'; printf '\t{portrait "%s"}\n' "$p"
     for i in "$@"; do printf '\t\t{item %s}\n' "$i"; done; echo '}'; } > "$d/$f.set"
 }
+# every nation's breed folder is there: the program copies a marconist into each
+breed eng rifleman rus_soldier enfield
+breed usa rifleman ger_soldier garand
 breed rus sergeant rus_soldier ppsh grenade
 breed rus rifleman rus_soldier mosin
 breed rus sapper rus_soldier mosin mine
@@ -90,7 +87,7 @@ LNG
 def() { mkdir -p "$stage/ent/-vehicle/$1/$2"; printf '; stand-in definition of %s\n{entity "%s"}\n' "$2" "$2" > "$stage/ent/-vehicle/$1/$2/$2.def"; }
 def car ba64; def tank_medium t34; def tank_heavy is2; def cannon zis3
 def btr sdkfz251; def tank_medium pz4; def tank_heavy tiger; def cannon pak40
-printf '; stand-in definition of t34\n{crew_human place(driver)}\n{crew_human place(gunner)}\n{crew_human place(charger)}\n{crew_human place(commander)}\n}\n' > "$stage/ent/-vehicle/tank_medium/t34/t34.def"
+printf '; stand-in definition of t34\n{crew_human\tplace(driver)}\n{crew_human\tplace(gunner)}\n{crew_human\tplace(charger)}\n{crew_human\tplace(commander)}\n}\n' > "$stage/ent/-vehicle/tank_medium/t34/t34.def"
 (cd "$stage/ent" && python3 -m zipfile -c "$game/resource/entity/e1.pak" ./-vehicle)
 
 # --- an extra mod for Scan\Edit: its own unit lists and names ------------------------------
