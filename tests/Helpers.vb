@@ -9,17 +9,25 @@ Imports System.Reflection
 Friend Module Helpers
     Private _vanillaGame As String
 
+    ''' <summary>
+    ''' The program's folder. The program joins file names straight onto BaseDirectory, which ends
+    ''' in a separator beside mow.exe but not in the test runner's domain: the runner's is mended.
+    ''' </summary>
     Public ReadOnly Property Bin As String
         Get
+            If Not AppDomain.CurrentDomain.BaseDirectory.EndsWith("/") Then
+                Dim setup As AppDomainSetup = CType(GetType(AppDomain).GetProperty("SetupInformationNoCopy", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(AppDomain.CurrentDomain), AppDomainSetup)
+                setup.ApplicationBase &= "/"
+            End If
             Return AppDomain.CurrentDomain.BaseDirectory
         End Get
     End Property
 
     ''' <summary>A fresh stand-in game folder from stubs/game/make_game.sh.</summary>
     Public Function NewGame() As String
-        Dim dir As String = Bin
+        Dim dir As String = Bin.TrimEnd("/"c)
         Do Until File.Exists(Path.Combine(dir, "stubs/game/make_game.sh"))
-            dir = Path.GetDirectoryName(dir.TrimEnd("/"c))
+            dir = Path.GetDirectoryName(dir)
         Loop
         Dim game As String = Path.Combine(Path.GetTempPath(), "game-" & Guid.NewGuid().ToString("N"))
         Dim p As Process = Process.Start(New ProcessStartInfo("bash", """" & Path.Combine(dir, "stubs/game/make_game.sh") & """ """ & game & """") With {.UseShellExecute = False})
