@@ -120,7 +120,7 @@ Partial Class MainForm
 									Next
 									
 									'pulito quindi asegno il path salvato prima (che non centra nulla col mezzo) al mezzo
-									mezzi_simulati(g)(m) += percorso_stringa + ";" + sender.Name
+									mezzi_simulati(g)(m) += percorso_stringa + ";" + sender.Name.Substring(3)
 									Exit For
 								End If
 							Next

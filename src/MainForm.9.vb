@@ -145,7 +145,7 @@ Partial Friend Class MainForm
 				AddHandler p.MouseEnter, AddressOf Me.nuovoMouseEnter
 				panel4.Controls.Add(p)
 				' Path data is read only when the record has more than 9 fields. Field 8 holds the
-				' points and field 9 names the control the path leads to.
+				' points and field 9 is the index of the objective the path leads to (-1 for none).
 				If a.Length > 9 Then
 					If a(8).Contains("#") Then
 						Dim line0() As String = a(8).Split("#"c)
@@ -176,7 +176,7 @@ Partial Friend Class MainForm
 							AddHandler l.MouseDoubleClick, AddressOf Me.lineaMouseDoubleClick
 							AddHandler l.MouseClick, AddressOf Me.lineaMouseClick
 						Next line_c
-						Dim se() As Control = panel4.Controls.Find(a(9), True)
+						Dim se() As Control = panel4.Controls.Find("obj" & a(9), True)
 						If se.Length > 0 Then
 							se(0).BringToFront()
 						End If
@@ -185,7 +185,7 @@ Partial Friend Class MainForm
 						l.Name = p.Name
 						l.Parent = canvas
 						l.BorderWidth = 2
-						Dim se() As Control = panel4.Controls.Find(a(9), True)
+						Dim se() As Control = panel4.Controls.Find("obj" & a(9), True)
 						l.StartPoint = New Point(a(6), a(7))
 						l.EndPoint = New Point(se(0).Left + se(0).Width / 2, se(0).Top + se(0).Height / 2)
 						If c = 0 Then

@@ -22,7 +22,7 @@ Public Class MainFormTests
         elenco.SelectedIndex = -1
         elenco.SelectedItem = elenco.Items.Cast(Of String).First(Function(s) s.StartsWith(unit & " "))
         form.Panel4MouseDown(form.panel4, Click(MouseButtons.Right, x, y))
-        Return form.panel4.Controls.Cast(Of Control).Last(Function(c) c.Name.StartsWith("ico")).Name
+        Return mezzi_simulati(side).Cast(Of String).Last().Split(";"c)(5)
     End Function
 
     <Fact>
@@ -74,5 +74,93 @@ Public Class MainFormTests
         Assert.Equal("0-;RUSSIAN;Medium armour;T-34;t34;" & name & ";100;50", mezzi_simulati(0).Cast(Of String).Last())
         Assert.Equal("T-34" & StrDup(100, " ") & "," & name, Field(Of ListBox)(form, "roster_h").Items.Cast(Of String).Last())
         Assert.Equal(New System.Drawing.Point(91, 46), form.panel4.Controls(name).Location)
+    End Sub
+
+    <Fact>
+    Public Sub APathByClicksIsStoredInTheUnitsRecord()
+        Dim form As MainForm = NewMission()
+        Dim name As String = Place(form, 0, "sel_armM", "T-34", 100, 50)
+        Dim unit As Control = form.panel4.Controls(name)
+        form.nuovoMouseDown(unit, Click(MouseButtons.Left, 2, 2))
+        form.Panel4MouseDown(form.panel4, Click(MouseButtons.Left, 150, 80))
+        form.Panel4MouseMove(form.panel4, Click(MouseButtons.None, 160, 90))
+        Dim first As Microsoft.VisualBasic.PowerPacks.LineShape = Field(Of Microsoft.VisualBasic.PowerPacks.ShapeContainer)(form, "canvas").Shapes.Last()
+        form.lineaMouseClick(first, Click(MouseButtons.Left, 160, 90))
+        form.Panel4MouseMove(form.panel4, Click(MouseButtons.None, 200, 120))
+        form.lineaMouseClick(first, Click(MouseButtons.Right, 200, 120))
+        Dim record As String() = mezzi_simulati(0).Cast(Of String).Last().Split(";"c)
+        Assert.Equal("0-:" & name & ":100:50#" & name & "1:160:90#" & name & "2:200:120", record(8))
+        Assert.Equal("-1", record(9))
+        Assert.Equal(New System.Drawing.Point(160, 90), first.EndPoint)
+    End Sub
+
+    <Fact>
+    Public Sub FacingRewritesFieldZeroOfTheSelectedUnit()
+        Dim form As MainForm = NewMission()
+        Dim name As String = Place(form, 0, "sel_armM", "T-34", 100, 50)
+        Field(Of CheckBox)(form, "look_0").Checked = False
+        form.nuovoMouseDown(form.panel4.Controls(name), Click(MouseButtons.Left, 2, 2))
+        Field(Of RadioButton)(form, "ne0").Checked = True
+        Assert.StartsWith("04;RUSSIAN;", mezzi_simulati(0).Cast(Of String).Last())
+        Assert.Equal("", form.look0.Tag)
+        Assert.True(Field(Of Microsoft.VisualBasic.PowerPacks.ShapeContainer)(form, "canvas").Shapes.ContainsKey(name & "F"))
+        Field(Of CheckBox)(form, "look_0").Checked = True
+        Field(Of RadioButton)(form, "so0").Checked = True
+        Assert.Equal("5", form.look0.Tag)
+    End Sub
+
+    ''' <summary>A T-34 and a rifle squad against a Tiger; the T-34 is sent to the Crossroads (obj2).</summary>
+    Private Shared Function Battle() As MainForm
+        Dim form As MainForm = NewMission()
+        Dim t34 As String = Place(form, 0, "sel_armM", "T-34", 100, 50)
+        Place(form, 0, "sel_inf", "Rifle squad", 60, 60)
+        Place(form, 1, "sel_armH", "Tiger", 200, 200)
+        form.nuovoMouseDown(form.panel4.Controls(t34), Click(MouseButtons.Left, 2, 2))
+        form.obiettivoMouseDown(form.panel4.Controls("obj2"), Click(MouseButtons.Left, 3, 3))
+        Return form
+    End Function
+
+    Private Shared Function Rosters(ByVal form As MainForm) As String()
+        Return mezzi_simulati(0).Cast(Of String).Concat(mezzi_simulati(1).Cast(Of String)) _
+            .Concat(Field(Of ListBox)(form, "roster_h").Items.Cast(Of String)).Concat(Field(Of ListBox)(form, "roster_c").Items.Cast(Of String)).ToArray()
+    End Function
+
+    <Fact>
+    Public Sub SavingThenLoadingRestoresTheSimulation()
+        Dim form As MainForm = Battle()
+        Field(Of CheckBox)(form, "look_1").Checked = True
+        Field(Of RadioButton)(form, "left1").Checked = True
+        Dim before As String() = Rosters(form)
+        Dim file As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".spc")
+        Field(Of SaveFileDialog)(form, "saveFileDialog1").FileName = file
+        form.SaveFileDialog1FileOk(form, New ComponentModel.CancelEventArgs())
+
+        Dim again As MainForm = StartMainForm()
+        Field(Of OpenFileDialog)(again, "openFileDialog1").FileName = file
+        again.OpenFileDialog1FileOk(again, New ComponentModel.CancelEventArgs())
+        Assert.Equal(before, Rosters(again))
+        Assert.Equal("3", again.look1.Tag)
+        Assert.Equal(New Date(1943, 6, 1), again._date)
+        Assert.Equal("steppe", again.mappe.SelectedItem)
+        Assert.Equal("clear/day", meteo)
+        Dim t34 As String = mezzi_simulati(0)(0).Split(";"c)(5)
+        Assert.True(Field(Of Microsoft.VisualBasic.PowerPacks.ShapeContainer)(again, "canvas").Shapes.ContainsKey(t34))
+    End Sub
+
+    <Fact>
+    Public Sub CreatingTheMissionWritesItIntoTheModAndExportCopiesIt()
+        Dim form As MainForm = Battle()
+        form.Crea_simClick(form, EventArgs.Empty)
+        Dim spc As String = _mowfolder & "/mods/vanilla_mod_for_SPC/resource/map/single/SPC/SPCmission/"
+        Dim mission As String = File.ReadAllText(spc & "0.mi")
+        Assert.Contains("""t34""", mission)
+        Assert.Contains("""tiger""", mission)
+        Assert.Contains("{Environment ""spc/clear/day""}", mission)
+        Assert.Contains("{position 1000 1000 0}", mission)
+        Assert.True(File.Exists(spc & "map"))
+        Assert.True(File.Exists(_mowfolder & "/mods/vanilla_mod_for_SPC/localization/mission/single/SPC/SPCmission.lng"))
+
+        form.Crea_spClick(form, EventArgs.Empty)
+        Assert.Equal(File.ReadAllText(spc & "0.mi"), File.ReadAllText(Bin & "export/steppe/0.mi"))
     End Sub
 End Class
