@@ -56,8 +56,9 @@ Friend Module Helpers
         Dim game As String = VanillaGame()
         Call New FileHandlerXML(Bin & "Settings.xml").WriteXML("settings/fowfolder", game)
         _active_mod = "vanilla_mod_for_SPC"
+        If mow.My.MyProject.Forms.MainForm IsNot Nothing Then mow.My.MyProject.Forms.MainForm.pulisce_mod()
+        mow.My.MyProject.Forms.MainForm = Nothing
         Dim form As MainForm = mow.My.MyProject.Forms.MainForm
-        form.pulisce_mod()
         form.MainFormLoad(form, EventArgs.Empty)
         Return form
     End Function

@@ -163,4 +163,85 @@ Public Class MainFormTests
         form.Crea_spClick(form, EventArgs.Empty)
         Assert.Equal(File.ReadAllText(spc & "0.mi"), File.ReadAllText(Bin & "export/steppe/0.mi"))
     End Sub
+
+    <Fact>
+    Public Sub RemovingAUnitTakesItsRecordRosterLineAndPathWithIt()
+        Dim form As MainForm = Battle()
+        Dim t34 As String = mezzi_simulati(0)(0).Split(";"c)(5)
+        Dim canvas As Microsoft.VisualBasic.PowerPacks.ShapeContainer = Field(Of Microsoft.VisualBasic.PowerPacks.ShapeContainer)(form, "canvas")
+        Assert.True(canvas.Shapes.ContainsKey(t34))
+        Using New DialogAnswerer(DialogResult.Yes)
+            form.nuovoMouseDown(form.panel4.Controls(t34), Click(MouseButtons.Right, 2, 2))
+        End Using
+        Assert.False(canvas.Shapes.ContainsKey(t34))
+        Assert.Null(form.panel4.Controls(t34))
+        Assert.DoesNotContain(mezzi_simulati(0).Cast(Of String), Function(r) r.Contains(";" & t34 & ";"))
+        Assert.Equal({"Rifle squad"}, Field(Of ListBox)(form, "roster_h").Items.Cast(Of String).Select(Function(s) s.Split(","c)(0).TrimEnd()).ToArray())
+    End Sub
+
+    <Theory>
+    <InlineData(2, 3, 1943, 6, 1, 2, 3)>
+    <InlineData(2, 3, 1945, 5, 2, 4, 2)>
+    <InlineData(0, 3, 1942, 1, 15, 3, 1)>
+    <InlineData(1, 3, 1944, 10, 1, 1, 4)>
+    Public Sub NewMissionTakesRegionFromNationsAndDateAndSeasonFromMonth(ByVal player As Integer, ByVal computer As Integer, ByVal y As Integer, ByVal m As Integer, ByVal d As Integer, ByVal region As Integer, ByVal season As Integer)
+        Dim form As MainForm = Battle()
+        form.cboPlayer.SelectedIndex = player
+        form.cboComputer.SelectedIndex = computer
+        Field(Of MonthCalendar)(form, "Calendar").SetDate(New Date(y, m, d))
+        form.newMission()
+        Assert.Equal(region, form._mapmanager.Region)
+        Assert.Equal(season, form._mapmanager.Season)
+    End Sub
+
+    <Fact>
+    Public Sub ExitRestoresTheModsOwnFiles()
+        Dim game As String = VanillaGame()
+        Directory.CreateDirectory(game & "/mods/vanilla_mod_for_SPC/localization")
+        File.WriteAllText(game & "/mods/vanilla_mod_for_SPC/localization/#dlg_frontend.lng", "own")
+        Dim form As MainForm = StartMainForm()
+        Assert.True(File.Exists(game & "/mods/vanilla_mod_for_SPC/localization/SPC_#dlg_frontend.lng"))
+        form.frmMain_FormClosed(form, New FormClosedEventArgs(CloseReason.UserClosing))
+        Assert.Equal("own", File.ReadAllText(game & "/mods/vanilla_mod_for_SPC/localization/#dlg_frontend.lng"))
+        Assert.False(File.Exists(game & "/mods/vanilla_mod_for_SPC/localization/SPC_#dlg_frontend.lng"))
+        Assert.False(Directory.Exists(game & "/mods/vanilla_mod_for_SPC/localization/mission"))
+        Assert.False(Directory.Exists(game & "/mods/vanilla_mod_for_SPC/resource/entity/service/flagstaff"))
+    End Sub
+
+    <Fact>
+    Public Sub TheGameFolderGoesThroughSettingsXmlAndTheModsEnvironmentsAreListed()
+        Dim form As MainForm = StartMainForm()
+        Dim game As String = _mowfolder
+        Call New FileHandlerXML(Bin & "Settings.xml").WriteXML("settings/fowfolder", "")
+        Using New DialogAnswerer(DialogResult.OK)
+            form.settingsDialog()
+        End Using
+        _mowfolder = Nothing
+        form.MainFormLoad(form, EventArgs.Empty)
+        Assert.Equal(game, _mowfolder)
+        Assert.Equal({"clear/day", "rain/dusk"}, Field(Of ComboBox)(form, "environment").Items.Cast(Of String).OrderBy(Function(s) s).ToArray())
+        Assert.True(File.Exists(game & "/mods/vanilla_mod_for_SPC/resource/set/environment/SPC/rain/dusk.env"))
+    End Sub
+
+    <Fact>
+    Public Sub MissionOptionsFromTheSettingsDialogReachTheMission()
+        Dim form As MainForm = Battle()
+        Dim options As Action(Of Form) = Sub(dialog)
+                                             Dim settings As frmSettings = CType(dialog, frmSettings)
+                                             settings.chkFogofWar.Checked = False
+                                             settings.CaptureTimeUman.Text = "45"
+                                             settings.CaptureTimeAI.Text = "90"
+                                             settings.Close()
+                                         End Sub
+        Using New DialogAnswerer(DialogResult.OK, options)
+            form.settingsDialog()
+        End Using
+        form.nuovoMouseDown(form.panel4.Controls(mezzi_simulati(1)(0).Split(";"c)(5)), Click(MouseButtons.Left, 2, 2))
+        form.obiettivoMouseDown(form.panel4.Controls("obj0"), Click(MouseButtons.Left, 3, 3))
+        form.Crea_simClick(form, EventArgs.Empty)
+        Dim mission As String = File.ReadAllText(_mowfolder & "/mods/vanilla_mod_for_SPC/resource/map/single/SPC/SPCmission/0.mi")
+        Assert.Contains("{Fog 0}", mission)
+        Assert.Contains("{time 45}", mission)
+        Assert.Contains("{time 90}", mission)
+    End Sub
 End Class
