@@ -192,7 +192,7 @@ Friend Class Logistic
                 For i As Integer = 0 To nodiinv.Count - 1
                     Me.inventario.Items.Add(nodiinv.Item(i).innertext)
                 Next
-                portrait.image = image.fromfile(appdomain.currentdomain.basedirectory & "images\portrait\" & nodes.Item(3).InnerText & ".jpg")
+                portrait.image = image.fromfile(appdomain.currentdomain.basedirectory & "images/portrait/" & nodes.Item(3).InnerText & ".jpg")
                 soldato = _mowfolder & "\mods\vanilla_mod_for_SPC\resource\set\breed\mp\" & Me.nazioni.SelectedItem.ToString.Substring(0,3).tolower() & "\" & me.soldato.text & ".set"
                 breedpath.Text = Me.nazioni.SelectedItem.ToString.Substring(0,3).tolower() & "\" & me.soldato.text & ".set"
                 If File.Exists(soldato) = True
@@ -334,7 +334,7 @@ Friend Class Logistic
                         tot.Text = inventario.Items.Count
                         tot_onboard.Text = list_onboard.Items.Count
                         Try
-                            pictureBox1.Image = image.fromfile(appdomain.currentdomain.basedirectory & "icon\" & img & ".jpg") ' find the right icon
+                            pictureBox1.Image = image.fromfile(appdomain.currentdomain.basedirectory & "icon/" & img & ".jpg") ' find the right icon
                         Catch
                             pictureBox1.Image = Nothing
                         End Try

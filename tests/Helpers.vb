@@ -36,9 +36,9 @@ Friend Module Helpers
         Return game
     End Function
 
-    ''' <summary>A stand-in game with vanilla_mod_for_SPC built by the settings dialog's crea_vanilla.</summary>
-    Public Function VanillaGame() As String
-        If _vanillaGame Is Nothing OrElse Not File.Exists(Bin & "mods/vanilla_mod_for_SPC/Squads.xml") Then
+    ''' <summary>A stand-in game with vanilla_mod_for_SPC built by the settings dialog's crea_vanilla (again when fresh).</summary>
+    Public Function VanillaGame(Optional ByVal fresh As Boolean = False) As String
+        If fresh OrElse _vanillaGame Is Nothing OrElse Not File.Exists(Bin & "mods/vanilla_mod_for_SPC/Squads.xml") Then
             _vanillaGame = NewGame()
             If Directory.Exists(Bin & "mods/vanilla_mod_for_SPC") Then Directory.Delete(Bin & "mods/vanilla_mod_for_SPC", True)
             _mowfolder = _vanillaGame

@@ -9,7 +9,7 @@ Public Class SettingsTests
 
     <Fact>
     Public Sub CreaVanillaBuildsTheDefaultModAndItsFourCatalogues()
-        Dim game As String = VanillaGame()
+        Dim game As String = VanillaGame(True)
         Assert.True(File.Exists(game & "/mods/vanilla_mod_for_SPC/mod.info"))
         Assert.True(File.Exists(game & "/mods/vanilla_mod_for_SPC/resource/map/multi/steppe/0.mi"))
         Assert.True(File.Exists(game & "/mods/vanilla_mod_for_SPC/resource/set/breed/mp/ger/ger_marconist.set"))
@@ -22,7 +22,7 @@ Public Class SettingsTests
 
     <Fact>
     Public Sub CreaVeicoliIdsAreNationCategoryYearTypeAndCrewComesFromTheDefinition()
-        VanillaGame()
+        VanillaGame(True)
         Dim doc As XmlDocument = Catalogue("Vehicles.xml")
         Dim t34 As XmlNode = doc.SelectSingleNode("//vehicle[type='t34']")
         Assert.Equal("3441t34", t34.Attributes("id").Value)
@@ -40,7 +40,7 @@ Public Class SettingsTests
 
     <Fact>
     Public Sub CreaSquadreInsertsParatroopAsCategoryThreeAndKeepsItsSquadsApart()
-        VanillaGame()
+        VanillaGame(True)
         Dim doc As XmlDocument = Catalogue("Squads.xml")
         Assert.Equal({"rifle", "sapper", "marconist", "paratroop", "grenadier", "pioneer"}, doc.SelectNodes("//categories/category").Cast(Of XmlNode).Select(Function(n) n.InnerText).ToArray())
         Assert.Equal("03", doc.SelectSingleNode("//categories/category[.='paratroop']/@id").Value)

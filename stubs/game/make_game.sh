@@ -47,8 +47,8 @@ SET
 breed() { # side, soldier, portrait, items...
   local d=$stage/pak/set/breed/mp/$1 f=$2 p=$3; shift 3
   mkdir -p "$d"
-  { echo '{breed'; printf '\t{portrait "%s"}\n' "$p"
-    for i in "$@"; do printf '\t\t{item %s}\n' "$i"; done; echo '}'; } > "$d/$f.set"
+  { echo '{breed'; printf '\t{portrait "%s"}\n\t{inventory\n' "$p"
+    for i in "$@"; do printf '\t\t{item %s}\n' "$i"; done; printf '\t}\n}\n'; } > "$d/$f.set"
 }
 # every nation's breed folder is there: the program copies a marconist into each
 breed eng rifleman rus_soldier enfield
