@@ -223,22 +223,22 @@ Partial Friend Class frmSettings
                     If System.IO.File.Exists(folderBrowser.SelectedPath & "\minimap.dds") = True Or System.IO.File.Exists(folderBrowser.SelectedPath & "\minimap.jpg") = True Or System.IO.File.Exists(folderBrowser.SelectedPath & "\minimap.jpg.dds") = True Or System.IO.File.Exists(folderBrowser.SelectedPath & "\minimap.jpg.jpg") = True Then
                         ' Substring without +1 keeps the backslash: "D:\maps\dunes" gives "\dunes"
                         ' here, while the +1 below gives "dunes".
-                        My.Computer.FileSystem.CopyDirectory(folderBrowser.SelectedPath, _mowfolder & "\mods\" & mods_list.SelectedItem & "\resource\map\multi\" & folderBrowser.SelectedPath.Substring(folderBrowser.SelectedPath.LastIndexOf("\")), True)
+                        My.Computer.FileSystem.CopyDirectory(folderBrowser.SelectedPath, _mowfolder & "\mods\" & mods_list.SelectedItem & "\resource\map\multi\" & folderBrowser.SelectedPath.Substring(folderBrowser.SelectedPath.LastIndexOfAny("\/")), True)
                         ' mappa_add stays True through the Mapper confirmation and the map reload,
                         ' and is cleared before the message.
                         mappa_add = True
                         Dim sc As New Mapper
                         sc.Tag = mods_list.SelectedItem
                         sc.mappe.Tag = folderBrowser.SelectedPath
-                        sc.mappe.Items.Add(folderBrowser.SelectedPath.Substring(folderBrowser.SelectedPath.LastIndexOf("\") + 1))
-                        sc.mappe.SelectedItem = folderBrowser.SelectedPath.Substring(folderBrowser.SelectedPath.LastIndexOf("\") + 1)
+                        sc.mappe.Items.Add(folderBrowser.SelectedPath.Substring(folderBrowser.SelectedPath.LastIndexOfAny("\/") + 1))
+                        sc.mappe.SelectedItem = folderBrowser.SelectedPath.Substring(folderBrowser.SelectedPath.LastIndexOfAny("\/") + 1)
                         sc.ConfermaClick(Nothing, Nothing)
                         ' A fresh MapManager is built and loaded so the newly copied map is picked
                         ' up.
                         MainForm._mapmanager = New MapManager(Nothing, _missionfolder & "\map", _mowfolder, "\resource\game.pak")
                         MainForm._mapmanager.LoadMaps()
                         ' Contains keeps the main map list free of a second entry on re-import.
-                        If MainForm.mappe.Items.Contains(folderBrowser.SelectedPath.Substring(folderBrowser.SelectedPath.LastIndexOf("\") + 1)) = False Then MainForm.mappe.Items.Add(folderBrowser.SelectedPath.Substring(folderBrowser.SelectedPath.LastIndexOf("\") + 1))
+                        If MainForm.mappe.Items.Contains(folderBrowser.SelectedPath.Substring(folderBrowser.SelectedPath.LastIndexOfAny("\/") + 1)) = False Then MainForm.mappe.Items.Add(folderBrowser.SelectedPath.Substring(folderBrowser.SelectedPath.LastIndexOfAny("\/") + 1))
                         mappa_add = False
                         MsgBox("New Map added!")
                     Else

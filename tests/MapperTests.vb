@@ -1,15 +1,13 @@
 Public Class MapperTests
     <Fact>
     Public Sub ConfermaClickRecordsEachMapOnceWithBoundsAndObjectives()
-        _mowfolder = VanillaGame()
-        _active_mod = "mapper_test"
-        Directory.CreateDirectory(_mowfolder & "/mods/mapper_test/resource/map")
-        Process.Start("cp", "-r " & _mowfolder & "/mods/vanilla_mod_for_SPC/resource/map/multi " & _mowfolder & "/mods/mapper_test/resource/map/").WaitForExit()
-        If Directory.Exists(Bin & "mods/mapper_test") Then Directory.Delete(Bin & "mods/mapper_test", True)
-        Directory.CreateDirectory(Bin & "mods/mapper_test")
+        _mowfolder = NewGame()
+        _active_mod = "red_front"
+        If Directory.Exists(Bin & "mods/red_front") Then Directory.Delete(Bin & "mods/red_front", True)
+        Directory.CreateDirectory(Bin & "mods/red_front")
 
         Using m As New Mapper
-            m.mappe.Tag = "mapper_test"
+            m.mappe.Tag = "red_front"
             m.mappe.Items.AddRange({"steppe", "village"})
             m.mappe.SelectedIndex = 0
             m.ConfermaClick(Nothing, Nothing)

@@ -1,0 +1,104 @@
+Imports System.Xml
+
+Public Class SettingsDialogTests
+    ''' <summary>Answers the Mapper dialog as a user confirming every listed map.</summary>
+    Private Shared Sub ConfirmMaps(ByVal dialog As Form)
+        Dim mapper As Mapper = TryCast(dialog, Mapper)
+        If mapper IsNot Nothing Then
+            For Each item As Object In mapper.mappe.Items
+                mapper.ConfermaClick(Nothing, Nothing)
+            Next
+        End If
+        dialog.Close()
+    End Sub
+
+    ''' <summary>The settings dialog on the default mod's game, after Scan\Edit answered Yes throughout.</summary>
+    Private Shared Function ScanRedFront() As frmSettings
+        Dim form As MainForm = StartMainForm()
+        For Each other As String In Directory.GetDirectories(Bin & "mods").Where(Function(d) Not d.EndsWith("vanilla_mod_for_SPC"))
+            Directory.Delete(other, True)
+        Next
+        Dim settings As New frmSettings
+        settings.txtFolderFow.Text = _mowfolder
+        settings.FrmSettingsShown(settings, EventArgs.Empty)
+        Using New DialogAnswerer(DialogResult.Yes, AddressOf ConfirmMaps)
+            settings.Scan_modsClick(settings, EventArgs.Empty)
+        End Using
+        Return settings
+    End Function
+
+    <Fact>
+    Public Sub ScanEditAddsTheGamesModWithItsCatalogues()
+        Using settings As frmSettings = ScanRedFront()
+            Assert.Contains("red_front", Field(Of ComboBox)(settings, "mods_list").Items.Cast(Of String))
+        End Using
+        Assert.Equal("red_front", _active_mod)
+        Dim maps As New XmlDocument
+        maps.Load(Bin & "mods/red_front/Maps.xml")
+        Assert.Equal({"steppe", "village"}, maps.SelectNodes("//plan").Cast(Of XmlNode).Select(Function(n) n.InnerText).ToArray())
+        Assert.True(File.ReadAllText(Bin & "mods/red_front/Vehicles.xml").Contains("3441t34"))
+        Assert.True(File.ReadAllText(Bin & "mods/red_front/Squads.xml").Contains("40439grenadier"))
+    End Sub
+
+    <Fact>
+    Public Sub ChoosingAModReloadsTheMainWindowsModAndMaps()
+        Using settings As frmSettings = ScanRedFront()
+            _active_mod = "vanilla_mod_for_SPC"
+            Field(Of ComboBox)(settings, "mods_list").SelectedItem = "red_front"
+        End Using
+        Dim form As MainForm = mow.My.MyProject.Forms.MainForm
+        Assert.Equal("red_front", form.active_mod.Text)
+        Assert.Equal({"steppe", "village"}, form.mappe.Items.Cast(Of String).ToArray())
+        Assert.True(File.Exists(_mowfolder & "/mods/red_front/localization/mission/single/SPC/campaign.lng"))
+        Assert.False(Directory.Exists(_mowfolder & "/mods/vanilla_mod_for_SPC/localization/mission"))
+    End Sub
+
+    <Fact>
+    Public Sub CloneDeleteAndCloseWorkOnTheListedMods()
+        Using settings As frmSettings = ScanRedFront()
+            Dim mods As ComboBox = Field(Of ComboBox)(settings, "mods_list")
+            _active_mod = "red_front"
+            mods.SelectedItem = "red_front"
+            Using New DialogAnswerer(DialogResult.Yes)
+                settings.Clone_modClick(settings, EventArgs.Empty)
+            End Using
+            Assert.Contains("{name ""red_front_clone""}", File.ReadAllText(_mowfolder & "/mods/red_front_clone/mod.info"))
+            Assert.True(File.Exists(Bin & "mods/red_front_clone/Squads.xml"))
+
+            File.Delete(Bin & "mods/red_front_clone/Squads.xml")
+            Using New DialogAnswerer(DialogResult.OK)
+                mods.SelectedItem = "red_front_clone"
+                _active_mod = "red_front_clone"
+                settings.ChiudiClick(settings, EventArgs.Empty)
+            End Using
+            Assert.Null(_active_mod)
+
+            Using New DialogAnswerer(DialogResult.Yes)
+                settings.Del_modClick(settings, EventArgs.Empty)
+            End Using
+            Assert.DoesNotContain("red_front_clone", mods.Items.Cast(Of String))
+            Assert.False(Directory.Exists(Bin & "mods/red_front_clone"))
+            Assert.True(Directory.Exists(_mowfolder & "/mods/red_front_clone"))
+        End Using
+        Directory.Delete(_mowfolder & "/mods/red_front_clone", True)
+    End Sub
+
+    <Fact>
+    Public Sub ImportingAMapFolderAddsItToTheModAndTheMainWindow()
+        Dim form As MainForm = StartMainForm()
+        Dim source As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N"), "hills")
+        Directory.CreateDirectory(Path.GetDirectoryName(source))
+        Process.Start("cp", "-r " & _mowfolder & "/mods/vanilla_mod_for_SPC/resource/map/multi/steppe " & source).WaitForExit()
+        Using settings As New frmSettings
+            Field(Of ComboBox)(settings, "mods_list").Items.Add("vanilla_mod_for_SPC")
+            Field(Of ComboBox)(settings, "mods_list").SelectedIndex = 0
+            Field(Of FolderBrowserDialog)(settings, "folderBrowser").SelectedPath = source
+            Using New DialogAnswerer(DialogResult.OK)
+                settings.Import_mapClick(settings, EventArgs.Empty)
+            End Using
+        End Using
+        Assert.True(File.Exists(_mowfolder & "/mods/vanilla_mod_for_SPC/resource/map/multi/hills/0.mi"))
+        Assert.Contains("<plan>hills</plan>", File.ReadAllText(Bin & "mods/vanilla_mod_for_SPC/Maps.xml"))
+        Assert.Contains("hills", form.mappe.Items.Cast(Of String))
+    End Sub
+End Class
