@@ -165,8 +165,17 @@ Partial Friend Class MainForm
         Next
     End Sub
 
+    ''' <summary>
+    ''' Opens the file the link names, beside the program. Mono does not open documents through
+    ''' Process.Start, so there xdg-open is started with it.
+    ''' </summary>
     Sub LinkLabel1LinkClicked(ByVal sender As Object, ByVal e As LinkLabelLinkClickedEventArgs)
-        System.Diagnostics.Process.Start(AppDomain.CurrentDomain.BaseDirectory & linkLabel1.Text)
+        Dim documento As String = AppDomain.CurrentDomain.BaseDirectory & linkLabel1.Text
+        If System.Environment.OSVersion.Platform = PlatformID.Unix Then
+            System.Diagnostics.Process.Start("xdg-open", """" & documento & """")
+        Else
+            System.Diagnostics.Process.Start(documento)
+        End If
     End Sub
 
 End Class

@@ -244,4 +244,42 @@ Public Class MainFormTests
         Assert.Contains("{time 45}", mission)
         Assert.Contains("{time 90}", mission)
     End Sub
+
+    <Fact>
+    Public Sub StartingTheGameRunsItsCommandFromTheGameFolder()
+        Dim form As MainForm = Battle()
+        form.Crea_simClick(form, EventArgs.Empty)
+        File.Delete(_mowfolder & "/game.log")
+        form.Start_forzataClick(form, EventArgs.Empty)
+        For i As Integer = 1 To 50
+            If File.Exists(_mowfolder & "/game.log") Then Exit For
+            Threading.Thread.Sleep(100)
+        Next
+        Dim length As Long = New FileInfo(_mowfolder & "/mods/vanilla_mod_for_SPC/resource/map/single/SPC/SPCmission/0.mi").Length
+        Assert.Contains("mod vanilla_mod_for_SPC: mission mods/vanilla_mod_for_SPC/resource/map/single/SPC/SPCmission/0.mi, " & length & " bytes", File.ReadAllText(_mowfolder & "/game.log"))
+        Assert.Equal(Bin, Environment.CurrentDirectory & "/")
+    End Sub
+
+    <Fact>
+    Public Sub TheHelpLinkOpensTheReadmeBesideTheProgram()
+        Dim form As MainForm = StartMainForm()
+        Dim fake As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(fake)
+        File.WriteAllText(fake & "/xdg-open", "#!/bin/sh" & vbLf & "echo ""$1"" > " & fake & "/opened" & vbLf)
+        Process.Start("chmod", "+x " & fake & "/xdg-open").WaitForExit()
+        Dim searchPath As String = Environment.GetEnvironmentVariable("PATH")
+        Environment.SetEnvironmentVariable("PATH", fake & ":" & searchPath)
+        Try
+            form.LinkLabel1LinkClicked(form, New LinkLabelLinkClickedEventArgs(Nothing))
+            For i As Integer = 1 To 50
+                If File.Exists(fake & "/opened") Then Exit For
+                Threading.Thread.Sleep(100)
+            Next
+        Finally
+            Environment.SetEnvironmentVariable("PATH", searchPath)
+        End Try
+        Dim opened As String = File.ReadAllText(fake & "/opened").Trim()
+        Assert.Equal(Bin & "README.md", opened)
+        Assert.True(File.Exists(opened))
+    End Sub
 End Class
