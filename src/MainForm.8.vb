@@ -199,7 +199,7 @@ Partial Class MainForm
 		End If
 		sw.writeline(_date.tostring)
 		sw.writeline(environment.SelectedItem)
-		Dim shortfilename As String=saveFileDialog1.FileName.Substring(saveFileDialog1.FileName.LastIndexOf("\")+1)
+		Dim shortfilename As String=saveFileDialog1.FileName.Substring(saveFileDialog1.FileName.LastIndexOfAny("\/")+1)
 		' Drops a four-character extension: "battle.sim" becomes "battle".
 		simul.Text=shortfilename.Substring(0,shortfilename.Length-4)
 		crea_sp.Enabled=False

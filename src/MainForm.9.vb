@@ -232,7 +232,7 @@ Partial Friend Class MainForm
 		Calendar.SetDate(_date)
 		environment.SelectedItem = sr.ReadLine
 		' Drops the folder and the last four characters, so "battle1.sim" shows as "battle1".
-		Dim f As String = openFileDialog1.FileName.Substring(openFileDialog1.FileName.LastIndexOf("\") + 1)
+		Dim f As String = openFileDialog1.FileName.Substring(openFileDialog1.FileName.LastIndexOfAny("\/") + 1)
 		simul.Text = f.Substring(0, f.Length - 4)
 		' Both buttons stay disabled after a load until Crea_simClick rebuilds the mission.
 		crea_sp.Enabled = False
