@@ -81,6 +81,7 @@ Friend Module Helpers
         Private ReadOnly _button As DialogResult
         Private ReadOnly _other As Action(Of Form)
         Public ReadOnly Answered As New List(Of String)
+        Private ReadOnly _handled As New HashSet(Of Form)
 
         Public Sub New(ByVal button As DialogResult, Optional ByVal other As Action(Of Form) = Nothing)
             _button = button
@@ -90,12 +91,14 @@ Friend Module Helpers
 
         Private Sub Tick(ByVal sender As Object, ByVal e As EventArgs) Handles _timer.Tick
             For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
-                If Not f.Modal OrElse Not f.Visible Then Continue For
+                If Not f.Modal OrElse Not f.Visible OrElse Not _handled.Add(f) Then Continue For
                 Answered.Add(f.GetType().Name & ": " & f.Text)
                 If f.GetType().Name = "MessageBoxForm" Then
                     f.DialogResult = _button
                 ElseIf _other IsNot Nothing Then
-                    _other(f)
+                    ' Run after this tick: the timer does not tick again until its handler returns.
+                    Dim dialog As Form = f
+                    f.BeginInvoke(New MethodInvoker(Sub() _other(dialog)))
                 Else
                     f.Close()
                 End If

@@ -282,4 +282,31 @@ Public Class MainFormTests
         Assert.Equal(Bin & "README.md", opened)
         Assert.True(File.Exists(opened))
     End Sub
+
+    <Fact>
+    Public Sub StartingWithoutAModLeadsThroughTheSettingsDialogToAPreparedMod()
+        Dim game As String = NewGame()
+        Call New FileHandlerXML(Bin & "Settings.xml").WriteXML("settings/fowfolder", "")
+        _mowfolder = Nothing
+        _active_mod = Nothing
+        mow.My.MyProject.Forms.MainForm = Nothing
+        Dim form As MainForm = mow.My.MyProject.Forms.MainForm
+        Dim user As Action(Of Form) = Sub(dialog)
+                                          Dim settings As frmSettings = TryCast(dialog, frmSettings)
+                                          If settings Is Nothing Then dialog.Close() : Return
+                                          settings.txtFolderFow.Text = game
+                                          settings.BtnFolderFowClick(settings, EventArgs.Empty)
+                                          Field(Of ComboBox)(settings, "mods_list").SelectedItem = "vanilla_mod_for_SPC"
+                                          settings.ChiudiClick(settings, EventArgs.Empty)
+                                      End Sub
+        Using New DialogAnswerer(DialogResult.Yes, user)
+            form.MainFormLoad(form, EventArgs.Empty)
+        End Using
+        Assert.Equal("vanilla_mod_for_SPC", form.active_mod.Text)
+        Assert.Equal({"steppe", "village"}, form.mappe.Items.Cast(Of String).ToArray())
+        Assert.Equal(2, Field(Of ComboBox)(form, "environment").Items.Count)
+        Assert.True(File.Exists(game & "/mods/vanilla_mod_for_SPC/resource/entity/service/flagstaff/flagstaff.def"))
+        Assert.Contains(game, File.ReadAllText(Bin & "Settings.xml"))
+        form.pulisce_mod()
+    End Sub
 End Class
