@@ -286,6 +286,7 @@ Public Class MainFormTests
     <Fact>
     Public Sub StartingWithoutAModLeadsThroughTheSettingsDialogToAPreparedMod()
         Dim game As String = NewGame()
+        If Directory.Exists(Bin & "mods/vanilla_mod_for_SPC") Then Directory.Delete(Bin & "mods/vanilla_mod_for_SPC", True)
         Call New FileHandlerXML(Bin & "Settings.xml").WriteXML("settings/fowfolder", "")
         _mowfolder = Nothing
         _active_mod = Nothing
@@ -308,5 +309,6 @@ Public Class MainFormTests
         Assert.True(File.Exists(game & "/mods/vanilla_mod_for_SPC/resource/entity/service/flagstaff/flagstaff.def"))
         Assert.Contains(game, File.ReadAllText(Bin & "Settings.xml"))
         form.pulisce_mod()
+        File.Delete(Bin & "mods/vanilla_mod_for_SPC/Squads.xml") ' the other tests' default mod is built anew
     End Sub
 End Class
