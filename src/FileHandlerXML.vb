@@ -342,7 +342,7 @@ Friend Class FileHandlerXML
         Dim n1, element As XmlNode, elementbound As XmlNode
 
         n1 = _xmldoc.DocumentElement
-        For Each old As XmlNode In n1.SelectNodes("map[plan='" & map.Plan.Replace("'", "") & "']")
+        For Each old As XmlNode In n1.SelectNodes("map[plan='" & map.Plan.Replace("'", "") & "']").Cast(Of XmlNode).ToList()
             n1.RemoveChild(old)
         Next
 
