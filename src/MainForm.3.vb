@@ -347,6 +347,8 @@ Partial Class MainForm
         ' Must be set before getRandomMap so the choice honours it.
         _mapmanager.Mappabloccata = _mappabloccata
         map = _mapmanager.getRandomMap()
+        map.Region = _mapmanager.Region
+        map.Season = _mapmanager.Season
 
         ' SPCmission was created in caricamento_mod. This path is also the export source below.
         mission = New Mission(_mowfolder & "\mods\" & _active_mod & "\resource\map\single\SPC\SPCmission\0.mi", map, _date, vehicletypes)

@@ -188,7 +188,7 @@ Partial Class MainForm
 		    ' The new line starts with zero length and only stretches as mouse moves update its
 		    ' end.
 		    linea.EndPoint = New Point(linea_precedente.EndPoint.X, linea_precedente.EndPoint.Y)
-		    If percorsi(0).substring(0, percorsi(0).indexof(":")) = 0 Then 
+		    If percorsi(0).substring(0, 1) = 0 Then 
 					linea.BorderColor = Color.Blue
 				Else
 					linea.BorderColor = Color.Red

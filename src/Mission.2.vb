@@ -1820,6 +1820,7 @@ Partial Friend Class Mission
                 FileArray.Add(StrDup(2, vbTab) & "{Discovered 0}")
                 FileArray.Add(vbTab & "}")
                 FileArray.Add(vbTab & "{Tags " & Chr(34) & "PL" & zzz.ToString & Chr(34) & " 0x" & String.Format("{0:x4}", hex_value) & "}")
+                hex_value = _entitymanager.Hex
                 _entitymanager.prossimo()
                 FileArray.Add(vbTab & "{Entity " & Chr(34) & "flagstaff" & Chr(34) & " 0x" & String.Format("{0:x4}", hex_value))
                 coord_flag = _objectives.Item(zzz)
@@ -1828,6 +1829,7 @@ Partial Friend Class Mission
                 FileArray.Add(StrDup(2, vbTab) & "{Discovered 0}")
                 FileArray.Add(vbTab & "}")
                 FileArray.Add(vbTab & "{Tags " & Chr(34) & "IA" & zzz.ToString & Chr(34) & " 0x" & String.Format("{0:x4}", hex_value) & "}")
+                hex_value = _entitymanager.Hex
                 _entitymanager.prossimo()
                 FileArray.Add(vbTab & "{Entity " & Chr(34) & "flagstaff" & Chr(34) & " 0x" & String.Format("{0:x4}", hex_value))
                 coord_flag = _objectives.Item(zzz)
@@ -2068,7 +2070,9 @@ Partial Friend Class Mission
                             End If
                         Else
                             ' Other squads reuse their side's waypoint at _waypoint, written once
-                            ' per id; ids below 0 are skipped.
+                            ' per id; ids below 0 are skipped. Each still advances wp_path as the
+                            ' zone pass does.
+                            wp_path = wp_path + (nomeA.Length - 1 + (1 And -(nomeA.Length = 1)))
                             If vec.Contains(squads._waypoint) = False And squads._waypoint > -1 Then
                                 buff_wp = StrDup(3, vbTab) & "{" & Chr(34) & squads._waypoint.ToString & Chr(34) & vbCrLf
                                 punto_meta.X = _waypoints(squads._player.index())(squads._waypoint).X
@@ -2078,7 +2082,6 @@ Partial Friend Class Mission
                                 buff_wp = buff_wp & StrDup(3, vbTab) & "}" & vbCrLf
                                 FileArray.Add(buff_wp)
                                 vec.Add(squads._waypoint)
-                                wp_path = wp_path + 2
                             End If
                         End If
 

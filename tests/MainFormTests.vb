@@ -76,18 +76,23 @@ Public Class MainFormTests
         Assert.Equal(New System.Drawing.Point(91, 46), form.panel4.Controls(name).Location)
     End Sub
 
-    <Fact>
-    Public Sub APathByClicksIsStoredInTheUnitsRecord()
-        Dim form As MainForm = NewMission()
-        Dim name As String = Place(form, 0, "sel_armM", "T-34", 100, 50)
-        Dim unit As Control = form.panel4.Controls(name)
-        form.nuovoMouseDown(unit, Click(MouseButtons.Left, 2, 2))
+    ''' <summary>Draws a two-point path by clicks for a placed unit, as the user does with it selected.</summary>
+    Private Shared Function DrawPath(ByVal form As MainForm, ByVal name As String) As Microsoft.VisualBasic.PowerPacks.LineShape
+        form.nuovoMouseDown(form.panel4.Controls(name), Click(MouseButtons.Left, 2, 2))
         form.Panel4MouseDown(form.panel4, Click(MouseButtons.Left, 150, 80))
         form.Panel4MouseMove(form.panel4, Click(MouseButtons.None, 160, 90))
         Dim first As Microsoft.VisualBasic.PowerPacks.LineShape = Field(Of Microsoft.VisualBasic.PowerPacks.ShapeContainer)(form, "canvas").Shapes.Last()
         form.lineaMouseClick(first, Click(MouseButtons.Left, 160, 90))
         form.Panel4MouseMove(form.panel4, Click(MouseButtons.None, 200, 120))
         form.lineaMouseClick(first, Click(MouseButtons.Right, 200, 120))
+        Return first
+    End Function
+
+    <Fact>
+    Public Sub APathByClicksIsStoredInTheUnitsRecord()
+        Dim form As MainForm = NewMission()
+        Dim name As String = Place(form, 0, "sel_armM", "T-34", 100, 50)
+        Dim first As Microsoft.VisualBasic.PowerPacks.LineShape = DrawPath(form, name)
         Dim record As String() = mezzi_simulati(0).Cast(Of String).Last().Split(";"c)
         Assert.Equal("0-:" & name & ":100:50#" & name & "1:160:90#" & name & "2:200:120", record(8))
         Assert.Equal("-1", record(9))
@@ -95,7 +100,7 @@ Public Class MainFormTests
     End Sub
 
     <Fact>
-    Public Sub FacingRewritesFieldZeroOfTheSelectedUnit()
+    Public Sub FacingRewritesFieldZeroOfTheSelectedUnitAndKeepsItsPathInItsSidesColour()
         Dim form As MainForm = NewMission()
         Dim name As String = Place(form, 0, "sel_armM", "T-34", 100, 50)
         Field(Of CheckBox)(form, "look_0").Checked = False
@@ -104,6 +109,10 @@ Public Class MainFormTests
         Assert.StartsWith("04;RUSSIAN;", mezzi_simulati(0).Cast(Of String).Last())
         Assert.Equal("", form.look0.Tag)
         Assert.True(Field(Of Microsoft.VisualBasic.PowerPacks.ShapeContainer)(form, "canvas").Shapes.ContainsKey(name & "F"))
+        DrawPath(form, name)
+        Dim segments = Field(Of Microsoft.VisualBasic.PowerPacks.ShapeContainer)(form, "canvas").Shapes.OfType(Of Microsoft.VisualBasic.PowerPacks.LineShape).Where(Function(l) l.Name Like name & "#")
+        Assert.Equal(2, segments.Count())
+        Assert.All(segments, Sub(l) Assert.Equal(System.Drawing.Color.Blue, l.BorderColor))
         Field(Of CheckBox)(form, "look_0").Checked = True
         Field(Of RadioButton)(form, "so0").Checked = True
         Assert.Equal("5", form.look0.Tag)
@@ -158,10 +167,44 @@ Public Class MainFormTests
         Assert.Contains("{Environment ""spc/clear/day""}", mission)
         Assert.Contains("{position 1000 1000 0}", mission)
         Assert.True(File.Exists(spc & "map"))
-        Assert.True(File.Exists(_mowfolder & "/mods/vanilla_mod_for_SPC/localization/mission/single/SPC/SPCmission.lng"))
+        Assert.Contains("{""name_big"" ""Eastern Front - Summer""}", File.ReadAllText(_mowfolder & "/mods/vanilla_mod_for_SPC/localization/mission/single/SPC/SPCmission.lng"))
 
         form.Crea_spClick(form, EventArgs.Empty)
         Assert.Equal(File.ReadAllText(spc & "0.mi"), File.ReadAllText(Bin & "export/steppe/0.mi"))
+    End Sub
+
+    Private Shared Function Ids(ByVal mission As String, ByVal pattern As String) As String()
+        Return Text.RegularExpressions.Regex.Matches(mission, pattern).Cast(Of Text.RegularExpressions.Match).Select(Function(m) m.Groups(1).Value).ToArray()
+    End Function
+
+    <Fact>
+    Public Sub AWaypointPathAfterAnObjectivePathStartsOnAWaypointTheMissionDefines()
+        Dim form As MainForm = Battle()
+        DrawPath(form, mezzi_simulati(1)(0).Split(";"c)(5))
+        form.Crea_simClick(form, EventArgs.Empty)
+        Dim mission As String = File.ReadAllText(_mowfolder & "/mods/vanilla_mod_for_SPC/resource/map/single/SPC/SPCmission/0.mi")
+        Dim named As String() = Ids(mission, "\{waypoint ""(\d+)""\}")
+        Assert.NotEmpty(named)
+        Assert.Subset(Ids(mission, "\{""(\d+)""\s*\{position").ToHashSet(), named.ToHashSet())
+    End Sub
+
+    <Fact>
+    Public Sub EachObjectiveFlagstaffHasItsOwnIdNamedByItsTag()
+        _obj_flag = True
+        Try
+            Dim form As MainForm = Battle()
+            form.Crea_simClick(form, EventArgs.Empty)
+            Dim mission As String = File.ReadAllText(_mowfolder & "/mods/vanilla_mod_for_SPC/resource/map/single/SPC/SPCmission/0.mi")
+            Dim flags As String() = Ids(mission, "\{Entity ""flagstaff"" (0x[0-9a-f]+)")
+            Assert.Equal(3, flags.Length) ' the Crossroads, the one objective in use
+            Dim entities As String() = Ids(mission, "\{Entity ""[^""]*"" (0x[0-9a-f]+)")
+            Assert.Equal(entities.Length, entities.Distinct().Count())
+            Assert.Contains("{Tags ""PL0"" " & flags(0) & "}", mission)
+            Assert.Contains("{Tags ""IA0"" " & flags(1) & "}", mission)
+            Assert.Contains("{Tags ""neutral0"" " & flags(2) & "}", mission)
+        Finally
+            _obj_flag = False
+        End Try
     End Sub
 
     <Fact>
@@ -190,8 +233,8 @@ Public Class MainFormTests
         form.cboComputer.SelectedIndex = computer
         Field(Of MonthCalendar)(form, "Calendar").SetDate(New Date(y, m, d))
         form.newMission()
-        Assert.Equal(region, form._mapmanager.Region)
-        Assert.Equal(season, form._mapmanager.Season)
+        Assert.Equal(region, Field(Of Map)(form.mission, "_map").Region)
+        Assert.Equal(season, Field(Of Map)(form.mission, "_map").Season)
     End Sub
 
     <Fact>
