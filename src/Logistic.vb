@@ -438,7 +438,6 @@ Friend Class Logistic
         Dim neosquad As String = nome & " '" & dal.Text.Substring( dal.Text.IndexOf("/") + 3) & StrDup(50, " ") & ","   & categories.SelectedItem & " '" & dal.Text.Substring( dal.Text.IndexOf("/") + 3)
 
         If soldiers.FindString(neosquad) <> -1 Then MessageBox.Show("Squad already present!") : Exit Sub
-        soldiers.Items.Add(neosquad)
         disloc.load(appdomain.currentdomain.basedirectory & "mods\vanilla_mod_for_SPC\Squads.xml")
 
         Dim id As String = (Me.nazioni.SelectedIndex + 1)
@@ -452,9 +451,9 @@ Friend Class Logistic
         Dim path As String = "squads/squad[@id='" & id & tipo2 & datai & squadra & "']"
         Dim cmdcheck As Xml.XmlNode = disloc.SelectSingleNode(path)
         Dim ris As MsgBoxResult = MsgBoxResult.Yes
-        If cmdcheck is nothing Then
-            ' This prompt appears only when no squad has this id. Yes inserts a new node, No
-            ' replaces by path, and Cancel leaves the file untouched. When the id exists, ris
+        If cmdcheck IsNot Nothing Then
+            ' This prompt appears only when a squad already has this id. Yes inserts a new node,
+            ' No replaces by path, and Cancel leaves the file untouched. When the id is new, ris
             ' stays Yes and the squad is inserted without asking.
             ris = MsgBox("Squad already present. Do you want to update?" & ControlChars.Cr & "Yes=UPDATE Squad" & ControlChars.Cr & "No=ADD New Squad", vbyesnocancel)
 
@@ -858,7 +857,7 @@ Friend Class Logistic
 
     Sub Del_soldClick(ByVal sender As Object, ByVal e As System.EventArgs)
         If Not Me.soldiers.SelectedIndex = -1 Then
-            Dim path As String = _MowFolder & "\mods\vanilla_mod_for_SPC\resource\set\breed\mp\" & Me.nazioni.SelectedItem.ToString.Substring(0,3).tolower() & "\" & Me.soldiers.SelectedItem & ".set"
+            Dim path As String = _MowFolder & "\mods\vanilla_mod_for_SPC\resource\set\breed\mp\" & Me.nazioni.SelectedItem.ToString.Substring(0,3).tolower() & "\" & Me.soldiers.SelectedItem.ToString.ToLower & ".set"
             ' 6 is the value MsgBox returns for Yes. Only the .set file is deleted; the XML
             ' catalogues keep the soldier until regenerated.
             If MsgBox("Do you confirm?", CType(vbYesNo, MsgBoxStyle), Me.soldiers.SelectedItem) = 6 Then

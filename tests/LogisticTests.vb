@@ -79,4 +79,59 @@ Public Class LogisticTests
         Assert.Equal("mp/rus/sergeant", Node("Vehicles.xml", "//vehicle[@id='3441t34']/driver").InnerText)
         Assert.Equal("mp/rus/tankman", Node("Vehicles.xml", "//vehicle[@id='3441t34']/gunner").InnerText)
     End Sub
+
+    <Fact>
+    Public Sub DeletingASoldierRemovesItsBreedFile()
+        Using frm As Logistic = Open(" Soldiers Management ")
+            Dim infantry As String = File.ReadAllText(Bin & "mods/vanilla_mod_for_SPC/Infantry.xml")
+            Dim soldiers As ListBox = Field(Of ListBox)(frm, "soldiers")
+            soldiers.SelectedItem = "RIFLEMAN"
+            Field(Of TextBox)(frm, "soldato").Text = "corporal"
+            Using New DialogAnswerer(DialogResult.Yes)
+                frm.New_soldClick(frm, EventArgs.Empty)
+                frm.AllineaClick(frm, EventArgs.Empty)
+                soldiers.SelectedItem = "CORPORAL"
+                frm.Del_soldClick(frm, EventArgs.Empty)
+            End Using
+            File.WriteAllText(Bin & "mods/vanilla_mod_for_SPC/Infantry.xml", infantry)
+            Assert.Equal("CORPORAL", soldiers.SelectedItem)
+        End Using
+        Assert.False(File.Exists(_mowfolder & "/mods/vanilla_mod_for_SPC/resource/set/breed/mp/rus/corporal.set"))
+    End Sub
+
+    <Fact>
+    Public Sub ANewSquadIsAddedAsTypedWithNoQuestionAsked()
+        Using frm As Logistic = Open(" Squads Management ")
+            Dim squads As String = File.ReadAllText(Bin & "mods/vanilla_mod_for_SPC/Squads.xml")
+            Dim soldiers As ListBox = Field(Of ListBox)(frm, "soldiers")
+            soldiers.SelectedItem = soldiers.Items.Cast(Of String).First(Function(s) s.StartsWith("Rifle squad"))
+            Dim inventario As ListBox = Field(Of ListBox)(frm, "inventario")
+            Do While inventario.Items.Count > 0
+                inventario.SelectedIndex = 0
+                frm.Del_membClick(frm, EventArgs.Empty)
+            Loop
+            Dim tipi As ListBox = Field(Of ListBox)(frm, "tipi")
+            tipi.SelectedItem = "paratrooper"
+            frm.Add_cmdClick(frm, EventArgs.Empty)
+            tipi.SelectedItem = "rifleman"
+            frm.Add_membClick(frm, EventArgs.Empty)
+            frm.Add_membClick(frm, EventArgs.Empty)
+            Field(Of TextBox)(frm, "dal").Text = "5/1942"
+            Field(Of TextBox)(frm, "al").Text = "12/1944"
+            Field(Of ListBox)(frm, "categories").SelectedItem = "sapper"
+            Dim name As Action(Of Form) = Sub(dialog)
+                                              dialog.Controls.OfType(Of TextBox).First().Text = "Assault group"
+                                              dialog.AcceptButton.PerformClick()
+                                          End Sub
+            Using New DialogAnswerer(DialogResult.No, name) ' No would replace a squad that is not there
+                frm.Crea_sqClick(frm, EventArgs.Empty)
+            End Using
+            Dim squad As Xml.XmlNode = Node("Squads.xml", "//squad[name='Assault group']")
+            File.WriteAllText(Bin & "mods/vanilla_mod_for_SPC/Squads.xml", squads)
+            Assert.Equal("30142sapper", squad.Attributes("id").Value)
+            Assert.Equal("mp/rus/paratrooper", squad.SelectSingleNode("commander").InnerText)
+            Assert.Equal("1942 5 1944 12", squad.SelectSingleNode("startdate/year").InnerText & " " & squad.SelectSingleNode("startdate/month").InnerText & " " & squad.SelectSingleNode("enddate/year").InnerText & " " & squad.SelectSingleNode("enddate/month").InnerText)
+            Assert.Equal({"mp/rus/rifleman", "mp/rus/rifleman"}, squad.SelectNodes("members/member").Cast(Of Xml.XmlNode).Select(Function(n) n.InnerText).ToArray())
+        End Using
+    End Sub
 End Class
