@@ -171,8 +171,9 @@ Partial Class MainForm
             Else
                 MessageBox.Show("No MOD selected!" & vbCr & "Select one from 'Added Mods' list or clic 'Scan\Edit Mods' button...")
                 settingsDialog()
-                ' The mod chosen or created in the dialog is prepared as any active mod.
-                If _active_mod IsNot Nothing Then caricamento_mod() : Exit Sub
+                ' The mod chosen or created in the dialog is prepared as any active mod, unless
+                ' choosing it in the dialog has prepared it already.
+                If _active_mod IsNot Nothing And active_mod.Text <> _active_mod Then caricamento_mod() : Exit Sub
             End If
         Catch
             settingsDialog()

@@ -422,11 +422,12 @@ Partial Friend Class frmSettings
 			_active_mod = Nothing
 		Else
 		
-			' And binds tighter than Or, so the mod reloads when a different mod is chosen or none
-			' is active. Reselecting the active mod skips the reload.
-			If _active_mod <> sender.SelectedItem And Not _active_mod Is Nothing Or _active_mod = Nothing Then
+			' The mod reloads whenever it is not the one the main window has prepared, which its
+			' active mod box shows; reselecting that one skips the reload.
+			If sender.SelectedItem <> MainForm.active_mod.Text Then
 				Me.Cursor = Cursors.WaitCursor
-				' The old mod is cleared before _active_mod changes and the new one is loaded.
+				' The prepared mod is cleared before _active_mod changes and the new one is loaded.
+				_active_mod = MainForm.active_mod.Text
 				MainForm.pulisce_mod()
 				_active_mod = sender.SelectedItem
 				MainForm.caricamento_mod()
@@ -443,6 +444,7 @@ Partial Friend Class frmSettings
 				MainForm.active_mod.Text = _active_mod
 				Me.Cursor = Cursors.Arrow
 			End If
+			_active_mod = sender.SelectedItem
 			
 			' The build buttons only appear for vanilla_mod_for_SPC, since crea_fanteria reads and
 			' writes only that mod's paths.

@@ -41,16 +41,21 @@ Public Class SettingsDialogTests
     End Sub
 
     <Fact>
-    Public Sub ChoosingAModReloadsTheMainWindowsModAndMaps()
+    Public Sub ChoosingAModJustAddedReloadsTheMainWindowsModAndMaps()
+        Dim game As String = VanillaGame()
+        Dim texts As String = game & "/mods/vanilla_mod_for_SPC/localization/"
+        Directory.CreateDirectory(texts)
+        If Not File.Exists(texts & "SPC_#dlg_frontend.lng") Then File.WriteAllText(texts & "#dlg_frontend.lng", "own")
         Using settings As frmSettings = ScanRedFront()
-            _active_mod = "vanilla_mod_for_SPC"
             Field(Of ComboBox)(settings, "mods_list").SelectedItem = "red_front"
         End Using
         Dim form As MainForm = mow.My.MyProject.Forms.MainForm
         Assert.Equal("red_front", form.active_mod.Text)
         Assert.Equal({"steppe", "village"}, form.mappe.Items.Cast(Of String).ToArray())
-        Assert.True(File.Exists(_mowfolder & "/mods/red_front/localization/mission/single/SPC/campaign.lng"))
-        Assert.False(Directory.Exists(_mowfolder & "/mods/vanilla_mod_for_SPC/localization/mission"))
+        Assert.True(File.Exists(game & "/mods/red_front/localization/mission/single/SPC/campaign.lng"))
+        Assert.False(Directory.Exists(game & "/mods/vanilla_mod_for_SPC/localization/mission"))
+        Assert.Equal("own", File.ReadAllText(texts & "#dlg_frontend.lng"))
+        Assert.False(File.Exists(texts & "SPC_#dlg_frontend.lng"))
     End Sub
 
     <Fact>
