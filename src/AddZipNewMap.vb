@@ -24,41 +24,47 @@ Friend Class AddZipNewMap
     End Sub
 
     Public Sub CreateZipFile(ByVal sPath As String)
+        miss = False
         If IO.Directory.Exists(sPath) Then
 
-            ' Clearing map_mod keeps leftovers from a previous run out of the new archive.
+            ' Clearing map_mod keeps leftovers from a previous run out of the new archive. Its
+            ' map\multi folder is always there, so the archive always lists the "map/multi/" folder
+            ' entry that ExtractFolder looks for before the maps.
             If IO.Directory.Exists(_mowfolder & "\map_mod") Then _
                 IO.Directory.Delete(_mowfolder & "\map_mod", True)
-            IO.Directory.CreateDirectory(_mowfolder & "\map_mod")
+            IO.Directory.CreateDirectory(_mowfolder & "\map_mod\map\multi")
 
-            If IO.File.Exists(_mowfolder & "\map_mod.pak") Then ExtractFolder((_mowfolder & "\map_mod.pak"), (_mowfolder & "\map_mod"))
+            If IO.File.Exists(_mowfolder & "\map_mod.pak") Then ExtractFolder((_mowfolder & "\map_mod.pak"), (_mowfolder & "\map_mod\"))
 
             ' Opening this stream truncates map_mod.pak, so the old archive must be unpacked into
             ' map_mod first or the maps already in it are lost.
             fos = New java.io.FileOutputStream(_mowfolder & "\map_mod.pak")
             zos = New java.util.zip.ZipOutputStream(fos)
-            di = New IO.DirectoryInfo(sPath)
-            dipak = New IO.DirectoryInfo(_mowfolder & "\map_mod")
-            ZipOldDirectory(fos, zos, dipak, (_mowfolder & "\map_mod"))
+            Try
+                di = New IO.DirectoryInfo(sPath)
+                dipak = New IO.DirectoryInfo(_mowfolder & "\map_mod")
+                ZipOldDirectory(fos, zos, dipak, (_mowfolder & "\map_mod"))
 
-            Me.Cursor = Cursors.Arrow
-            Dim p As String = sPath.Substring(sPath.LastIndexOf("\") + 1)
-            ZipDirectory(fos, zos, di, sPath, p)
+                Me.Cursor = Cursors.Arrow
+                Dim p As String = sPath.Substring(sPath.LastIndexOf("\") + 1)
+                ZipDirectory(fos, zos, di, sPath, p)
 
-            IO.Directory.Delete(_mowfolder & "\map_mod", True)
-
+                IO.Directory.Delete(_mowfolder & "\map_mod", True)
+            Finally
+                zos.close()
+                fos.close()
+            End Try
+            zos.flush()
+            fos.flush()
         End If
-        zos.close()
-        fos.close()
-        zos.flush()
-        fos.flush()
     End Sub
 
     Private Sub ZipOldDirectory(ByVal fos As java.io.FileOutputStream, ByVal zos As java.util.zip.ZipOutputStream, ByVal di As IO.DirectoryInfo, ByVal SRootDir As String)
         For Each fi As IO.FileInfo In di.GetFiles
             ' Adding 9 skips the "\map_mod\" segment, so entries are named relative to that
-            ' folder, e.g. "C:\Game\map_mod\map\multi\Dunes\map" becomes "map\multi\Dunes\map".
-            Dim ze As New java.util.zip.ZipEntry(fi.FullName.Substring(SRootDir.LastIndexOf("\") + 9))
+            ' folder with forward slashes, as in the game's packs, e.g.
+            ' "C:\Game\map_mod\map\multi\Dunes\map" becomes "map/multi/Dunes/map".
+            Dim ze As New java.util.zip.ZipEntry(fi.FullName.Substring(SRootDir.LastIndexOf("\") + 9).Replace("\", "/"))
             zos.putNextEntry(ze)
             Dim FIS As New java.io.FileInputStream(fi.FullName)
             CopyStream(FIS, zos)
@@ -66,22 +72,25 @@ Friend Class AddZipNewMap
             FIS.close()
         Next
         For Each d As IO.DirectoryInfo In di.GetDirectories
+            ' Each folder gets its own entry before its contents, e.g. "map/multi/".
+            zos.putNextEntry(New java.util.zip.ZipEntry(d.FullName.Substring(SRootDir.LastIndexOf("\") + 9).Replace("\", "/") & "/"))
+            zos.closeEntry()
             ZipOldDirectory(fos, zos, d, SRootDir)
         Next
     End Sub
 
     Private Sub ZipDirectory(ByVal fos As java.io.FileOutputStream, ByVal zos As java.util.zip.ZipOutputStream, ByVal di As IO.DirectoryInfo, ByVal SRootDir As String, ByVal namemod As String)
 
-        ' A map folder that already holds a map file in the extracted archive counts as a
-        ' duplicate and is not packed.
-        If IO.File.Exists(_mowfolder & "\map_mod\" & namemod & "\map") Then
+        ' A map folder that already holds a map file in the extracted archive, under map\multi,
+        ' counts as a duplicate and is not packed.
+        If IO.File.Exists(_mowfolder & "\map_mod\map\multi\" & namemod & "\map") Then
             MessageBox.Show("This MAP is already present!", di.Name)
             miss = True
         Else
             For Each fi As IO.FileInfo In di.GetFiles
                 If fi.Name.ToLower = "0.mi" Then
                     For Each fi2 As IO.FileInfo In di.GetFiles
-                        If fi2.Name = "0.mi" Then
+                        If fi2.Name.ToLower = "0.mi" Then
                             ' add_info_map clears miss only when the prompts are cancelled. 0.mi
                             ' itself is read for the catalogue and is never packed.
                             miss = True
@@ -92,9 +101,10 @@ Friend Class AddZipNewMap
                             ' overwriting any file with the same name, and are not packed.
                             IO.File.Copy(di.FullName & "\" & fi2.Name, _mowfolder & "\mods\Tactical Training Simulator\maps\" & fi2.Name, True)
                         Else
-                            ' Entry names start at the map folder itself, e.g. sPath
-                            ' "C:\maps\Dunes" and file "C:\maps\Dunes\map" give "Dunes\map".
-                            Dim ze As New java.util.zip.ZipEntry(fi2.FullName.Substring(SRootDir.LastIndexOf("\") + 1))
+                            ' Entry names start at the map folder itself, under map/multi as
+                            ' the maps already packed, e.g. sPath "C:\maps\Dunes" and file
+                            ' "C:\maps\Dunes\map" give "map/multi/Dunes/map".
+                            Dim ze As New java.util.zip.ZipEntry("map/multi/" & fi2.FullName.Substring(SRootDir.LastIndexOf("\") + 1).Replace("\", "/"))
                             zos.putNextEntry(ze)
                             Dim FIS As New java.io.FileInputStream(fi2.FullName)
                             CopyStream(FIS, zos)
@@ -343,9 +353,8 @@ Friend Class AddZipNewMap
                     "4 for Autumn" & Chr(13), "Insert Season number for " & _
                     SRootDir.Substring(SRootDir.LastIndexOf("\") + 1) & " MAP")
             If chc <> "" And chc2 <> "" And chc3 <> "" Then
-                ' The strings are converted to numbers implicitly, so non-numeric input throws
-                ' instead of showing the message.
-                If (chc < 1 Or chc > 5) Or (chc2 < 1 Or chc2 > 3) Or (chc3 < 1 Or chc3 > 4) Then
+                ' Non-numeric input shows the message too, before any conversion to a number.
+                If Not (IsNumeric(chc) And IsNumeric(chc2) And IsNumeric(chc3)) OrElse ((chc < 1 Or chc > 5) Or (chc2 < 1 Or chc2 > 3) Or (chc3 < 1 Or chc3 > 4)) Then
                     MessageBox.Show("Error Value!")
                 Else
                     Exit While

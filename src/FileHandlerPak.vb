@@ -68,13 +68,18 @@ Friend Class FileHandlerPak
     End Function
 
     Public Shared Sub ExtractFile(ByVal filename As String, ByVal source As String, ByVal destination As String)
-        ExtractFile(New java.util.zip.ZipFile(filename), source, destination)
+        Dim zipfile As New java.util.zip.ZipFile(filename)
+        Try
+            ExtractFile(zipfile, source, destination)
+        Finally
+            zipfile.close()
+        End Try
     End Sub
 
     ''' <summary>
     ''' Copies entry source to destination, replacing any file there, and writes nothing when no
-    ''' entry has that name. The passed ZipFile is closed at the end, so callers cannot read from it
-    ''' afterwards.
+    ''' entry has that name. The passed ZipFile stays open, so callers can go on reading from it and
+    ''' close it themselves.
     ''' </summary>
     Public Shared Sub ExtractFile(ByVal file As java.util.zip.ZipFile, ByVal source As String, ByVal destination As String)
         Dim i As java.util.zip.ZipEntry = file.getEntry(source)
@@ -115,7 +120,6 @@ Friend Class FileHandlerPak
                 Exit Do
             End If
         Loop
-        file.close()
     End Sub
 
 End Class
