@@ -100,9 +100,9 @@ Friend Class EntityManager
         If posizione(0).EndsWith("-") = False Then edge = CInt(posizione(0).Substring(1, 1))
         Dim position As PointF = _map.getRandomLocation(edge)
         If entitytype.category <> 68 Then
-            ' Convert.ToSingle parses using the current culture.
-            position.X = coord_trans_x(Convert.ToSingle(posizione(6)))
-            position.Y = coord_trans_y(Convert.ToSingle(posizione(7)))
+            ' StringToFloat reads a dot or a comma as the decimal separator, whatever the culture.
+            position.X = coord_trans_x(StringToFloat(posizione(6)))
+            position.Y = coord_trans_y(StringToFloat(posizione(7)))
         End If
         ' The marconist aircraft of category 8 overrides every other position and starts at the
         ' first two map bound values.

@@ -291,7 +291,8 @@ Friend Class FileHandler
                 s.aperto = True
                 Return s
             Else
-                s.posiz = 0
+                ' -1 lets the search on the next line start at its first column.
+                s.posiz = -1
                 s.linea += 1
             End If
         Loop

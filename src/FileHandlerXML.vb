@@ -92,8 +92,8 @@ Friend Class FileHandlerXML
 
     Private Function getDateTime(ByVal node As XmlNode) As Date
 
-        ' Missing year, month or day elements default to 1, and the result always falls on the
-        ' first of the month. Non-numeric text or an out-of-range month throws.
+        ' Missing year, month or day elements default to 1. Non-numeric text or an out-of-range
+        ' month or day throws.
         Dim year As Integer = 1, month As Integer = 1, day As Integer = 1
 
         If node.SelectSingleNode("year") IsNot Nothing Then
@@ -106,7 +106,7 @@ Friend Class FileHandlerXML
             day = Convert.ToInt32(node.SelectSingleNode("day").InnerText)
         End If
 
-        Dim d As New Date(year, month, 1)
+        Dim d As New Date(year, month, day)
 
         Return d
 

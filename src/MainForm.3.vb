@@ -75,36 +75,35 @@ Partial Class MainForm
                     IO.Directory.CreateDirectory(_mowfolder & "\mods\" & _active_mod & "\resource\map\single\SPC\SPCmission")
                 End If
 
-                ' Only the first location found is renamed. If an SPC_ file is already there from
-                ' a run that was not cleaned up, Move throws and the Catch opens the settings
-                ' dialog.
+                ' Only the first location found is renamed. An SPC_ file left there by a run that
+                ' was not cleaned up is replaced by the mod's own file.
                 If IO.File.Exists(_mowfolder & "\mods\" & _active_mod & "\localization\#dlg_frontend.lng") = True Then
-                    IO.File.Move(_mowfolder & "\mods\" & _active_mod & "\localization\#dlg_frontend.lng", _
-                                 _mowfolder & "\mods\" & _active_mod & "\localization\SPC_#dlg_frontend.lng")
+                    My.Computer.FileSystem.MoveFile(_mowfolder & "\mods\" & _active_mod & "\localization\#dlg_frontend.lng", _
+                                 _mowfolder & "\mods\" & _active_mod & "\localization\SPC_#dlg_frontend.lng", True)
                 ElseIf IO.File.Exists(_mowfolder & "\mods\" & _active_mod & "\resource\interface\text\#dlg_frontend.lng") = True Then
-                    IO.File.Move(_mowfolder & "\mods\" & _active_mod & "\resource\interface\text\#dlg_frontend.lng", _
-                                 _mowfolder & "\mods\" & _active_mod & "\resource\interface\text\SPC_#dlg_frontend.lng")
+                    My.Computer.FileSystem.MoveFile(_mowfolder & "\mods\" & _active_mod & "\resource\interface\text\#dlg_frontend.lng", _
+                                 _mowfolder & "\mods\" & _active_mod & "\resource\interface\text\SPC_#dlg_frontend.lng", True)
                 End If
 
                 If IO.File.Exists(_mowfolder & "\mods\" & _active_mod & "\localization\#dlg_ingame.lng") = True Then
-                    IO.File.Move(_mowfolder & "\mods\" & _active_mod & "\localization\#dlg_ingame.lng", _
-                                 _mowfolder & "\mods\" & _active_mod & "\localization\SPC_#dlg_ingame.lng")
+                    My.Computer.FileSystem.MoveFile(_mowfolder & "\mods\" & _active_mod & "\localization\#dlg_ingame.lng", _
+                                 _mowfolder & "\mods\" & _active_mod & "\localization\SPC_#dlg_ingame.lng", True)
                 ElseIf IO.File.Exists(_mowfolder & "\mods\" & _active_mod & "\resource\interface\text\#dlg_ingame.lng") = True Then
-                    IO.File.Move(_mowfolder & "\mods\" & _active_mod & "\resource\interface\text\#dlg_ingame.lng", _
-                                 _mowfolder & "\mods\" & _active_mod & "\resource\interface\text\SPC_#dlg_ingame.lng")
+                    My.Computer.FileSystem.MoveFile(_mowfolder & "\mods\" & _active_mod & "\resource\interface\text\#dlg_ingame.lng", _
+                                 _mowfolder & "\mods\" & _active_mod & "\resource\interface\text\SPC_#dlg_ingame.lng", True)
                 End If
 
                 If IO.File.Exists(_mowfolder & "\mods\" & _active_mod & "\localization\#dlg_mp.lng") = True Then
-                    IO.File.Move(_mowfolder & "\mods\" & _active_mod & "\localization\#dlg_mp.lng", _
-                                 _mowfolder & "\mods\" & _active_mod & "\localization\SPC_#dlg_mp.lng")
+                    My.Computer.FileSystem.MoveFile(_mowfolder & "\mods\" & _active_mod & "\localization\#dlg_mp.lng", _
+                                 _mowfolder & "\mods\" & _active_mod & "\localization\SPC_#dlg_mp.lng", True)
                 ElseIf IO.File.Exists(_mowfolder & "\mods\" & _active_mod & "\resource\interface\text\#dlg_mp.lng") = True Then
-                    IO.File.Move(_mowfolder & "\mods\" & _active_mod & "\resource\interface\text\#dlg_mp.lng", _
-                                 _mowfolder & "\mods\" & _active_mod & "\resource\interface\text\SPC_#dlg_mp.lng")
+                    My.Computer.FileSystem.MoveFile(_mowfolder & "\mods\" & _active_mod & "\resource\interface\text\#dlg_mp.lng", _
+                                 _mowfolder & "\mods\" & _active_mod & "\resource\interface\text\SPC_#dlg_mp.lng", True)
                 End If
 
                 If IO.File.Exists(_mowfolder & "\mods\" & _active_mod & "\resource\interface\pages\main\logo.tga") Then
-                    IO.File.Move(_mowfolder & "\mods\" & _active_mod & "\resource\interface\pages\main\logo.tga", _
-                                 _mowfolder & "\mods\" & _active_mod & "\resource\interface\pages\main\SPC_logo.tga")
+                    My.Computer.FileSystem.MoveFile(_mowfolder & "\mods\" & _active_mod & "\resource\interface\pages\main\logo.tga", _
+                                 _mowfolder & "\mods\" & _active_mod & "\resource\interface\pages\main\SPC_logo.tga", True)
                 End If
 
 
@@ -131,6 +130,9 @@ Partial Class MainForm
                         If IO.Directory.Exists(_mowfolder & "\mods\" & _active_mod & "\resource\set\vision") Then
                             IO.Directory.Move(_mowfolder & "\mods\" & _active_mod & "\resource\set\vision", _
                                 _mowfolder & "\mods\" & _active_mod & "\resource\set\SPC_vision")
+                        Else
+                            ' An empty SPC_vision tells pulisce_mod that the mod had no vision set.
+                            IO.Directory.CreateDirectory(_mowfolder & "\mods\" & _active_mod & "\resource\set\SPC_vision")
                         End If
                         ' Recreates the folder emptied by the move so the two .inc files have a
                         ' target. If vision did not exist before, this is the first time it is
@@ -252,6 +254,8 @@ Partial Class MainForm
                 IO.Directory.Delete(_mowfolder & "\mods\" & _active_mod & "\resource\set\vision", True)
                 IO.Directory.Move(_mowfolder & "\mods\" & _active_mod & "\resource\set\SPC_vision", _
                     _mowfolder & "\mods\" & _active_mod & "\resource\set\vision")
+                ' An empty one stood for a mod without a vision set.
+                If IO.Directory.GetFileSystemEntries(_mowfolder & "\mods\" & _active_mod & "\resource\set\vision").Length = 0 Then IO.Directory.Delete(_mowfolder & "\mods\" & _active_mod & "\resource\set\vision")
             End If
             IO.Directory.Delete(_mowfolder & "\mods\" & _active_mod & "\resource\set\environment\SPC", True)
         Catch
@@ -382,7 +386,8 @@ Partial Class MainForm
         Dim missfile As String = _mowfolder & "\mods\" & _active_mod & "\localization\mission\single\SPC\SPCmission.lng"
         mission.LocalizedBriefingFilename = missfile
         mission.WriteMission()
-        mission.WriteLocalizedBriefing(player.Tactics, computer.Tactics)
+        ' With genera_odb there is no computer player, so no briefing for the two sides.
+        If computer IsNot Nothing Then mission.WriteLocalizedBriefing(player.Tactics, computer.Tactics)
         mappe.Text = map.Plan
         Cursor = Cursors.Arrow
         If export = True Then

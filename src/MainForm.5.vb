@@ -115,6 +115,7 @@ Partial Class MainForm
                 ' The last character of the faction item is converted to the nation number, so an
                 ' item ending in "3" matches entities whose nation is 3.
                 Dim nation As Integer = fazione.SelectedItem.substring(fazione.SelectedItem.length - 1)
+                Me.tot_men.Text = "0"
                 If tipo = 0 Then
                     For Each ntt As EntityType In Me.vehicletypes
                         If ntt.nation = nation Then
@@ -161,7 +162,7 @@ Partial Class MainForm
         Dim punto As Point
         Dim picb As PictureBox
         If supp_div Then
-            If descrizione.Count > 0 Then
+            If descrizione.Count > 3 Then
                 ' Index 3 is the type id stored by ElencoSelectedIndexChanged, so only one
                 ' marconist unit may be dropped while supp_div is set.
                 If descrizione.Item(3).contains("marconist") Then

@@ -81,7 +81,7 @@ Partial Friend Class MainForm
         ElseIf e.Button = MouseButtons.Right Then
             If icona.Image IsNot Nothing Then
                 If supp_div Then
-                    If descrizione.Count > 0 Then
+                    If descrizione.Count > 3 Then
                         ' With supp_div set, entry 3 of descrizione decides whether another
                         ' Marconist squad is refused.
                         If descrizione(3).contains("marconist") Then

@@ -149,8 +149,11 @@ Partial Class MainForm
 			' The command from conf.ini, or mow.exe, is started from the game folder, then the
 			' editor's folder is restored.
 			System.IO.Directory.SetCurrentDirectory(_mowfolder)
-			System.Diagnostics.Process.Start(cmd)
-			System.IO.Directory.SetCurrentDirectory(AppDomain.CurrentDomain.BaseDirectory)
+			Try
+				System.Diagnostics.Process.Start(cmd)
+			Finally
+				System.IO.Directory.SetCurrentDirectory(AppDomain.CurrentDomain.BaseDirectory)
+			End Try
 		Else
 			MsgBox("None Simulation created, loaded or completed...")
 		End If
@@ -165,9 +168,11 @@ Partial Class MainForm
 		Else
 			saveFileDialog1.FileName = mappe.SelectedItem
 		End If
-		saveFileDialog1.ShowDialog
-		If File.exists(appdomain.CurrentDomain.BaseDirectory+"simulations\"+saveFileDialog1.FileName) Then
-			File.delete(appdomain.CurrentDomain.BaseDirectory+"simulations\"+saveFileDialog1.FileName)
+		' A saved simulation replaces its copy of the same name in the top-level simulations folder
+		' that CaricaClick still offers, unless it was saved there.
+		If saveFileDialog1.ShowDialog = DialogResult.OK Then
+			Dim legacy As String = appdomain.CurrentDomain.BaseDirectory+"simulations\"+saveFileDialog1.FileName.Substring(saveFileDialog1.FileName.LastIndexOfAny("\/")+1)
+			If File.exists(legacy) And Not saveFileDialog1.FileName.StartsWith(appdomain.CurrentDomain.BaseDirectory+"simulations") Then File.delete(legacy)
 		End If
 	End Sub
 	Public Sub SaveFileDialog1FileOk(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs)
@@ -199,12 +204,12 @@ Partial Class MainForm
 		End If
 		sw.writeline(_date.tostring)
 		sw.writeline(environment.SelectedItem)
+		sw.Close
 		Dim shortfilename As String=saveFileDialog1.FileName.Substring(saveFileDialog1.FileName.LastIndexOfAny("\/")+1)
 		' Drops a four-character extension: "battle.sim" becomes "battle".
 		simul.Text=shortfilename.Substring(0,shortfilename.Length-4)
 		crea_sp.Enabled=False
 		start_forzata.Enabled=False
-		sw.Close
 	End Sub
 	Public Sub CaricaClick(ByVal sender As Object, e As System.EventArgs)
 		If Directory.Exists(AppDomain.CurrentDomain.BaseDirectory+"simulations") Then

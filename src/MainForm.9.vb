@@ -84,6 +84,7 @@ Partial Friend Class MainForm
 					prox = a(5).Substring(3)
 				End If
 				p.Tag = a(0) & vbCr & a(1) & vbCr & a(2) & vbCr & a(3)
+				bmp = Nothing
 				' Icon lookup order: mod .dds, mod .dds with the first three characters of field 1
 				' in parentheses, local .jpg, the same with the suffix, then the two .ebm forms.
 				If File.Exists(_mowfolder & "\mods\" & _active_mod & "\resource\interface\scene\unit_icon\" & a(4) & "_01.dds") Then
@@ -180,7 +181,7 @@ Partial Friend Class MainForm
 						If se.Length > 0 Then
 							se(0).BringToFront()
 						End If
-					Else
+					ElseIf panel4.Controls.Find("obj" & a(9), True).Length > 0 Then
 						Dim l As New Microsoft.VisualBasic.PowerPacks.LineShape()
 						l.Name = p.Name
 						l.Parent = canvas

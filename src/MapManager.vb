@@ -122,18 +122,17 @@ Class Map
         End If
     End Sub
     ''' <summary>
-    ''' Folds any index into 0 or 1: 2 -&gt; 0, 3 -&gt; 1, -1 -&gt; 1, -2 -&gt; 0. Only slots 0 and
-    ''' 1 are ever reached through it.
+    ''' Folds any index into one of the four edges 0 to 3: 4 -&gt; 0, 5 -&gt; 1, -1 -&gt; 3, -2 -&gt; 2.
     ''' </summary>
     Public Function rollover(ByVal i As Integer) As Integer
-        If i >= 0 AndAlso i <= 1 Then
+        If i >= 0 AndAlso i <= 3 Then
             Return i
-        ElseIf i > 1 Then
-            Return i Mod 2
+        ElseIf i > 3 Then
+            Return i Mod 4
         ElseIf i < -1 Then
-            Return (0 - i) Mod 2
+            Return (4 - (0 - i) Mod 4) Mod 4
         Else
-            Return 2 + i
+            Return 4 + i
         End If
     End Function
     Public Function getDistance(ByVal one As System.Drawing.PointF, ByVal two As System.Drawing.PointF) As Double
@@ -199,8 +198,8 @@ Class Map
         Dim fX, fY As Single
         Dim newpoint As System.Drawing.PointF
 
-        ' For edge 2, fL and fR both read _bounds(1), fNear reads _bounds(2) and fFar reads
-        ' _bounds(0).
+        ' For edge 2, fL reads _bounds(3), fR reads _bounds(1), fNear reads _bounds(2) and fFar
+        ' reads _bounds(0).
         fL = _bounds(rollover(edge + 1))
         fR = _bounds(rollover(edge - 1))
         fNear = _bounds(edge)

@@ -15,8 +15,8 @@ Partial Friend Class Mission
         ' both require it, so neither can end the mission before then.
         FileArray.Add(vbTab & vbTab & "{event " & Chr(34) & "ritardo" & Chr(34) & "}")
         If supp_div = True Then
-            If MainForm.div_supp_art.Checked = True Then FileArray.Add(vbTab & vbTab & "{event " & Chr(34) & "airstrike" & Chr(34) & "}")
-            If MainForm.div_supp_air.Checked = True Then FileArray.Add(vbTab & vbTab & "{event " & Chr(34) & "artillery" & Chr(34) & "}")
+            If MainForm.div_supp_art.Checked = True Then FileArray.Add(vbTab & vbTab & "{event " & Chr(34) & "artillery" & Chr(34) & "}")
+            If MainForm.div_supp_air.Checked = True Then FileArray.Add(vbTab & vbTab & "{event " & Chr(34) & "airstrike" & Chr(34) & "}")
         End If
 
         Dim part_dominante As Integer
@@ -131,7 +131,7 @@ Partial Friend Class Mission
                             ' read fields 2 and 3, the others fields 1 and 2, and both go through
                             ' coord_trans_x/coord_trans_y. CSng throws InvalidCastException on a
                             ' field that is not a number.
-                            FileArray.Add(StrDup(3, vbTab) & "{position " & Local.FloatToString(coord_trans_x(CSng(posA(1 + (1 And -(squads._name.Contains("paratroop"))))))).ToString & " " & Local.FloatToString(coord_trans_y(CSng(posA(2 + (1 And -(squads._name.Contains("paratroop"))))))).ToString & " 0}")
+                            FileArray.Add(StrDup(3, vbTab) & "{position " & Local.FloatToString(coord_trans_x(StringToFloat(posA(1 + (1 And -(squads._name.Contains("paratroop"))))))).ToString & " " & Local.FloatToString(coord_trans_y(StringToFloat(posA(2 + (1 And -(squads._name.Contains("paratroop"))))))).ToString & " 0}")
                             FileArray.Add(StrDup(3, vbTab) & "{Name " & Chr(34) & "obj" & wp_path.ToString & Chr(34) & "}")
                             ' Type-7 squads get a 20-unit zone, all others 400.
                             If squads._name.Substring(1, 1) = 7 Then
@@ -152,7 +152,7 @@ Partial Friend Class Mission
                             If squads._name.Substring(1, 1) = 7 Then posA = nameArr(nameArr.Length - 1).Split(":")
 
                             FileArray.Add(StrDup(2, vbTab) & "{zone " & Chr(34) & "circle" & Chr(34))
-                            FileArray.Add(StrDup(3, vbTab) & "{position " & Local.FloatToString(coord_trans_x(CSng(posA(1 + (1 And -(squads._name.Contains("paratroop"))))))).ToString & " " & Local.FloatToString(coord_trans_y(CSng(posA(2 + (1 And -(squads._name.Contains("paratroop"))))))).ToString & " 0}")
+                            FileArray.Add(StrDup(3, vbTab) & "{position " & Local.FloatToString(coord_trans_x(StringToFloat(posA(1 + (1 And -(squads._name.Contains("paratroop"))))))).ToString & " " & Local.FloatToString(coord_trans_y(StringToFloat(posA(2 + (1 And -(squads._name.Contains("paratroop"))))))).ToString & " 0}")
                             FileArray.Add(StrDup(3, vbTab) & "{Name " & Chr(34) & "obj" & wp_path.ToString & Chr(34) & "}")
                             If squads._name.Substring(1, 1) = 7 Then
                                 FileArray.Add(StrDup(3, vbTab) & "{Radius 20.0}")
@@ -167,7 +167,7 @@ Partial Friend Class Mission
                             ' Single-element paths use fields 6 and 7 of _percorso as the point
                             ' and reserve two ids.
                             FileArray.Add(StrDup(2, vbTab) & "{zone " & Chr(34) & "circle" & Chr(34))
-                            FileArray.Add(StrDup(3, vbTab) & "{position " & Local.FloatToString(coord_trans_x(CSng(squads._percorso(6)))).ToString & " " & Local.FloatToString(coord_trans_y(CSng(squads._percorso(7)))).ToString & " 0}")
+                            FileArray.Add(StrDup(3, vbTab) & "{position " & Local.FloatToString(coord_trans_x(StringToFloat(squads._percorso(6)))).ToString & " " & Local.FloatToString(coord_trans_y(StringToFloat(squads._percorso(7)))).ToString & " 0}")
                             FileArray.Add(StrDup(3, vbTab) & "{Name " & Chr(34) & "obj" & wp_path.ToString & Chr(34) & "}")
                             FileArray.Add(StrDup(3, vbTab) & "{Radius 400.0}")
                             FileArray.Add(StrDup(2, vbTab) & "}")
@@ -1864,10 +1864,10 @@ Partial Friend Class Mission
                         FileArray.Add(vbTab & "{Tags " & Chr(34) & "para" & Chr(34) & " " & Chr(34) & "hidden" & Chr(34) & " 0x" & String.Format("{0:x4}", cur_sq._members.Item(i3).hex) & "}")
                     Next
                 End If
-                ' Every squad reaching this line needs a _percorso with at least four fields. In a
+                ' A squad with a _percorso needs at least four fields there. In a
                 ' Marconist squad with a transport, member 0 is tagged officer and member 1
                 ' marconist, which is what the support triggers select, so it needs two members.
-                If cur_sq._percorso(3) = "Marconist" And (cur_sq._transport IsNot Nothing) Then
+                If cur_sq._percorso IsNot Nothing AndAlso cur_sq._percorso(3) = "Marconist" And (cur_sq._transport IsNot Nothing) Then
                     FileArray.Add(vbTab & "{Tags " & Chr(34) & "officer" & Chr(34) & " 0x" & String.Format("{0:x4}", cur_sq._members.Item(0).hex) & "}")
                     FileArray.Add(vbTab & "{Tags " & Chr(34) & "marconist" & Chr(34) & " 0x" & String.Format("{0:x4}", cur_sq._members.Item(1).hex) & "}")
 

@@ -110,16 +110,16 @@ Partial Class Mission
         Dim usedEdge As Integer = getFirstPlayer().Edge
         obj_ok = False
         obj = New PointF()
-        ' A candidate is accepted once it lies more than 500 from at least one existing objective.
-        ' The first objective is always accepted. If no candidate ever qualifies, the loop keeps
+        ' A candidate is accepted once it lies more than 500 from every existing objective. The
+        ' first objective is always accepted. If no candidate ever qualifies, the loop keeps
         ' running.
         While obj_ok = False
             obj = _map.getRandomLocation(usedEdge, 0.1, 0.1, Distance)
-            If _objectives.Count = 0 Then obj_ok = True
+            obj_ok = True
             For i = 0 To _objectives.Count - 1
                 p = CType(_objectives(i), PointF)
-                If _map.getDistance(obj, p) > 500 Then
-                    obj_ok = True
+                If _map.getDistance(obj, p) <= 500 Then
+                    obj_ok = False
                     Exit For
                 End If
             Next i
@@ -324,7 +324,7 @@ Partial Class Mission
                 action += StrDup(6, CType(vbTab, Char)) + "}" + vbCrLf
 
                 action += StrDup(5, CType(vbTab, Char)) + "}" + vbCrLf
-                If percorso.Length > 8 Then
+                If percorso.Length > 9 Then
                     If category <> 7 And Not nomesq.Contains("paratroop") Then
                         ' This opens a waypoint block that is closed only by the matching lines
                         ' below. Both places must test the same condition, or the braces in the
@@ -482,7 +482,7 @@ Partial Class Mission
         If percorso IsNot Nothing Then
 
 
-            If percorso.Length > 8 Then
+            If percorso.Length > 9 Then
 
 
                 ' Two triggers are made per truck. The first attaches, waits 2 seconds and sends

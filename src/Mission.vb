@@ -148,7 +148,7 @@ Partial Class Mission
                 temp = s.Split(";")
                 ' Field 9 of each record holds an objective index, and -1 means the vehicle has
                 ' none.
-                If temp.Length > 8 Then
+                If temp.Length > 9 Then
                     ' scelti makes sure each objective is added to _objectives only once, even
                     ' when several vehicles hold it.
                     If Not scelti.Contains(temp(9)) And temp(9) <> -1 Then

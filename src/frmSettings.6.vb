@@ -262,13 +262,13 @@ End Class
 
 Public Class Local
     ''' <summary>
-    ''' Invariant culture reads "1.5" as 1.5. It also takes a comma as a group separator, so "1,5"
-    ''' gives 15 and never reaches the retry. The retry only runs when that parse throws: it swaps
-    ''' dots for commas and parses with the current culture.
+    ''' A comma is read as the decimal separator, as a dot is: "1.5" and "1,5" both give 1.5 with
+    ''' the invariant culture. The retry only runs when that parse throws: it swaps dots for commas
+    ''' and parses with the current culture.
     ''' </summary>
     Public Shared Function StringToFloat(ByVal floatstring As String) As Single
         Try
-            Return Convert.ToSingle(floatstring, System.Globalization.CultureInfo.InvariantCulture)
+            Return Convert.ToSingle(floatstring.Replace(",", "."), System.Globalization.CultureInfo.InvariantCulture)
 
         Catch
 

@@ -87,8 +87,8 @@ Friend Class SquadManager
         location = New PointF
         ' Fields 6 and 7 of the record are panel coordinates, converted to world space here,
         ' so the record needs at least eight fields.
-        location.X = coord_trans_x(Convert.ToSingle(pc(6)))
-        location.Y = coord_trans_y(Convert.ToSingle(pc(7)))
+        location.X = coord_trans_x(StringToFloat(pc(6)))
+        location.Y = coord_trans_y(StringToFloat(pc(7)))
 
         'add commander to squad
         armaequip = entitytype.sk_commander

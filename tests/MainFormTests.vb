@@ -137,6 +137,14 @@ Public Class MainFormTests
     <Fact>
     Public Sub SavingThenLoadingRestoresTheSimulation()
         Dim form As MainForm = Battle()
+        Directory.CreateDirectory(Bin & "simulations")
+        IO.File.WriteAllText(Bin & "simulations/steppe", "kept")
+        Using New DialogAnswerer(DialogResult.Cancel) ' the save dialog is cancelled
+            form.SalvaClick(form, EventArgs.Empty)
+        End Using
+        Dim kept As Boolean = IO.File.Exists(Bin & "simulations/steppe")
+        Directory.Delete(Bin & "simulations", True)
+        Assert.True(kept)
         Field(Of CheckBox)(form, "look_1").Checked = True
         Field(Of RadioButton)(form, "left1").Checked = True
         Dim before As String() = Rosters(form)
@@ -154,6 +162,11 @@ Public Class MainFormTests
         Assert.Equal("clear/day", meteo)
         Dim t34 As String = mezzi_simulati(0)(0).Split(";"c)(5)
         Assert.True(Field(Of Microsoft.VisualBasic.PowerPacks.ShapeContainer)(again, "canvas").Shapes.ContainsKey(t34))
+
+        ' A unit with no icon anywhere, after units with one, shows no icon.
+        IO.File.WriteAllText(file, IO.File.ReadAllText(file).Replace(";tiger;", ";tiger2;"))
+        again.OpenFileDialog1FileOk(again, New ComponentModel.CancelEventArgs())
+        Assert.Null(CType(again.panel4.Controls(mezzi_simulati(1)(0).Split(";"c)(5)), PictureBox).Image)
     End Sub
 
     <Fact>
@@ -186,6 +199,27 @@ Public Class MainFormTests
         Dim named As String() = Ids(mission, "\{waypoint ""(\d+)""\}")
         Assert.NotEmpty(named)
         Assert.Subset(Ids(mission, "\{""(\d+)""\s*\{position").ToHashSet(), named.ToHashSet())
+    End Sub
+
+    <Fact>
+    Public Sub TheMissionReadsDotCoordinatesUnderACommaCultureAndDeclaresTheChosenSupportsEvent()
+        Dim culture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
+        Try
+            Dim form As MainForm = Battle()
+            form.div_supp_art.Checked = True
+            form.div_supp_air.Checked = False
+            Place(form, 0, "sel_inf", "Marconist", 80, 80) ' only artillery support, for the player's marconist
+            mezzi_simulati(0)(0) = mezzi_simulati(0)(0).Replace(";100;50;", ";100.5;50;")
+            form.Crea_simClick(form, EventArgs.Empty)
+            Dim mission As String = File.ReadAllText(_mowfolder & "/mods/vanilla_mod_for_SPC/resource/map/single/SPC/SPCmission/0.mi")
+            Assert.Equal(Local.FloatToString(coord_trans_x(100.5F)), Ids(mission, "\{Entity ""t34"" 0x\w+\s*\{Position ([^ ]+) ")(0))
+            Assert.Matches("(?m)^\t\t\{event ""artillery""\}\r?$", mission)
+            Assert.DoesNotMatch("(?m)^\t\t\{event ""airstrike""\}\r?$", mission)
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = culture
+            supp_div = False
+        End Try
     End Sub
 
     <Fact>
@@ -241,9 +275,15 @@ Public Class MainFormTests
     Public Sub ExitRestoresTheModsOwnFiles()
         Dim game As String = VanillaGame()
         Directory.CreateDirectory(game & "/mods/vanilla_mod_for_SPC/localization")
-        File.WriteAllText(game & "/mods/vanilla_mod_for_SPC/localization/#dlg_frontend.lng", "own")
+        File.WriteAllText(game & "/mods/vanilla_mod_for_SPC/localization/#dlg_frontend.lng", "old")
         Dim form As MainForm = StartMainForm()
         Assert.True(File.Exists(game & "/mods/vanilla_mod_for_SPC/localization/SPC_#dlg_frontend.lng"))
+        ' Left prepared by a run not cleaned up, then the mod's own file comes back: it is prepared again.
+        File.WriteAllText(game & "/mods/vanilla_mod_for_SPC/localization/#dlg_frontend.lng", "own")
+        Using New DialogAnswerer(DialogResult.OK)
+            form.caricamento_mod()
+        End Using
+        Assert.Equal("own", File.ReadAllText(game & "/mods/vanilla_mod_for_SPC/localization/SPC_#dlg_frontend.lng"))
         form.frmMain_FormClosed(form, New FormClosedEventArgs(CloseReason.UserClosing))
         Assert.Equal("own", File.ReadAllText(game & "/mods/vanilla_mod_for_SPC/localization/#dlg_frontend.lng"))
         Assert.False(File.Exists(game & "/mods/vanilla_mod_for_SPC/localization/SPC_#dlg_frontend.lng"))

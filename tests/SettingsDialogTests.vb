@@ -56,6 +56,11 @@ Public Class SettingsDialogTests
         Assert.False(Directory.Exists(game & "/mods/vanilla_mod_for_SPC/localization/mission"))
         Assert.Equal("own", File.ReadAllText(texts & "#dlg_frontend.lng"))
         Assert.False(File.Exists(texts & "SPC_#dlg_frontend.lng"))
+        ' red_front has no vision set of its own: the one made for the missions goes again.
+        Assert.True(File.Exists(game & "/mods/red_front/resource/set/vision/single.inc"))
+        form.pulisce_mod()
+        Assert.False(Directory.Exists(game & "/mods/red_front/resource/set/vision"))
+        Assert.False(Directory.Exists(game & "/mods/red_front/resource/set/SPC_vision"))
     End Sub
 
     <Fact>
