@@ -101,7 +101,7 @@ Friend Class Logistic
                     path = "soldiers/soldier[starts-with(@id,'mp/" & Me.nazioni.SelectedItem.ToString.Substring(0,3).tolower() & "')]"
                     nodes = disloc.SelectNodes(path)
                     For i = 0 To nodes.Count - 1
-                        If tipi.FindString(nodes.Item(i).SelectSingleNode("./member").InnerText) <> Nothing Then
+                        If tipi.FindString(nodes.Item(i).SelectSingleNode("./member").InnerText) = -1 Then
                             tipi.Items.Add(nodes.Item(i).SelectSingleNode("./member").InnerText)
                         End If
                     Next
@@ -388,7 +388,7 @@ Friend Class Logistic
                                             sLine = Sline.TrimEnd
                                             ' A numeric last word marks a count, so the cleaned
                                             ' line is kept.
-                                            If isnumeric(sLine.substring(sLine.lastindexof(" "))) Then
+                                            If sLine.lastindexof(" ") > -1 AndAlso isnumeric(sLine.substring(sLine.lastindexof(" "))) Then
                                                 box.items.add(sline)
                                             Else
                                                 box.items.add(tempappo)
@@ -535,6 +535,9 @@ Friend Class Logistic
             node.AppendChild(cmd)
             cmd = disloc.CreateNode(Xml.XmlNodeType.Element, "nation", "")
             cmd.InnerText = (Me.nazioni.SelectedIndex + 1)
+            node.AppendChild(cmd)
+            cmd = disloc.CreateNode(Xml.XmlNodeType.Element, "name", "")
+            cmd.InnerText = raw(0).ToString.Substring(0, raw(0).ToString.IndexOf(" '"))
             node.AppendChild(cmd)
             cmd = disloc.CreateNode(Xml.XmlNodeType.Element, "startdate", "")
             node.AppendChild(cmd)
@@ -707,9 +710,9 @@ Friend Class Logistic
     Sub Del_catClick(ByVal sender As Object, ByVal e As System.EventArgs)
         If categories.SelectedIndex = -1 Then MessageBox.Show("Select a Category") : Exit Sub
         MessageBox.Show("The Category is only deleted from the list, but remains in the file SQUADS.XML")
-        ' Both lists are cut at the same index so categorie stays aligned with the listbox. The
-        ' category index forms part of every squad id.
-        categorie.RemoveAt(categories.SelectedIndex)
+        ' categorie loses the same category, if it was saved, so it stays aligned with the listbox.
+        ' The category index forms part of every squad id.
+        categorie.Remove(categories.SelectedItem)
         categories.Items.RemoveAt(categories.SelectedIndex)
     End Sub
 
@@ -1007,8 +1010,8 @@ Friend Class Logistic
             node2.Attributes.Append(attX)
 
             Dim cmd As Xml.XmlNode = disloc.CreateNode(Xml.XmlNodeType.Element, "category", "")
-            ' Only category, type and nation are copied from the old node. Children this form does
-            ' not show are not carried into the new node.
+            ' Category, type and nation are copied from the old node, and so are the description
+            ' and rarity children that this form does not show.
             cmd.InnerText = node.SelectSingleNode("category").InnerText
             node2.AppendChild(cmd)
             cmd = disloc.CreateNode(Xml.XmlNodeType.Element, "type", "")
@@ -1020,6 +1023,9 @@ Friend Class Logistic
             cmd = disloc.CreateNode(Xml.XmlNodeType.Element, "nation", "")
             cmd.InnerText = Node.SelectSingleNode("nation").InnerText
             node2.AppendChild(cmd)
+            For Each kept As Xml.XmlNode In node.SelectNodes("*[starts-with(local-name(),'desc') or starts-with(local-name(),'rari')]")
+                node2.AppendChild(kept.CloneNode(True))
+            Next
             cmd = disloc.CreateNode(Xml.XmlNodeType.Element, "startdate", "")
             node2.AppendChild(cmd)
             Dim year As Xml.XmlNode = disloc.CreateNode(Xml.XmlNodeType.Element, "year", "")
@@ -1044,16 +1050,18 @@ Friend Class Logistic
             For i As Integer = 0 To inventario.Items.count - 1
                 ' Each entry "<soldier> <slot>" becomes an element named after the slot. For
                 ' example, "tankman seat1" becomes <seat1>mp/ger/tankman</seat1>. An entry without
-                ' a space cannot be split.
+                ' a space cannot be split. A random slot stays "random".
                 cess = inventario.Items(i).ToString.Substring(inventario.Items(i).ToString.IndexOf(" ") + 1)
                 cmd = disloc.CreateNode(Xml.XmlNodeType.Element, cess, "")
-                cmd.InnerText = "mp/" & Me.nazioni.SelectedItem.ToString.Substring(0,3).tolower & "/" & inventario.Items(i).ToString.Substring(0,inventario.Items(i).ToString.IndexOf(" "))
+                cmd.InnerText = inventario.Items(i).ToString.Substring(0,inventario.Items(i).ToString.IndexOf(" "))
+                If cmd.InnerText <> "random" Then cmd.InnerText = "mp/" & Me.nazioni.SelectedItem.ToString.Substring(0,3).tolower & "/" & cmd.InnerText
                 node2.AppendChild(cmd)
             Next
             For i As Integer = 0 To list_onboard.Items.Count - 1
                 cess = list_onboard.Items(i).ToString.Substring(list_onboard.Items(i).ToString.IndexOf(" ") + 1)
                 cmd = disloc.CreateNode(Xml.XmlNodeType.Element, cess, "")
-                cmd.InnerText = "mp/" & Me.nazioni.SelectedItem.ToString.Substring(0,3).tolower & "/" & list_onboard.Items(i).ToString.Substring(0,list_onboard.Items(i).ToString.IndexOf(" "))
+                cmd.InnerText = list_onboard.Items(i).ToString.Substring(0,list_onboard.Items(i).ToString.IndexOf(" "))
+                If cmd.InnerText <> "random" Then cmd.InnerText = "mp/" & Me.nazioni.SelectedItem.ToString.Substring(0,3).tolower & "/" & cmd.InnerText
                 node2.AppendChild(cmd)
             Next
             If Me.truck.Text <> "" Then
@@ -1078,6 +1086,8 @@ Friend Class Logistic
             Me.Cursor = Cursors.Arrow
 
             MessageBox.Show("Vehicle saved")
+        Else
+            Me.Cursor = Cursors.Arrow
         End If
     End Sub
 

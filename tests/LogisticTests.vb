@@ -56,6 +56,9 @@ Public Class LogisticTests
 
     <Fact>
     Public Sub VehiclesAreListedByCategoryAndAChangedCrewIsSaved()
+        VanillaGame()
+        Dim vehicles As String = File.ReadAllText(Bin & "mods/vanilla_mod_for_SPC/Vehicles.xml")
+        File.WriteAllText(Bin & "mods/vanilla_mod_for_SPC/Vehicles.xml", vehicles.Replace("<name>T-34</name>", "<name>T-34</name><description>Soviet medium tank</description><seat1>random</seat1>"))
         Using frm As Logistic = Open(" Vehicles Management ")
             Dim soldiers As ListBox = Field(Of ListBox)(frm, "soldiers")
             For Each category As String In {"artiglieria", "motorizzato", "meccanizzato", "fanteria", "aviazione"}
@@ -76,8 +79,12 @@ Public Class LogisticTests
                 frm.Salva_veicoloClick(frm, EventArgs.Empty)
             End Using
         End Using
-        Assert.Equal("mp/rus/sergeant", Node("Vehicles.xml", "//vehicle[@id='3441t34']/driver").InnerText)
-        Assert.Equal("mp/rus/tankman", Node("Vehicles.xml", "//vehicle[@id='3441t34']/gunner").InnerText)
+        Dim t34 As XmlNode = Node("Vehicles.xml", "//vehicle[@id='3441t34']")
+        File.WriteAllText(Bin & "mods/vanilla_mod_for_SPC/Vehicles.xml", vehicles)
+        Assert.Equal("mp/rus/sergeant", t34.SelectSingleNode("driver").InnerText)
+        Assert.Equal("mp/rus/tankman", t34.SelectSingleNode("gunner").InnerText)
+        Assert.Equal("random", t34.SelectSingleNode("seat1").InnerText)
+        Assert.Equal("Soviet medium tank", t34.SelectSingleNode("description").InnerText)
     End Sub
 
     <Fact>
@@ -127,7 +134,21 @@ Public Class LogisticTests
                 frm.Crea_sqClick(frm, EventArgs.Empty)
             End Using
             Dim squad As Xml.XmlNode = Node("Squads.xml", "//squad[name='Assault group']")
+            ' Another name with the same category and year is the same id: No updates that squad.
+            Field(Of TextBox)(frm, "soldato").Text = "paratrooper"
+            Field(Of TextBox)(frm, "dal").Text = "5/1942"
+            Field(Of TextBox)(frm, "al").Text = "12/1944"
+            Field(Of ListBox)(frm, "categories").SelectedItem = "sapper"
+            name = Sub(dialog)
+                       dialog.Controls.OfType(Of TextBox).First().Text = "Storm group"
+                       dialog.AcceptButton.PerformClick()
+                   End Sub
+            Using New DialogAnswerer(DialogResult.No, name)
+                frm.Crea_sqClick(frm, EventArgs.Empty)
+            End Using
+            Dim updated As Xml.XmlNode = Node("Squads.xml", "//squad[@id='30142sapper']")
             File.WriteAllText(Bin & "mods/vanilla_mod_for_SPC/Squads.xml", squads)
+            Assert.Equal("Storm group", updated.SelectSingleNode("name").InnerText)
             Assert.Equal("30142sapper", squad.Attributes("id").Value)
             Assert.Equal("mp/rus/paratrooper", squad.SelectSingleNode("commander").InnerText)
             Assert.Equal("1942 5 1944 12", squad.SelectSingleNode("startdate/year").InnerText & " " & squad.SelectSingleNode("startdate/month").InnerText & " " & squad.SelectSingleNode("enddate/year").InnerText & " " & squad.SelectSingleNode("enddate/month").InnerText)
