@@ -517,9 +517,9 @@ Partial Class frmSettings
             Dim aryDi As IO.DirectoryInfo() = di.GetDirectories
             Dim mod_path As IO.DirectoryInfo
             For Each mod_path In aryDi
-                ' FindString matches items that start with the text, ignoring case. A folder whose
-                ' name starts an existing item counts as already listed.
-                If mods_list.FindString(mod_path.Name) = -1 Then
+                ' FindStringExact matches a whole item, ignoring case, so only a folder already listed
+                ' under its own name is skipped.
+                If mods_list.FindStringExact(mod_path.Name) = -1 Then
                     Dim msgRisp As MsgBoxResult = MsgBox("This MOD is present in your mod folder of Men of War:" & Chr(13) & "Do you want add it to SPC?", MsgBoxStyle.YesNo, mod_path.Name)
                     If msgRisp = MsgBoxResult.Yes Then
                         mods_list.Items.Add(mod_path.Name)

@@ -111,6 +111,7 @@ Partial Friend Class frmSettings
       m.mappe.SelectedIndex = 0
       m.Text &= " - " & MODS
       m.ShowDialog()
+      m.Dispose()
 
   End Sub
 

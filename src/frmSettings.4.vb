@@ -163,10 +163,11 @@ ritorno:
                                     cartella_scambiata = h.Name
                                 End If
                                 ' Types listed in truckers.xml are skipped here, because every
-                                ' truckers.xml vehicle is appended after the writer closes. The
-                                ' same exit applies when the name equals the pending truck.
-                                ' trovato_def is already set, so the outer loops end as well.
-                                If trucks_name.Contains(veicolo_letto) Or veicolo_letto = veicolo_scritto Then
+                                ' truckers.xml vehicle is appended after the writer closes.
+                                ' trovato_def is already set, so the outer loops end as well. A
+                                ' pending truck of a gun that is not listed there goes on, and
+                                ' is written once per nation further down.
+                                If trucks_name.Contains(veicolo_letto) Then
                                     Exit For
                                 End If
                                 ' The folder name maps to a category code. Codes 8 and 88 also set
@@ -238,7 +239,7 @@ ritorno:
                                         Dim testo_letto As String() = testo_desc.Split(Chr(34))
                                         nome_letto = testo_letto(3)
                                         If testo_letto.Length > 5 Then
-                                            nome_letto &= " " & testo_letto(4)
+                                            nome_letto &= " " & testo_letto(5)
                                         End If
                                         If nome_letto.Contains(",") Then
                                             nome_letto = Replace(nome_letto, ",", ".")
@@ -262,7 +263,7 @@ ritorno:
                                         tempstring2 = temp_file.ReadLine
 
                                         If tempstring2.StartsWith("{""") Then
-                                            arrscritt = tempstring2.Split(vbTab & " ")
+                                            arrscritt = tempstring2.Split(ControlChars.Tab, " "c)
 
                                             If arrscritt(0) = "{""" & vehicleLetterType_letto & """" Then
 
@@ -302,7 +303,7 @@ ritorno:
                                             End If
 
                                         ElseIf tempstring2.StartsWith("(""") Then
-                                            arr = tempstring2.Split(vbTab & " ")
+                                            arr = tempstring2.Split(ControlChars.Tab, " "c)
                                             ' The truck name is reset for each individual line, so
                                             ' a c1 from an earlier line cannot attach to this
                                             ' type. On the same line, c1 must come before c2,
@@ -479,7 +480,7 @@ ritorno:
                                                     ' crew_ or seat_ lines that contain a place are
                                                     ' added.
                                                     If Not text_temp.StartsWith(";") And (text_temp.Contains("crew_") Or text_temp.Contains("seat_")) And text_temp.Contains("place(") Then
-                                                        Dim arrcrew As String() = text_temp.Split(vbTab & " ")
+                                                        Dim arrcrew As String() = text_temp.Split(ControlChars.Tab, " "c)
 
                                                         For Each temp_riga As String In arrcrew
                                                             If temp_riga.Contains("place(") Then
@@ -510,13 +511,14 @@ ritorno:
                                                         If (text_temp.Contains("crew_human") Or text_temp.Contains("seat_human")) And text_temp.Contains("place(") Then
 
                                                             ' From the first matching line to the end of
-                                                            ' crew.ext, every line is treated as a place line.
+                                                            ' crew.ext, every line that names a place is
+                                                            ' taken as a place line.
                                                             Do
 
 
                                                                 Dim arrcrew As String() = text_temp.Split(Chr(32))
 
-                                                                file_crew_scritto.WriteLine(arrcrew(1).Substring(6, arrcrew(1).IndexOf(")") - 6) & ",")
+                                                                If text_temp.Contains("place(") Then file_crew_scritto.WriteLine(arrcrew(1).Substring(6, arrcrew(1).IndexOf(")") - 6) & ",")
 
                                                                 text_temp = file_crew_letto.ReadLine
 
@@ -764,7 +766,7 @@ ritorno:
                                                 ' contain a comma, or index 1 does not exist and
                                                 ' this throws.
                                                 If split_crew_xml(1) <> Nothing Then
-                                                    writer.WriteElementString(split_crew_xml(0), "mp/" & nazionina_letta & "/" & split_crew_xml(1) & """")
+                                                    writer.WriteElementString(split_crew_xml(0), "mp/" & nazionina_letta & "/" & split_crew_xml(1))
                                                 Else
                                                     If split_crew_xml(0).StartsWith("passenger") Or split_crew_xml(0).StartsWith("seat") Then
                                                         writer.WriteElementString(split_crew_xml(0), "mp/" & nazionina_letta & "/" & "vehicle_supporter")

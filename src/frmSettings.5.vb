@@ -13,12 +13,12 @@ Partial Friend Class frmSettings
 	''' and the squads from paratroopers.xml.
 	''' </summary>
 	Public Sub crea_squadre()
-		Dim filename As String = "squads.set"
-		If System.IO.File.Exists(_mowfolder & "\mods\" & MODS & "\resource\set\multiplayer\units\squads.set") = False Then
+		Dim filename As String = _mowfolder & "\mods\" & MODS & "\resource\set\multiplayer\units\squads.set"
+		If System.IO.File.Exists(filename) = False Then
 			
 			openFileDialog.InitialDirectory = _mowfolder & "\mods\" & MODS & "\resource\set\multiplayer\units"
 			If openFileDialog.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
-				filename = openFileDialog.SafeFileName
+				filename = openFileDialog.FileName
 			Else
 				MsgBox("Squads.xml was not created!")
 				Exit Sub
@@ -28,9 +28,8 @@ Partial Friend Class frmSettings
 
 		Dim obj_array As New ArrayList
 		
-		' If squads.set is missing the user picks another file, but it is still read from the same
-		' units folder; only its name is kept.
-		Dim sr As System.IO.StreamReader = New System.IO.StreamReader(_mowfolder & "\mods\" & MODS & "\resource\set\multiplayer\units\" & filename)
+		' If squads.set is missing the user picks another file, which is read where it is.
+		Dim sr As System.IO.StreamReader = New System.IO.StreamReader(filename)
 		Do While sr.EndOfStream = False
 			Dim line As String = sr.ReadLine
 			If line.Contains(" name(") And Not line.Contains(" name(%") And Not line.StartsWith(";") Then
@@ -65,7 +64,7 @@ Partial Friend Class frmSettings
 			
 			' The first pass only builds the category list. The file is read again here to write
 			' the squads, so both passes must see the same file.
-			sr = New System.IO.StreamReader(_mowfolder & "\mods\" & MODS & "\resource\set\multiplayer\units\" & filename)
+			sr = New System.IO.StreamReader(filename)
 			'cerca unità nel file 		
 			
 			Do While sr.EndOfStream = False
@@ -150,7 +149,7 @@ Partial Friend Class frmSettings
 										lng_file = New System.IO.StreamReader(_mowfolder & "\mods\" & MODS & "\localization\desc.lng")
 									End If
 
-									While lng_file.EndOfStream = False
+									While lng_file IsNot Nothing AndAlso lng_file.EndOfStream = False
 										file_desc = lng_file.ReadLine
 										Dim cerca_desc As String = Nothing
 										If t = 0 Then
@@ -170,7 +169,7 @@ Partial Friend Class frmSettings
 
 										End If
 									End While
-									lng_file.Close()
+									If lng_file IsNot Nothing Then lng_file.Close()
 									If OK_name Then
 										Exit For
 									End If
@@ -182,7 +181,7 @@ Partial Friend Class frmSettings
 
 						' A side digit alone has length 1, so a line with no usable name( token
 						' writes no squad.
-						If nation.Length > 2 Then
+						If Len(nation) > 2 Then
 
 							' Without a side tag the loop runs s = 1 to 4 and writes the squad
 							' once per nation, swapping the first digit: "0539assault" becomes
@@ -353,6 +352,7 @@ Partial Friend Class frmSettings
 				Dim nation As String = Nothing
 				Dim portrait As String = Nothing
 				For Each unita_file In System.IO.Directory.GetFiles(infantrydir)
+					portrait = Nothing
 					' The id is the path from "mp" without the extension, with forward slashes:
 					' ...\mp\ger\rifleman.set gives "mp/ger/rifleman", and characters 3–5 give the
 					' nation. This assumes a three-character extension.
@@ -486,7 +486,7 @@ Partial Friend Class frmSettings
 				End Try
 				' Only the vanilla mod is also removed from the game's mods folder, which matches
 				' the message leaving out the note.
-				If mods_list.SelectedItem = "vanilla_mod_for_SPC" Then
+				If mods_list.SelectedItem = "vanilla_mod_for_SPC" AndAlso System.IO.Directory.Exists(_mowfolder & "\mods\" & "vanilla_mod_for_SPC") Then
 					System.IO.Directory.Delete(_mowfolder & "\mods\" & "vanilla_mod_for_SPC", True)
 				End If
 				mods_list.Items.Remove(mods_list.SelectedItem)
@@ -542,7 +542,7 @@ Partial Friend Class frmSettings
 				For Each tmpDir In subDir
 					' Names already listed are skipped, so showing the form again does not add
 					' duplicates.
-					If mods_list.FindString(tmpDir.Name) = -1 Then
+					If mods_list.FindStringExact(tmpDir.Name) = -1 Then
 						mods_list.Items.Add(tmpDir.Name)
 					End If
 				Next

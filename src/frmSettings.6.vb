@@ -48,7 +48,7 @@ Partial Friend Class frmSettings
 			If MsgBox("Do you want to recreate the Default Mod Vanilla_mod_for_SPC now?", MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
 				Me.Cursor = Cursors.WaitCursor
 				System.IO.Directory.Delete(_mowfolder & "\mods\vanilla_mod_for_SPC", True)
-				System.IO.Directory.Delete(AppDomain.CurrentDomain.BaseDirectory & "mods\vanilla_mod_for_SPC", True)
+				If System.IO.Directory.Exists(AppDomain.CurrentDomain.BaseDirectory & "mods\vanilla_mod_for_SPC") Then System.IO.Directory.Delete(AppDomain.CurrentDomain.BaseDirectory & "mods\vanilla_mod_for_SPC", True)
 				crea_vanilla()
 			End If
 		End If
@@ -62,9 +62,9 @@ Partial Friend Class frmSettings
 			Dim Dir As System.IO.DirectoryInfo
 			For Each Dir In Dirs
 				
-				' FindString matches items that start with the name, ignoring case. A folder is
-				' skipped when any existing item already begins with its name.
-				If mods_list.FindString(Dir.Name) = -1 Then
+				' FindStringExact matches a whole item, ignoring case, so a folder is skipped only
+				' when it is listed under its own name.
+				If mods_list.FindStringExact(Dir.Name) = -1 Then
 					mods_list.Items.Add(Dir.Name)
 				End If
 			Next
@@ -206,7 +206,7 @@ Partial Friend Class frmSettings
             If System.IO.Directory.Exists(AppDomain.CurrentDomain.BaseDirectory & "mods\" & mods_list.SelectedItem & "_clone") = True Then System.IO.Directory.Delete(AppDomain.CurrentDomain.BaseDirectory & "mods\" & mods_list.SelectedItem & "_clone", True)
             System.IO.Directory.CreateDirectory(AppDomain.CurrentDomain.BaseDirectory & "mods\" & mods_list.SelectedItem & "_clone")
             My.Computer.FileSystem.CopyDirectory(AppDomain.CurrentDomain.BaseDirectory & "mods\" & mods_list.SelectedItem, AppDomain.CurrentDomain.BaseDirectory & "mods\" & mods_list.SelectedItem & "_clone")
-            mods_list.Items.Add(mods_list.SelectedItem & "_clone")
+            If mods_list.FindStringExact(mods_list.SelectedItem & "_clone") = -1 Then mods_list.Items.Add(mods_list.SelectedItem & "_clone")
             Me.Cursor = Cursors.Arrow
             MsgBox("Cloning completed!")
         End If

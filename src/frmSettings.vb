@@ -123,7 +123,7 @@ Partial Friend Class frmSettings
     End Sub
     Sub AggiungiClick(ByVal sender As System.Object, ByVal e As System.EventArgs)
         'max. n force deployables indicator
-        If odb.Items.Count < max_truppe.Tag Then
+        If max_truppe.Tag Is Nothing OrElse odb.Items.Count < max_truppe.Tag Then
             If nazioni.SelectedIndex > -1 Then
                 If regioni.SelectedIndex > -1 Then
                     If reparto.SelectedIndex > -1 Then
@@ -163,12 +163,12 @@ Partial Friend Class frmSettings
         If odb.SelectedIndex > -1 Then
             If MessageBox.Show("Remove Force from deployment." + Chr(13) + _
             "Order confirmed, Sir?", "HQ - Deployment service", MessageBoxButtons.YesNo) = DialogResult.Yes Then
-                ' The node is found by the entry text, so the entry must already be saved to the
-                ' tree. The list item is removed only after the tree node.
-                dislocamenti.Nodes(fazione.Text). _
-                Nodes.Item(nazioni.SelectedItem). _
-                Nodes.Item(regioni.SelectedItem). _
-                Nodes.Item(odb.SelectedItem).Remove()
+                ' The node is found by the entry text; an entry not saved to the tree yet has none.
+                ' The list item is removed only after the tree node.
+                dislocamenti.Nodes(fazione.Text)?. _
+                Nodes.Item(nazioni.SelectedItem)?. _
+                Nodes.Item(regioni.SelectedItem)?. _
+                Nodes.Item(odb.SelectedItem)?.Remove()
                 odb.Items.RemoveAt(odb.SelectedIndex)
             End If
         End If
@@ -187,16 +187,19 @@ Partial Friend Class frmSettings
         frm.portrait.Visible = True
         frm.allinea.Visible = True
         frm.ShowDialog()
+        frm.Dispose()
     End Sub
     Sub SquadsClick(ByVal sender As System.Object, ByVal e As System.EventArgs)
         Dim frm As New mow.Logistic
         frm.logistica.Text = " Squads Management "
         frm.allinea.Text = "Squads"
         frm.ShowDialog()
+        frm.Dispose()
     End Sub
     Sub VehiclesClick(ByVal sender As System.Object, ByVal e As System.EventArgs)
         Dim frm As New mow.Logistic
         frm.logistica.Text = " Vehicles Management "
         frm.ShowDialog()
+        frm.Dispose()
     End Sub
 End Class

@@ -8,6 +8,11 @@ Public Class RulesTests
     End Sub
 
     <Fact>
+    Public Sub ADecimalIsReadWithADotOrAComma()
+        Assert.Equal(New Single() {1.5F, 1.5F, 1500.0F}, {Local.StringToFloat("1.5"), Local.StringToFloat("1,5"), Local.StringToFloat("1500")})
+    End Sub
+
+    <Fact>
     Public Sub AnEntityKeepsTheDayOfItsServiceDates()
         Dim file As String = Path.GetTempFileName()
         System.IO.File.WriteAllText(file, "<vehicles><vehicle id=""3441t34""><type>t34</type><startdate><year>1941</year><month>6</month><day>22</day></startdate></vehicle></vehicles>")

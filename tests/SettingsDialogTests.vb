@@ -41,6 +41,53 @@ Public Class SettingsDialogTests
     End Sub
 
     <Fact>
+    Public Sub ScanEditReadsSpaceSeparatedSetsPlaceholderNamesCrewExtensionsAndTrucksOfItsOwn()
+        Dim game As String = VanillaGame()
+        Dim red As String = game & "/mods/red_front/resource/"
+        Dim backup As String = game & "/red_front_backup"
+        Process.Start("cp", "-r " & game & "/mods/red_front " & backup).WaitForExit()
+        Dim prebuilt As String = Bin & "-vehicle/tank_heavy/is2.def"
+        Try
+            ' the documented layout, with spaces; a gun towed by a truck that truckers.xml lacks
+            File.WriteAllText(red & "set/multiplayer/units/vehicles.set", File.ReadAllText(red & "set/multiplayer/units/vehicles.set").Replace(vbTab, " ").Replace("c1(zis5)", "c1(gaz)"))
+            Directory.CreateDirectory(red & "entity/-vehicle/car/gaz")
+            File.WriteAllText(red & "entity/-vehicle/car/gaz/gaz.def", "{entity ""gaz""}" & vbLf)
+            File.AppendAllText(red & "set/multiplayer/units/squads.set", "{squad name(%unnamed) c1(sergeant:1) }" & vbLf)
+            File.WriteAllText(red & "entity/-vehicle/tank_medium/pz4/pz4.def", "{extension ""crew.ext""}" & vbLf)
+            File.WriteAllText(red & "entity/-vehicle/tank_medium/pz4/crew.ext", "{crew_human place(driver)}" & vbLf & "{crew_human place(gunner)}" & vbLf & "}" & vbLf)
+            Directory.CreateDirectory(Path.GetDirectoryName(prebuilt))
+            File.WriteAllText(prebuilt, "driver,sergeant" & vbLf)
+            ScanRedFront().Dispose()
+        Finally
+            File.Delete(prebuilt)
+            Directory.Delete(game & "/mods/red_front", True)
+            Process.Start("mv", backup & " " & game & "/mods/red_front").WaitForExit()
+        End Try
+        Dim vehicles As New XmlDocument
+        vehicles.Load(Bin & "mods/red_front/Vehicles.xml")
+        Assert.NotNull(vehicles.SelectSingleNode("//vehicle[@id='3441t34']"))
+        Assert.Equal("gaz", vehicles.SelectSingleNode("//vehicle[type='zis3']/truck").InnerText)
+        Assert.NotNull(vehicles.SelectSingleNode("//vehicle[type='gaz']"))
+        Assert.Equal("mp/ger/tankman", vehicles.SelectSingleNode("//vehicle[type='pz4']/gunner").InnerText)
+        Assert.Equal("mp/rus/sergeant", vehicles.SelectSingleNode("//vehicle[type='is2']/driver").InnerText)
+        Assert.True(File.ReadAllText(Bin & "mods/red_front/Squads.xml").Contains("40439grenadier"))
+    End Sub
+
+    <Fact>
+    Public Sub RecreatingTheDefaultModRebuildsItWhenTheProgramsCopyIsGone()
+        Dim game As String = VanillaGame()
+        Directory.Delete(Bin & "mods/vanilla_mod_for_SPC", True)
+        Using settings As New frmSettings
+            settings.txtFolderFow.Text = game
+            Using New DialogAnswerer(DialogResult.Yes)
+                settings.BtnFolderFowClick(settings, EventArgs.Empty)
+            End Using
+        End Using
+        Assert.True(File.Exists(Bin & "mods/vanilla_mod_for_SPC/Squads.xml"))
+        Assert.True(File.Exists(game & "/mods/vanilla_mod_for_SPC/mod.info"))
+    End Sub
+
+    <Fact>
     Public Sub ChoosingAModJustAddedReloadsTheMainWindowsModAndMaps()
         Dim game As String = VanillaGame()
         Dim texts As String = game & "/mods/vanilla_mod_for_SPC/localization/"
