@@ -21,7 +21,7 @@ Class Map
     Private _category As Integer
     Private _season As Integer
     Private _region As Integer
-    Private _zones(1) As Zone
+    Private _zones(3) As Zone
     Private _objectives As New ArrayList
 
     Public _plan As String
@@ -104,7 +104,7 @@ Class Map
     End Function
     Public Function getZone(ByVal Side As Integer) As Zone
         ' The Try swallows an out-of-range index, so an edge with no zone slot returns Nothing and
-        ' callers fall back to line sampling. The default array has slots 0 and 1.
+        ' callers fall back to line sampling. The array has a slot for each of the four edges.
         If Zones IsNot Nothing Then
             Try
                 Return _zones(Side)

@@ -22,6 +22,17 @@ Public Class RulesTests
     End Sub
 
     <Fact>
+    Public Sub AMapKeepsAZoneForEachOfItsFourEdges()
+        Dim file As String = Path.GetTempFileName()
+        System.IO.File.WriteAllText(file, "<maps><map><plan>steppe</plan><zones><zone>0 0 100 2000</zone><zone>0 0 2000 100</zone><zone>1900 0 2000 2000</zone><zone>0 1900 2000 2000</zone></zones></map></maps>")
+        Dim catalogue As New FileHandlerXML(file)
+        catalogue.ReadXML()
+        Dim manager As New MapManager(Nothing, "\map", "", "")
+        catalogue.ReadMaps(manager)
+        Assert.Equal(1900.0F, CType(manager._maps(0), Map).getZone(3).Y1)
+    End Sub
+
+    <Fact>
     Public Sub UnitsEnteringAlongAnEdgeAreSpreadAlongIt()
         Dim map As New Map(New Random(1), "x\map", "", "")
         For Each bound As Integer In {0, 1, 2, 3}
