@@ -12,8 +12,23 @@ Public Class SettingsDialogTests
         dialog.Close()
     End Sub
 
-    ''' <summary>The settings dialog on the default mod's game, after Scan\Edit answered Yes throughout.</summary>
-    Private Shared Function ScanRedFront() As frmSettings
+    ''' <summary>Picks a file in Mono's file dialog as a user typing its whole path.</summary>
+    Private Shared Sub PickFile(ByVal dialog As Form, ByVal file As String)
+        Dim controls As New List(Of Control)
+        Dim pending As New Queue(Of Control)({dialog})
+        Do While pending.Count > 0
+            Dim c As Control = pending.Dequeue()
+            controls.Add(c)
+            For Each child As Control In c.Controls
+                pending.Enqueue(child)
+            Next
+        Loop
+        controls.OfType(Of ComboBox).First(Function(box) box.DropDownStyle = ComboBoxStyle.DropDown).Text = file
+        controls.OfType(Of Button).First(Function(b) b.Text.Replace("&", "") = "Open").PerformClick()
+    End Sub
+
+    ''' <summary>The settings dialog on the default mod's game, after Scan\Edit answered Yes throughout (and picked squads, if given, in the file dialog).</summary>
+    Private Shared Function ScanRedFront(Optional ByVal squads As String = Nothing) As frmSettings
         Dim form As MainForm = StartMainForm()
         For Each other As String In Directory.GetDirectories(Bin & "mods").Where(Function(d) Not d.EndsWith("vanilla_mod_for_SPC"))
             Directory.Delete(other, True)
@@ -21,7 +36,7 @@ Public Class SettingsDialogTests
         Dim settings As New frmSettings
         settings.txtFolderFow.Text = _mowfolder
         settings.FrmSettingsShown(settings, EventArgs.Empty)
-        Using New DialogAnswerer(DialogResult.Yes, AddressOf ConfirmMaps)
+        Using New DialogAnswerer(DialogResult.Yes, Sub(dialog) If dialog.GetType().Name = "DialogForm" Then PickFile(dialog, squads) Else ConfirmMaps(dialog))
             settings.Scan_modsClick(settings, EventArgs.Empty)
         End Using
         Return settings
@@ -57,7 +72,8 @@ Public Class SettingsDialogTests
             File.WriteAllText(red & "entity/-vehicle/tank_medium/pz4/crew.ext", "{crew_human place(driver)}" & vbLf & "{crew_human place(gunner)}" & vbLf & "}" & vbLf)
             Directory.CreateDirectory(Path.GetDirectoryName(prebuilt))
             File.WriteAllText(prebuilt, "driver,sergeant" & vbLf)
-            ScanRedFront().Dispose()
+            File.Move(red & "set/multiplayer/units/squads.set", game & "/my_squads.set") ' picked in the file dialog
+            ScanRedFront(game & "/my_squads.set").Dispose()
         Finally
             File.Delete(prebuilt)
             Directory.Delete(game & "/mods/red_front", True)
