@@ -29,12 +29,12 @@ Friend Class AddZipNewMap
 
             ' Clearing map_mod keeps leftovers from a previous run out of the new archive. Its
             ' map\multi folder is always there, so the archive always lists the "map/multi/" folder
-            ' entry that ExtractFolder looks for before the maps.
+            ' entry that ExtractMaps looks for before the maps.
             If IO.Directory.Exists(_mowfolder & "\map_mod") Then _
                 IO.Directory.Delete(_mowfolder & "\map_mod", True)
             IO.Directory.CreateDirectory(_mowfolder & "\map_mod\map\multi")
 
-            If IO.File.Exists(_mowfolder & "\map_mod.pak") Then ExtractFolder((_mowfolder & "\map_mod.pak"), (_mowfolder & "\map_mod\"))
+            If IO.File.Exists(_mowfolder & "\map_mod.pak") Then ExtractMaps(_mowfolder & "\map_mod.pak", _mowfolder & "\map_mod\")
 
             ' Opening this stream truncates map_mod.pak, so the old archive must be unpacked into
             ' map_mod first or the maps already in it are lost.
@@ -43,7 +43,7 @@ Friend Class AddZipNewMap
             Try
                 di = New IO.DirectoryInfo(sPath)
                 dipak = New IO.DirectoryInfo(_mowfolder & "\map_mod")
-                ZipOldDirectory(fos, zos, dipak, (_mowfolder & "\map_mod"))
+                ZipOldDirectory(fos, zos, dipak, _mowfolder & "\map_mod")
 
                 Me.Cursor = Cursors.Arrow
                 Dim p As String = sPath.Substring(sPath.LastIndexOf("\") + 1)
@@ -132,42 +132,36 @@ Friend Class AddZipNewMap
 
     End Sub
 
-    Public Shared Sub CopyStream(ByVal src As java.io.FileInputStream, ByVal dest As java.util.zip.ZipOutputStream)
-        ' The casts select the InputStream/OutputStream overload. Called with the original types,
-        ' this call would resolve to this same method and recurse without end.
-        CopyStream(CType(src, java.io.InputStream), CType(dest, java.io.OutputStream))
-    End Sub
-
-    Public Shared Sub ExtractFolder(ByVal filename As String, ByVal outputfolder As String)
+    Public Shared Sub ExtractMaps(ByVal filename As String, ByVal outputfolder As String)
         Dim zf As New java.util.zip.ZipFile(filename)
         Dim ents As java.util.Enumeration = zf.entries
         While ents.hasMoreElements
-            Dim L As java.util.zip.ZipEntry = ents.nextElement
-            Dim s As String = L.getName
+            Dim entry As java.util.zip.ZipEntry = ents.nextElement
+            Dim s As String = entry.getName
             ' Nothing is extracted until a map/multi/ or map/single/ folder entry appears. The
             ' inner loop then consumes every remaining entry, so this relies on the archive
             ' listing that folder before its contents.
             If s.EndsWith("map/multi/") Or s.EndsWith("map/single/") Then
                 While ents.hasMoreElements
-                    L = ents.nextElement
-                    s = L.getName
+                    entry = ents.nextElement
+                    s = entry.getName
                     If (s.Contains("map/multi/") Or s.Contains("map/single/")) AndAlso Not HasParentSegment(s) Then
                         If s.EndsWith("/map") Or s.EndsWith("dds") Or s.EndsWith("grs") Or s.EndsWith("net") _
-                                        Or s.EndsWith("ply") Or s.EndsWith("jpg") Or s.EndsWith("mi") Or L.isDirectory Then
+                                        Or s.EndsWith("ply") Or s.EndsWith("jpg") Or s.EndsWith("mi") Or entry.isDirectory Then
                             Dim f As String = s.Replace("/", "\")
-                            If L.isDirectory Then
+                            If entry.isDirectory Then
                                 ' Single-player folders are not created because their files are
                                 ' moved under multi below.
                                 If Not f.Contains("\single\") Then _
                                     IO.Directory.CreateDirectory(outputfolder & f.Substring(0, f.LastIndexOf("\")))
                             Else
                                 If f.Contains("\single\") Then 'convert "single" to "multi"
-                                    Dim temp, temp2 As String
-                                    temp = f.Substring(f.LastIndexOf("\"))
-                                    temp2 = f.Substring(0, f.LastIndexOf("\"))
+                                    Dim filepart, folderpart As String
+                                    filepart = f.Substring(f.LastIndexOf("\"))
+                                    folderpart = f.Substring(0, f.LastIndexOf("\"))
                                     ' Single-player files are filed as multiplayer, e.g.
                                     ' "map\single\Dunes\map" becomes "map\multi\Dunes\map".
-                                    f = "map\multi" & temp2.Substring(temp2.LastIndexOf("\")) & temp
+                                    f = "map\multi" & folderpart.Substring(folderpart.LastIndexOf("\")) & filepart
                                 End If
                                 If Not IO.Directory.Exists(outputfolder & f.Substring(0, f.LastIndexOf("\"))) Then _
                                     IO.Directory.CreateDirectory(outputfolder & f.Substring(0, f.LastIndexOf("\")))
@@ -181,16 +175,16 @@ Friend Class AddZipNewMap
         zf.close()
     End Sub
 
-    Public Shared Sub ExtractFolder2(ByVal filename As String, ByVal outputfolder As String)
+    Public Shared Sub ExtractUnitSets(ByVal filename As String, ByVal outputfolder As String)
         Dim zf As New java.util.zip.ZipFile(filename)
         Dim ents As java.util.Enumeration = zf.entries
         While ents.hasMoreElements
-            Dim L As java.util.zip.ZipEntry = ents.nextElement
-            Dim s As String = L.getName
+            Dim entry As java.util.zip.ZipEntry = ents.nextElement
+            Dim s As String = entry.getName
             If s.EndsWith("set/multiplayer/units/") Then
                 While ents.hasMoreElements
-                    L = ents.nextElement
-                    s = L.getName
+                    entry = ents.nextElement
+                    s = entry.getName
                     If s.Contains("vehicles.set") Or s.Contains("squads.set") Then
                         Dim f As String = s.Replace("/", "\")
                         ' No folders are created here, so the destination folders must already
@@ -202,28 +196,25 @@ Friend Class AddZipNewMap
         End While
         zf.close()
     End Sub
-    Public Shared Sub ExtractFolder22(ByVal filename As String, ByVal outputfolder As String)
+    Public Shared Sub ExtractBreeds(ByVal filename As String, ByVal outputfolder As String)
         Dim zf As New java.util.zip.ZipFile(filename)
         Dim ents As java.util.Enumeration = zf.entries
         While ents.hasMoreElements
-            Dim L As java.util.zip.ZipEntry = ents.nextElement
-            Dim s As String = L.getName
+            Dim entry As java.util.zip.ZipEntry = ents.nextElement
+            Dim s As String = entry.getName
             ' Only entries after the first set/breed/mp/ entry are considered, and that entry
             ' itself is not extracted.
             If s.Contains("set/breed/mp/") Then
                 While ents.hasMoreElements
-                    L = ents.nextElement
-                    s = L.getName
+                    entry = ents.nextElement
+                    s = entry.getName
                     Dim f As String = s.Replace("/", "\")
-                    If L.isDirectory And s.Contains("set/breed/mp/") And Not HasParentSegment(s) Then
+                    If entry.isDirectory And s.Contains("set/breed/mp/") And Not HasParentSegment(s) Then
                         ' Directory entries create only the eng, usa, rus and ger folders. The
                         ' folders for other files are created below.
                         If f.Contains("\eng\") Or f.Contains("\usa\") Or f.Contains("\rus\") Or f.Contains("\ger\") Then _
                             IO.Directory.CreateDirectory(outputfolder & f.Substring(0, f.LastIndexOf("\")))
                     ElseIf s.Contains("set/breed/mp/") And Not HasParentSegment(s) Then
-                        Dim noname, temp As String
-                        noname = f.Substring(f.LastIndexOf("\"))
-                        temp = f.Substring(0, f.LastIndexOf("\"))
                         If Not IO.Directory.Exists(outputfolder & f.Substring(0, f.LastIndexOf("\"))) Then _
                             IO.Directory.CreateDirectory(outputfolder & f.Substring(0, f.LastIndexOf("\")))
                         ExtractFile(zf, s, outputfolder & f)
@@ -233,12 +224,12 @@ Friend Class AddZipNewMap
         End While
         zf.close()
     End Sub
-    Public Shared Sub ExtractFolder3(ByVal filename As String, ByVal outputfolder As String)
+    Public Shared Sub ExtractDescription(ByVal filename As String, ByVal outputfolder As String)
         Dim zf As New java.util.zip.ZipFile(filename)
         Dim ents As java.util.Enumeration = zf.entries
         While ents.hasMoreElements
-            Dim L As java.util.zip.ZipEntry = ents.nextElement
-            Dim s As String = L.getName
+            Dim entry As java.util.zip.ZipEntry = ents.nextElement
+            Dim s As String = entry.getName
             If s.EndsWith("desc.lng") Then
                 Dim f As String = s.Replace("/", "\")
                 ExtractFile(zf, s, outputfolder & f)
@@ -249,18 +240,18 @@ Friend Class AddZipNewMap
         zf.close()
     End Sub
 
-    Public Shared Sub ExtractFolder4(ByVal filename As String, ByVal outputfolder As String)
+    Public Shared Sub ExtractVehicleDefinitions(ByVal filename As String, ByVal outputfolder As String)
         Dim zf As New java.util.zip.ZipFile(filename)
         Dim ents As java.util.Enumeration = zf.entries
         While ents.hasMoreElements
-            Dim L As java.util.zip.ZipEntry = ents.nextElement
-            Dim s As String = L.getName
+            Dim entry As java.util.zip.ZipEntry = ents.nextElement
+            Dim s As String = entry.getName
             ' Takes .def files and folders whose path contains "-vehicle", wherever they appear in
             ' the archive.
             If s.Contains("-vehicle") Then
-                If (s.EndsWith(".def") Or L.isDirectory) AndAlso Not HasParentSegment(s) Then
+                If (s.EndsWith(".def") Or entry.isDirectory) AndAlso Not HasParentSegment(s) Then
                     Dim f As String = s.Replace("/", "\")
-                    If L.isDirectory Then
+                    If entry.isDirectory Then
                         IO.Directory.CreateDirectory(outputfolder & f.Substring(0, f.LastIndexOf("\")))
                     Else
                         If Not IO.Directory.Exists(outputfolder & f.Substring(0, f.LastIndexOf("\"))) Then _
@@ -275,21 +266,21 @@ Friend Class AddZipNewMap
 
 
     Public Shared Sub ExtractFile(ByVal file As java.util.zip.ZipFile, ByVal source As String, ByVal destination As String)
-        Dim li As java.util.zip.ZipEntry = file.getEntry(source)
+        Dim entry As java.util.zip.ZipEntry = file.getEntry(source)
         ' A missing entry or a name containing a ".." segment writes nothing.
-        If Not li Is Nothing AndAlso Not HasParentSegment(source) Then
+        If Not entry Is Nothing AndAlso Not HasParentSegment(source) Then
             ' Both streams are closed in Finally even when the copy throws. An existing
             ' destination file is overwritten.
-            Dim s As java.io.InputStream = file.getInputStream(li)
+            Dim input As java.io.InputStream = file.getInputStream(entry)
             Try
-                Dim t As New java.io.FileOutputStream(destination)
+                Dim output As New java.io.FileOutputStream(destination)
                 Try
-                    CopyStream(s, t)
+                    CopyStream(input, output)
                 Finally
-                    t.close()
+                    output.close()
                 End Try
             Finally
-                s.close()
+                input.close()
             End Try
         End If
     End Sub
@@ -317,44 +308,44 @@ Friend Class AddZipNewMap
     Private Sub add_info_map(ByVal SRootDir As String)
         Dim nameparent As XmlNode = Nothing
         Dim nodeParent As XmlNode
-        Dim chc As String = ""
+        Dim category As String = ""
         Dim nodecat As XmlNode
-        Dim str As System.IO.TextReader
-        Dim ar, ar2 As ArrayList
+        Dim reader As System.IO.TextReader
+        Dim coordinates, objectives As ArrayList
         Dim nodevisit As XmlNode
         Dim nodemapfile As XmlNode
         Dim nodeplan As XmlNode
         Dim line As String
         Dim nodereg As XmlNode
-        Dim nodeassoc As XmlNode
+        Dim nodeseason As XmlNode
         Dim nodesource As XmlNode
 
 
-        Dim chc2 As String = ""
-        Dim chc3 As String = ""
+        Dim region As String = ""
+        Dim season As String = ""
         Me.Cursor = Cursors.Arrow
 
         ' The prompts repeat until all three numbers are in range. An empty answer, which InputBox
         ' returns on Cancel, aborts and clears miss so the caller stops packing this folder.
         While True
-            chc = InputBox("1 for Beach" & Chr(13) & _
+            category = InputBox("1 for Beach" & Chr(13) & _
                        "2 for River\lake" & Chr(13) & _
                        "3 for Urban" & Chr(13) & _
                        "4 for Rural" & Chr(13) & _
                        "5 for Desert" & Chr(13), "Insert Category number for " & _
                        SRootDir.Substring(SRootDir.LastIndexOf("\") + 1) & " MAP")
-            chc2 = InputBox("1 for Western Front" & Chr(13) & _
+            region = InputBox("1 for Western Front" & Chr(13) & _
                     "2 for Eastern Front" & Chr(13) & _
                     "3 for North Africa Theater" & Chr(13), "Insert Region number for " & _
                     SRootDir.Substring(SRootDir.LastIndexOf("\") + 1) & " MAP")
-            chc3 = InputBox("1 for Winter" & Chr(13) & _
+            season = InputBox("1 for Winter" & Chr(13) & _
                     "2 for Spring" & Chr(13) & _
                     "3 for Summer" & Chr(13) & _
                     "4 for Autumn" & Chr(13), "Insert Season number for " & _
                     SRootDir.Substring(SRootDir.LastIndexOf("\") + 1) & " MAP")
-            If chc <> "" And chc2 <> "" And chc3 <> "" Then
+            If category <> "" And region <> "" And season <> "" Then
                 ' Non-numeric input shows the message too, before any conversion to a number.
-                If Not (IsNumeric(chc) And IsNumeric(chc2) And IsNumeric(chc3)) OrElse ((chc < 1 Or chc > 5) Or (chc2 < 1 Or chc2 > 3) Or (chc3 < 1 Or chc3 > 4)) Then
+                If Not (IsNumeric(category) And IsNumeric(region) And IsNumeric(season)) OrElse ((category < 1 Or category > 5) Or (region < 1 Or region > 3) Or (season < 1 Or season > 4)) Then
                     MessageBox.Show("Error Value!")
                 Else
                     Exit While
@@ -371,45 +362,46 @@ Friend Class AddZipNewMap
         My.Application.DoEvents()
         Me.Cursor = Cursors.WaitCursor
 
-        ar = New ArrayList
-        ar2 = New ArrayList
-        str = New IO.StreamReader(SRootDir & "\map")
-        line = str.ReadLine
+        coordinates = New ArrayList
+        objectives = New ArrayList
+        reader = New IO.StreamReader(SRootDir & "\map")
+        line = reader.ReadLine
         While Not line Is Nothing
             ' The text after "world " up to "}" is split on spaces, e.g. "{world 0 0 512 512}"
             ' yields bounds 0, 0, 512, 512. Only the first such line is used.
             If line.Contains("{world") Then
                 line = line.Substring(line.IndexOf("world") + 6)
                 line = line.Substring(0, line.IndexOf("}"))
-                Dim s2() As String
-                Dim s3 As String
-                s2 = line.Split(" ")
-                For Each s3 In s2
-                    ar.Add(s3)
+                Dim values() As String
+                Dim value As String
+                values = line.Split(" ")
+                For Each value In values
+                    coordinates.Add(value)
                 Next
                 Exit While
             End If
-            line = str.ReadLine
+            line = reader.ReadLine
         End While
-        str.Close()
+        reader.Close()
 
 
-        str = New IO.StreamReader(SRootDir & "\0.mi")
-        line = str.ReadLine
+        reader = New IO.StreamReader(SRootDir & "\0.mi")
+        line = reader.ReadLine
         While Not line Is Nothing
-            ' The zone position is expected on the next line and its Name on the one after. ar2
-            ' always receives a position/name pair, which the step-2 objectives loop depends on.
+            ' The zone position is expected on the next line and its Name on the one after.
+            ' objectives always receives a position/name pair, which the step-2 objectives loop
+            ' depends on.
             If line.Contains("{zone") Then
-                line = str.ReadLine
+                line = reader.ReadLine
                 line = line.Substring(line.IndexOf("position") + 9)
                 line = line.Substring(0, line.IndexOf("}"))
-                ar2.Add(line)
+                objectives.Add(line)
 
-                line = str.ReadLine
+                line = reader.ReadLine
                 ' Offset 6 skips the text 'Name "' and the cut stops at the closing quote.
                 line = line.Substring(line.IndexOf("Name") + 6)
                 line = line.Substring(0, line.IndexOf(Chr(34)))
-                ar2.Add(line)
+                objectives.Add(line)
             End If
 
             If line.Contains("{waypoints") Then
@@ -418,30 +410,30 @@ Friend Class AddZipNewMap
                 ' differently laid out block makes ReadLine return Nothing and the Substring calls
                 ' throw.
                 For ii As Integer = 1 To 4 Step 1
-                    line = str.ReadLine
-                    line = str.ReadLine
+                    line = reader.ReadLine
+                    line = reader.ReadLine
                     line = line.Substring(line.IndexOf("position") + 9)
                     puntistart = line.Substring(0, line.LastIndexOf(" "))
 
-                    line = str.ReadLine
-                    line = str.ReadLine
-                    line = str.ReadLine
+                    line = reader.ReadLine
+                    line = reader.ReadLine
+                    line = reader.ReadLine
                     ' Offset 8 keeps the space before the end coordinates, which separates them
                     ' from the start point, e.g. "position 10 20 0}" and "position 30 40 0}" give
                     ' "10 20" & " 30 40" = "10 20 30 40".
                     line = line.Substring(line.IndexOf("position") + 8)
                     line = line.Substring(0, line.LastIndexOf(" "))
 
-                    ar.Add(puntistart & line)
-                    line = str.ReadLine
+                    coordinates.Add(puntistart & line)
+                    line = reader.ReadLine
                 Next ii
             End If
 
 
 
-            line = str.ReadLine
+            line = reader.ReadLine
         End While
-        str.Close()
+        reader.Close()
 
         ' With no resolver, external DTDs and entities referenced by Maps.xml are not fetched.
         _xmldoc.XmlResolver = Nothing
@@ -454,11 +446,11 @@ Friend Class AddZipNewMap
         nodevisit = _xmldoc.CreateElement("bounds")
         nodeParent.AppendChild(nodevisit)
 
-        ' ar(0) to ar(3) come from the world line and ar(4) to ar(7) from the waypoints. Fewer
-        ' entries throw here or in the zones loop.
+        ' coordinates(0) to coordinates(3) come from the world line and coordinates(4) to
+        ' coordinates(7) from the waypoints. Fewer entries throw here or in the zones loop.
         For ii As Integer = 0 To 3 Step 1
             Dim nodefigli As XmlNode = _xmldoc.CreateElement("bound")
-            nodefigli.InnerText = ar(ii)
+            nodefigli.InnerText = coordinates(ii)
             nodevisit.AppendChild(nodefigli)
         Next ii
 
@@ -478,38 +470,38 @@ Friend Class AddZipNewMap
         nodeParent.AppendChild(nodesource)
 
         nodecat = _xmldoc.CreateElement("category")
-        nodecat.InnerText = chc
+        nodecat.InnerText = category
         nodeParent.AppendChild(nodecat)
 
         nodereg = _xmldoc.CreateElement("region")
-        nodereg.InnerText = chc2
+        nodereg.InnerText = region
         nodeParent.AppendChild(nodereg)
 
 
-        nodeassoc = _xmldoc.CreateElement("season")
-        nodeassoc.InnerText = chc3
-        nodeParent.AppendChild(nodeassoc)
+        nodeseason = _xmldoc.CreateElement("season")
+        nodeseason.InnerText = season
+        nodeParent.AppendChild(nodeseason)
 
 
         nodevisit = _xmldoc.CreateElement("zones")
         nodeParent.AppendChild(nodevisit)
         For ii As Integer = 4 To 7 Step 1
             Dim nodefigli As XmlNode = _xmldoc.CreateElement("zone")
-            nodefigli.InnerText = ar(ii)
+            nodefigli.InnerText = coordinates(ii)
             nodevisit.AppendChild(nodefigli)
         Next ii
 
         nodevisit = _xmldoc.CreateElement("objectives")
         nodeParent.AppendChild(nodevisit)
 
-        For ii As Integer = 0 To ar2.Count - 1 Step 2
+        For ii As Integer = 0 To objectives.Count - 1 Step 2
             Dim nodefigli As XmlNode = _xmldoc.CreateElement("objective")
 
             Dim attributo As XmlAttribute = _xmldoc.CreateAttribute("desc")
-            attributo.Value = ar2(ii + 1)
+            attributo.Value = objectives(ii + 1)
             nodefigli.Attributes.Append(attributo)
 
-            nodefigli.InnerText = ar2(ii)
+            nodefigli.InnerText = objectives(ii)
             nodevisit.AppendChild(nodefigli)
         Next ii
         _xmldoc.Save("Maps.xml")

@@ -34,7 +34,7 @@ Friend Class FileHandlerPak
         zipfile.close()
     End Sub
 
-    Public Shared Function ExtractFolder(ByVal map As Map, ByVal filename As String, ByVal outputfolder As String) As String
+    Public Shared Function ExtractRandomMap(ByVal map As Map, ByVal filename As String, ByVal outputfolder As String) As String
         Dim maplist As New ArrayList
         Dim s As String
         Dim zipfile As New java.util.zip.ZipFile(filename)
@@ -42,9 +42,9 @@ Friend Class FileHandlerPak
 
         Do While e.hasMoreElements()
             Dim element As java.util.zip.ZipEntry = CType(e.nextElement(), java.util.zip.ZipEntry)
-            Dim s1 As String = element.getName()
-            If s1.EndsWith("/map") Then
-                maplist.Add(s1)
+            Dim name As String = element.getName()
+            If name.EndsWith("/map") Then
+                maplist.Add(name)
             End If
         Loop
 
@@ -53,7 +53,6 @@ Friend Class FileHandlerPak
         Dim i As Integer = map.rand.Next(maplist.Count)
 
         s = maplist.Item(i).ToString
-        Dim m As String = s.Substring(0, s.Length - 4)
 
         ' The .grs, .net and .ply entries share the map entry's name plus a suffix, and ones
         ' absent from the archive are skipped. The function returns the archive path of the chosen
@@ -82,9 +81,9 @@ Friend Class FileHandlerPak
     ''' close it themselves.
     ''' </summary>
     Public Shared Sub ExtractFile(ByVal file As java.util.zip.ZipFile, ByVal source As String, ByVal destination As String)
-        Dim i As java.util.zip.ZipEntry = file.getEntry(source)
-        If i IsNot Nothing Then
-            Dim inputstream As java.io.InputStream = file.getInputStream(i)
+        Dim entry As java.util.zip.ZipEntry = file.getEntry(source)
+        If entry IsNot Nothing Then
+            Dim inputstream As java.io.InputStream = file.getInputStream(entry)
             Try
                 Dim fout As New java.io.FileOutputStream(destination)
                 Try
@@ -103,7 +102,6 @@ Friend Class FileHandlerPak
 
         Do While e.hasMoreElements()
             Dim element As java.util.zip.ZipEntry = CType(e.nextElement(), java.util.zip.ZipEntry)
-            Dim path As String = file.getName()
             If element.getName() = source Then
                 Dim inputstream As java.io.InputStream = file.getInputStream(element)
                 Try

@@ -102,24 +102,24 @@ Partial Friend Class frmSettings
 		System.Windows.Forms.Application.DoEvents()
 		
 		'estrazione mappe per il runtime
-		AddZipNewMap.ExtractFolder(_mowfolder & "\resource\game.pak", _mowfolder & "\mods\vanilla_mod_for_SPC\resource\")
+		AddZipNewMap.ExtractMaps(_mowfolder & "\resource\game.pak", _mowfolder & "\mods\vanilla_mod_for_SPC\resource\")
 		
 		'estrazione file extra per editor
 		System.IO.Directory.CreateDirectory(_mowfolder & "\mods\vanilla_mod_for_SPC\resource\set\multiplayer\units")
-		AddZipNewMap.ExtractFolder2(_mowfolder & "\resource\game.pak", _mowfolder & "\mods\vanilla_mod_for_SPC\resource\")
+		AddZipNewMap.ExtractUnitSets(_mowfolder & "\resource\game.pak", _mowfolder & "\mods\vanilla_mod_for_SPC\resource\")
 		
 		'estrazione file extra per editor
 		System.IO.Directory.CreateDirectory(_mowfolder & "\mods\vanilla_mod_for_SPC\resource\set\breed\mp")
-		AddZipNewMap.ExtractFolder22(_mowfolder & "\resource\game.pak", _mowfolder & "\mods\vanilla_mod_for_SPC\resource\")
+		AddZipNewMap.ExtractBreeds(_mowfolder & "\resource\game.pak", _mowfolder & "\mods\vanilla_mod_for_SPC\resource\")
 		
 		'Estrazione file critici runtime
-		AddZipNewMap.ExtractFolder3(_mowfolder & "\localization.pak", _mowfolder & "\mods\vanilla_mod_for_SPC\localization\")
+		AddZipNewMap.ExtractDescription(_mowfolder & "\localization.pak", _mowfolder & "\mods\vanilla_mod_for_SPC\localization\")
 		
 		Text = "Single Player Creator - Entities extraction..."
 		System.Windows.Forms.Application.DoEvents()
 		
 		'Estrazione file critici runtime
-		AddZipNewMap.ExtractFolder4(_mowfolder & "\resource\entity\e1.pak", _mowfolder & "\mods\vanilla_mod_for_SPC\resource\entity\")
+		AddZipNewMap.ExtractVehicleDefinitions(_mowfolder & "\resource\entity\e1.pak", _mowfolder & "\mods\vanilla_mod_for_SPC\resource\entity\")
 		
 		Text = "Single Player Creator - Patches addition..."
 		System.Windows.Forms.Application.DoEvents()
@@ -136,15 +136,15 @@ Partial Friend Class frmSettings
 		retVal = dir.GetFiles("*.pat")
 		For Each sFile In retVal
 			
-			AddZipNewMap.ExtractFolder(sFile.DirectoryName & "\" & sFile.Name, _mowfolder & "\mods\vanilla_mod_for_SPC\resource\")
-			AddZipNewMap.ExtractFolder2(sFile.DirectoryName & "\" & sFile.Name, _mowfolder & "\mods\vanilla_mod_for_SPC\resource\")
-			AddZipNewMap.ExtractFolder22(sFile.DirectoryName & "\" & sFile.Name, _mowfolder & "\mods\vanilla_mod_for_SPC\resource\")
-			AddZipNewMap.ExtractFolder4(sFile.DirectoryName & "\" & sFile.Name, _mowfolder & "\mods\vanilla_mod_for_SPC\resource\")
+			AddZipNewMap.ExtractMaps(sFile.DirectoryName & "\" & sFile.Name, _mowfolder & "\mods\vanilla_mod_for_SPC\resource\")
+			AddZipNewMap.ExtractUnitSets(sFile.DirectoryName & "\" & sFile.Name, _mowfolder & "\mods\vanilla_mod_for_SPC\resource\")
+			AddZipNewMap.ExtractBreeds(sFile.DirectoryName & "\" & sFile.Name, _mowfolder & "\mods\vanilla_mod_for_SPC\resource\")
+			AddZipNewMap.ExtractVehicleDefinitions(sFile.DirectoryName & "\" & sFile.Name, _mowfolder & "\mods\vanilla_mod_for_SPC\resource\")
 			
 		Next
 		
 		' File.Copy does not create folders, so breed\mp\eng, usa, rus and ger must already exist
-		' from the ExtractFolder22 runs above.
+		' from the ExtractBreeds runs above.
 		System.IO.File.Copy(AppDomain.CurrentDomain.BaseDirectory & "special\eng_marconist.set", _mowfolder & "\mods\vanilla_mod_for_SPC\resource\set\breed\mp\eng\eng_marconist.set", True)
 		System.IO.File.Copy(AppDomain.CurrentDomain.BaseDirectory & "special\usa_marconist.set", _mowfolder & "\mods\vanilla_mod_for_SPC\resource\set\breed\mp\usa\usa_marconist.set", True)
 		System.IO.File.Copy(AppDomain.CurrentDomain.BaseDirectory & "special\rus_marconist.set", _mowfolder & "\mods\vanilla_mod_for_SPC\resource\set\breed\mp\rus\rus_marconist.set", True)

@@ -2,7 +2,7 @@ Imports System.IO.Compression
 
 Public Class BuildTests
     <Fact>
-    Public Sub ExtractFolderPutsMapFilesUnderMultiAndFilesSinglePlayerMapsThere()
+    Public Sub ExtractMapsPutsMapFilesUnderMultiAndFilesSinglePlayerMapsThere()
         Dim work As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N"))
         Directory.CreateDirectory(work)
         Dim pak As String = Path.Combine(work, "game.pak")
@@ -18,7 +18,7 @@ Public Class BuildTests
             Next
         End Using
 
-        AddZipNewMap.ExtractFolder(pak, work & "/out/")
+        AddZipNewMap.ExtractMaps(pak, work & "/out/")
 
         Assert.Equal("map/multi/dunes/map", File.ReadAllText(work & "/out/map/multi/dunes/map"))
         Assert.True(File.Exists(work & "/out/map/multi/dunes/map.net"))

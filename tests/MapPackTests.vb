@@ -8,7 +8,7 @@ Public Class MapPackTests
     End Function
 
     <Fact>
-    Public Sub ExtractFolderWritesTheChosenMapWithItsCompanionFiles()
+    Public Sub ExtractRandomMapWritesTheChosenMapWithItsCompanionFiles()
         Dim work As String = TempFolder()
         Using zip As ZipArchive = ZipFile.Open(work & "/game.pak", ZipArchiveMode.Create)
             For Each name As String In {"map/multi/dunes/map", "map/multi/dunes/map.grs", "map/multi/dunes/map.net", "map/multi/dunes/map.ply"}
@@ -17,7 +17,7 @@ Public Class MapPackTests
                 End Using
             Next
         End Using
-        Assert.Equal("map/multi/dunes/map", FileHandlerPak.ExtractFolder(New Map(Nothing, "x\map", work, ""), work & "/game.pak", work))
+        Assert.Equal("map/multi/dunes/map", FileHandlerPak.ExtractRandomMap(New Map(Nothing, "x\map", work, ""), work & "/game.pak", work))
         For Each suffix As String In {"", ".grs", ".net", ".ply"}
             Assert.Equal("map/multi/dunes/map" & suffix, File.ReadAllText(work & "/map" & suffix))
         Next
