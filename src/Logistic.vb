@@ -1,12 +1,8 @@
 Imports System.IO
-Imports System.Environment
 Imports System.xml
-Imports System.Security.AccessControl
-Imports System.diagnostics
 
 Friend Class Logistic
     Inherits System.Windows.Forms.Form
-    Dim tipo As String
 
     ''' <summary>
     ''' Category names in file order. A name's index is the category number used in squad and
@@ -89,13 +85,13 @@ Friend Class Logistic
                     Dim i As Integer
                     For i = 0 To nodes.Count - 1
                         ' Child 2 is the squad name, read by position rather than by element name.
-                        Dim soldatini As String = nodes(i).ChildNodes.Item(2).InnerText
+                        Dim squadname As String = nodes(i).ChildNodes.Item(2).InnerText
                         Dim squadra As String = nodes.Item(i).Attributes.Item(0).InnerText
                         ' The display text carries the squad key, and the other handlers parse it
                         ' back. It is the name, " '", the two year digits, 50 spaces, ",", the
                         ' category name, " '" and the year digits again, e.g. "Panzer '43
                         ' ...,assault '43". Split(",") later depends on the name holding no comma.
-                        soldiers.Items.Add(soldatini & " '" & squadra.Substring(3, 2) & StrDup(50, " ") & "," & categorie.Item(CInt(squadra.Substring(1, 2))) & " '" & squadra.Substring(3, 2))
+                        soldiers.Items.Add(squadname & " '" & squadra.Substring(3, 2) & StrDup(50, " ") & "," & categorie.Item(CInt(squadra.Substring(1, 2))) & " '" & squadra.Substring(3, 2))
                     Next
                     disloc.load(appdomain.currentdomain.basedirectory & "mods\vanilla_mod_for_SPC\Infantry.xml")
                     path = "soldiers/soldier[starts-with(@id,'mp/" & Me.nazioni.SelectedItem.ToString.Substring(0,3).tolower() & "')]"
@@ -175,7 +171,7 @@ Friend Class Logistic
     Sub SoldiersSelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs)
         Dim squadra As String
         Dim soldato As String = Nothing
-        Dim ntipo As String
+        Dim squadid As String
         Dim nodes As Xml.XmlNodeList
         Select Case logistica.Text
             Case " Soldiers Management "
@@ -221,8 +217,8 @@ Friend Class Logistic
                     ' a SelectedIndex of 3 gives "4". The id is the nation digit, the two-digit
                     ' category index, the two-digit year and the category name, e.g. "4" & "02" &
                     ' "43" & "assault" = "40243assault".
-                    ntipo = nazioni.SelectedIndex + "1".tostring & tipo2 & squadra & categorie(cint(tipo2))
-                    Dim path As String = "squads/squad[@id='" & ntipo & "'][name='" & raw(0).Substring(0,raw(0).IndexOf(" '")) & "']"
+                    squadid = nazioni.SelectedIndex + "1".tostring & tipo2 & squadra & categorie(cint(tipo2))
+                    Dim path As String = "squads/squad[@id='" & squadid & "'][name='" & raw(0).Substring(0,raw(0).IndexOf(" '")) & "']"
                     Dim node As Xml.XmlNode = disloc.SelectSingleNode(path)
                     If Not node Is Nothing Then
                         dal.Text = node.SelectSingleNode("./startdate/month").InnerText & "/" & node.SelectSingleNode("./startdate/year").InnerText
@@ -232,8 +228,8 @@ Friend Class Logistic
                         ' prefix.
                         Me.soldato.Text = node.SelectSingleNode("./commander").InnerText.substring(7)
                         Me.inventario.Items.Clear()
-                        Dim commup As Xml.XmlNode = node.SelectSingleNode("./members")
-                        If Not commup Is Nothing then
+                        Dim members As Xml.XmlNode = node.SelectSingleNode("./members")
+                        If Not members Is Nothing then
                             nodes = node.SelectSingleNode("./members").ChildNodes
                             ' The total counts the members plus the commander.
                             Me.tot.Text = (nodes.Count + 1)
@@ -252,7 +248,7 @@ Friend Class Logistic
             Case " Vehicles Management "
                 If sender.selectedindex > -1 Then
                     disloc.load(appdomain.currentdomain.basedirectory & "mods\vanilla_mod_for_SPC\Vehicles.xml")
-                    Dim ii As String = (Me.nazioni.SelectedIndex + 1)
+                    Dim nation As String = (Me.nazioni.SelectedIndex + 1)
                     ' Rebuilds the vehicle id from the display text "#<category> '<2 chars>
                     ' <type>". For example, "#3 '12 sherman" with nation 2 gives "2" & "3" & "12"
                     ' & "sherman". Only the first category digit is taken.
@@ -261,13 +257,13 @@ Friend Class Logistic
                     ' tipo2 keeps the vehicle type after this handler returns. Salva_veicolo uses
                     ' it to find the .def file, so a vehicle must be selected before saving.
                     tipo2 = soldiers.SelectedItem.ToString.Substring(soldiers.SelectedItem.ToString.IndexOf("'") + 4)
-                    Dim path As String = "vehicles/vehicle[@id='" & ii & tipo & squadra & tipo2 & "']"
+                    Dim path As String = "vehicles/vehicle[@id='" & nation & tipo & squadra & tipo2 & "']"
                     Dim node As Xml.XmlNode = disloc.SelectSingleNode(path)
 
                     If Not node Is Nothing Then
                         ' Salva_veicolo finds the node to replace by this id, not by re-reading
                         ' the selection.
-                        soldiers.Tag = ii & tipo & squadra & tipo2 ' lo uso per dare un tag a soldiers al momento del salvataggio veicolo
+                        soldiers.Tag = nation & tipo & squadra & tipo2 ' lo uso per dare un tag a soldiers al momento del salvataggio veicolo
                         inventario.Items.Clear()
                         list_onboard.Items.Clear()
                         truck.Text = ""
@@ -341,27 +337,27 @@ Friend Class Logistic
 
                         ' Searches two folder levels under entity\-vehicle for "<type>.def" and
                         ' stops at the first match. If no file is found, box and mass stay empty.
-                        Dim di As IO.DirectoryInfo = New IO.DirectoryInfo(_Mowfolder & "\mods\vanilla_mod_for_SPC\resource\entity\-vehicle\")
-                        Dim diar1 As IO.DirectoryInfo() = di.GetDirectories
-                        Dim dra As IO.DirectoryInfo
-                        Dim sDefFV As String = Nothing
-                        For Each dra In diar1
-                            Dim fVdi As IO.DirectoryInfo() = dra.GetDirectories
-                            Dim fVda As IO.DirectoryInfo
-                            For Each fVda In fVdi
-                                If File.Exists(_Mowfolder & "\mods\vanilla_mod_for_SPC\resource\entity\-vehicle\" & dra.Name & "\" & fVda.Name & "\" & tipo2 & ".def") = True Then
-                                    sDefFV = (_Mowfolder & "\mods\vanilla_mod_for_SPC\resource\entity\-vehicle\" & dra.Name & "\" & fVda.Name & "\" & tipo2 & ".def")
+                        Dim vehiclefolder As IO.DirectoryInfo = New IO.DirectoryInfo(_Mowfolder & "\mods\vanilla_mod_for_SPC\resource\entity\-vehicle\")
+                        Dim kinds As IO.DirectoryInfo() = vehiclefolder.GetDirectories
+                        Dim kind As IO.DirectoryInfo
+                        Dim deffile As String = Nothing
+                        For Each kind In kinds
+                            Dim typefolders As IO.DirectoryInfo() = kind.GetDirectories
+                            Dim typefolder As IO.DirectoryInfo
+                            For Each typefolder In typefolders
+                                If File.Exists(_Mowfolder & "\mods\vanilla_mod_for_SPC\resource\entity\-vehicle\" & kind.Name & "\" & typefolder.Name & "\" & tipo2 & ".def") Then
+                                    deffile = _Mowfolder & "\mods\vanilla_mod_for_SPC\resource\entity\-vehicle\" & kind.Name & "\" & typefolder.Name & "\" & tipo2 & ".def"
                                     Exit For
                                 End If
                             Next
-                            If sDefFV IsNot Nothing Then
+                            If deffile IsNot Nothing Then
                                 Exit For
                             End If
                         Next
 
 
-                        If sDefFV Is Nothing = False Then
-                            Dim rdr As StreamReader = New StreamReader(sDefFV)
+                        If deffile IsNot Nothing Then
+                            Dim rdr As StreamReader = New StreamReader(deffile)
                             Dim sLine As String = ""
                             box.Items.Clear()
                             mass.text = ""
@@ -381,7 +377,7 @@ Friend Class Logistic
                                             ' whose last word is not a count. For example, "{item
                                             ' ammo_ap 20}" becomes "ammo_ap 20" either way,
                                             ' because " 20" is numeric.
-                                            dim tempappo As string = sLine.substring(0,sLine.length-1).trim'take substring minus the last char
+                                            dim withoutlast As string = sLine.substring(0,sLine.length-1).trim'take substring minus the last char
                                             sLine = sLine.replace("}","") 'remove last
                                             sLine = sLine.replace("{","")
                                             sLine = sLine.trim'clear all whitespace
@@ -391,7 +387,7 @@ Friend Class Logistic
                                             If sLine.lastindexof(" ") > -1 AndAlso isnumeric(sLine.substring(sLine.lastindexof(" "))) Then
                                                 box.items.add(sline)
                                             Else
-                                                box.items.add(tempappo)
+                                                box.items.add(withoutlast)
                                             End If
                                         End If
                                     Loop
@@ -465,7 +461,6 @@ Friend Class Logistic
             Dim oldNode As Xml.XmlNode = disloc.SelectSingleNode(path2)
             node = disloc.CreateNode(Xml.XmlNodeType.Element, "squad", "")
             Dim attX As Xml.XmlAttribute = disloc.CreateAttribute("id")
-            attX = disloc.CreateAttribute("id")
             attx.Value = id & tipo2 & datai & squadra
             node.Attributes.Append(attX)
 
@@ -519,11 +514,9 @@ Friend Class Logistic
             MessageBox.Show("Squad ADDED successfully")
 
         ElseIf ris = MsgBoxResult.No Then
-            Dim path2 As String = path
-            Dim oldnode As Xml.XmlNode = disloc.SelectSingleNode(path2)
+            Dim oldnode As Xml.XmlNode = disloc.SelectSingleNode(path)
             Dim node As Xml.XmlNode = disloc.CreateNode(Xml.XmlNodeType.Element, "squad", "")
             Dim attX As Xml.XmlAttribute = disloc.CreateAttribute("id")
-            attX = disloc.CreateAttribute("id")
             tipo2 = Format(categorie.IndexOf(raw(1).ToString.Substring(0,raw(1).ToString.IndexOf(" "))), "00")
             datai = dal.Text.Substring( dal.Text.IndexOf("/") + 3)
             squadra = raw(1).ToString.Substring(0,raw(1).ToString.IndexOf(" "))
@@ -670,11 +663,10 @@ Friend Class Logistic
         Dim id As String = (Me.nazioni.SelectedIndex + 1)
         Dim raw() As String = soldiers.SelectedItem.split(",")
         tipo2 = Format(categorie.IndexOf(raw(1).ToString.Substring(0,raw(1).ToString.IndexOf(" "))), "00")
-        ' Here squadra holds the two year digits (text after " '") and datai the category name.
-        ' The id therefore still reads nation, category index, year, category name.
-        Dim squadra As String = raw(1).ToString.Substring(raw(1).ToString.IndexOf(" ") + 2)
-        Dim datai As String = raw(1).ToString.Substring(0,raw(1).ToString.IndexOf(" "))
-        Dim path As String = "squads/squad[@id='" & id & tipo2 & squadra & datai & "']/members"
+        ' The id reads nation, category index, year (the text after " '") and category name.
+        Dim datai As String = raw(1).ToString.Substring(raw(1).ToString.IndexOf(" ") + 2)
+        Dim squadra As String = raw(1).ToString.Substring(0,raw(1).ToString.IndexOf(" "))
+        Dim path As String = "squads/squad[@id='" & id & tipo2 & datai & squadra & "']/members"
         Dim node As Xml.XmlNode = disloc.SelectSingleNode(path)
         If Not node Is Nothing Then
             ' RemoveAll clears the old members before the list is written back. A squad without a
@@ -767,7 +759,6 @@ Friend Class Logistic
                 Dim nodes As Xml.XmlNodeList = disloc.SelectSingleNode(path).ChildNodes
                 Dim nodo As Xml.XmlNode = disloc.CreateNode(Xml.XmlNodeType.Element, "soldier", "")
                 Dim attX As Xml.XmlAttribute = disloc.CreateAttribute("id")
-                attX = disloc.CreateAttribute("id")
                 attx.Value = soldatoxml
                 nodo.Attributes.Append(attX)
 
@@ -861,9 +852,8 @@ Friend Class Logistic
     Sub Del_soldClick(ByVal sender As Object, ByVal e As System.EventArgs)
         If Not Me.soldiers.SelectedIndex = -1 Then
             Dim path As String = _MowFolder & "\mods\vanilla_mod_for_SPC\resource\set\breed\mp\" & Me.nazioni.SelectedItem.ToString.Substring(0,3).tolower() & "\" & Me.soldiers.SelectedItem.ToString.ToLower & ".set"
-            ' 6 is the value MsgBox returns for Yes. Only the .set file is deleted; the XML
-            ' catalogues keep the soldier until regenerated.
-            If MsgBox("Do you confirm?", CType(vbYesNo, MsgBoxStyle), Me.soldiers.SelectedItem) = 6 Then
+            ' Only the .set file is deleted; the XML catalogues keep the soldier until regenerated.
+            If MsgBox("Do you confirm?", vbYesNo, Me.soldiers.SelectedItem) = MsgBoxResult.Yes Then
                 File.Delete(path)
                 MsgBox("Soldier deleted. Renew INFANTRY.XML and SQUADS.XML")
             End If
@@ -889,11 +879,11 @@ Friend Class Logistic
         If inventario.SelectedIndex = -1 Then MessageBox.Show("Select an Item from Inventory") : Exit Sub
         inventario.Enabled = True
         soldiers.Enabled = True
-        Dim diff As Integer = inventario.SelectedIndex
+        Dim index As Integer = inventario.SelectedIndex
         inventario.Items.RemoveAt(inventario.SelectedIndex)
         ' Reinserting at the saved index keeps the item order, which is the order written to the
         ' breed file.
-        inventario.Items.Insert(diff, oggetti.Text)
+        inventario.Items.Insert(index, oggetti.Text)
         oggetti.Text = ""
     End Sub
 
@@ -1005,7 +995,6 @@ Friend Class Logistic
         If Not node Is Nothing Then
             Dim node2 As Xml.XmlNode = disloc.CreateNode(Xml.XmlNodeType.Element, "vehicle", "")
             Dim attX As Xml.XmlAttribute = disloc.CreateAttribute("id")
-            attX = disloc.CreateAttribute("id")
             attx.Value = soldiers.Tag
             node2.Attributes.Append(attX)
 
@@ -1046,20 +1035,20 @@ Friend Class Logistic
             month = disloc.CreateNode(Xml.XmlNodeType.Element, "month", "")
             month.InnerText = valore2
             cmd.AppendChild(month)
-            Dim cess As String = ""
+            Dim slot As String = ""
             For i As Integer = 0 To inventario.Items.count - 1
                 ' Each entry "<soldier> <slot>" becomes an element named after the slot. For
                 ' example, "tankman seat1" becomes <seat1>mp/ger/tankman</seat1>. An entry without
                 ' a space cannot be split. A random slot stays "random".
-                cess = inventario.Items(i).ToString.Substring(inventario.Items(i).ToString.IndexOf(" ") + 1)
-                cmd = disloc.CreateNode(Xml.XmlNodeType.Element, cess, "")
+                slot = inventario.Items(i).ToString.Substring(inventario.Items(i).ToString.IndexOf(" ") + 1)
+                cmd = disloc.CreateNode(Xml.XmlNodeType.Element, slot, "")
                 cmd.InnerText = inventario.Items(i).ToString.Substring(0,inventario.Items(i).ToString.IndexOf(" "))
                 If cmd.InnerText <> "random" Then cmd.InnerText = "mp/" & Me.nazioni.SelectedItem.ToString.Substring(0,3).tolower & "/" & cmd.InnerText
                 node2.AppendChild(cmd)
             Next
             For i As Integer = 0 To list_onboard.Items.Count - 1
-                cess = list_onboard.Items(i).ToString.Substring(list_onboard.Items(i).ToString.IndexOf(" ") + 1)
-                cmd = disloc.CreateNode(Xml.XmlNodeType.Element, cess, "")
+                slot = list_onboard.Items(i).ToString.Substring(list_onboard.Items(i).ToString.IndexOf(" ") + 1)
+                cmd = disloc.CreateNode(Xml.XmlNodeType.Element, slot, "")
                 cmd.InnerText = list_onboard.Items(i).ToString.Substring(0,list_onboard.Items(i).ToString.IndexOf(" "))
                 If cmd.InnerText <> "random" Then cmd.InnerText = "mp/" & Me.nazioni.SelectedItem.ToString.Substring(0,3).tolower & "/" & cmd.InnerText
                 node2.AppendChild(cmd)
@@ -1111,43 +1100,43 @@ Friend Class Logistic
         If allinea.Text = "Breed" Then
                 If MsgBox("Create a new INFANTRY.XML file from your BREED directory?",MsgBoxStyle.YesNo)=MsgBoxResult.Yes Then
                     Me.Cursor = Cursors.WaitCursor
-                    Dim Impost As New XmlWriterSettings
-                    Impost.Indent = True
-                    Impost.NewLineOnAttributes = False
-                    Using writer As XmlWriter = XmlWriter.Create(appdomain.currentdomain.basedirectory & "mods\vanilla_mod_for_SPC\Infantry.xml", Impost)
+                    Dim settings As New XmlWriterSettings
+                    settings.Indent = True
+                    settings.NewLineOnAttributes = False
+                    Using writer As XmlWriter = XmlWriter.Create(appdomain.currentdomain.basedirectory & "mods\vanilla_mod_for_SPC\Infantry.xml", settings)
                         writer.WriteStartElement("soldiers")
-                        For Each cartultima As String In Directory.GetDirectories(_Mowfolder & "\mods\vanilla_mod_for_SPC\resource\set\breed\mp")
+                        For Each breedfolder As String In Directory.GetDirectories(_Mowfolder & "\mods\vanilla_mod_for_SPC\resource\set\breed\mp")
                             Dim nazione As String = Nothing
-                            Dim cat As String = Nothing
-                            For Each PartFile As String In Directory.GetFiles(cartultima)
+                            Dim portraitname As String = Nothing
+                            For Each setfile As String In Directory.GetFiles(breedfolder)
                                 writer.WriteStartElement("soldier")
                                 ' Turns the file path into an id, e.g.
                                 ' "...\breed\mp\ger\rifleman.set" gives "mp\ger\rifleman.set",
                                 ' then "mp\ger\rifleman", then "mp/ger/rifleman". Cutting 4
                                 ' characters assumes a three-letter extension.
-                                Dim newpath2 As String = PartFile.Substring(PartFile.IndexOf("\mp") + 1)
-                                newpath2 = newpath2.Substring(0,newpath2.Length - 4)
-                                newpath2 = Replace(newpath2, "\", "/", 1, -1, CompareMethod.Binary)
+                                Dim soldierid As String = setfile.Substring(setfile.IndexOf("\mp") + 1)
+                                soldierid = soldierid.Substring(0,soldierid.Length - 4)
+                                soldierid = Replace(soldierid, "\", "/", 1, -1, CompareMethod.Binary)
                                 ' The nation numbers match the combo order plus one, as used for
                                 ' squad and vehicle ids. A folder other than these four leaves
                                 ' nazione as the previous file's value.
-                                If newpath2.Substring(3, 3) = "eng" Then nazione = 1
-                                If newpath2.Substring(3, 3) = "usa" Then nazione = 2
-                                If newpath2.Substring(3, 3) = "rus" Then nazione = 3
-                                If newpath2.Substring(3, 3) = "ger" Then nazione = 4
-                                writer.WriteAttributeString("id", newpath2)
+                                If soldierid.Substring(3, 3) = "eng" Then nazione = 1
+                                If soldierid.Substring(3, 3) = "usa" Then nazione = 2
+                                If soldierid.Substring(3, 3) = "rus" Then nazione = 3
+                                If soldierid.Substring(3, 3) = "ger" Then nazione = 4
+                                writer.WriteAttributeString("id", soldierid)
                                 writer.WriteElementString("nation", nazione)
-                                writer.WriteElementString("member", newpath2.Substring(newpath2.LastIndexOfAny("/") + 1))
+                                writer.WriteElementString("member", soldierid.Substring(soldierid.LastIndexOfAny("/") + 1))
                                 writer.WriteStartElement("inventory")
-                                Dim reader As StreamReader = New StreamReader(PartFile)
+                                Dim reader As StreamReader = New StreamReader(setfile)
                                 Dim sLine As String
                                 Do Until reader.EndOfStream( )
                                     sLine = reader.ReadLine
                                     ' Fixed offsets assume two leading tabs before "{portrait " (2
-                                    ' + 10 = 12) and drop the last two characters. cat is reset
-                                    ' only per folder, so a file without a portrait line gets the
-                                    ' previous file's portrait.
-                                    If sLine.contains("{portrait ") Then cat = sLine.substring(12,sLine.length - 14)
+                                    ' + 10 = 12) and drop the last two characters. portraitname is
+                                    ' reset only per folder, so a file without a portrait line gets
+                                    ' the previous file's portrait.
+                                    If sLine.contains("{portrait ") Then portraitname = sLine.substring(12,sLine.length - 14)
                                     ' Two tabs plus "{item " is 8 characters, and len - 9 drops
                                     ' the closing brace. This matches the tab-tab layout Save_sold
                                     ' writes.
@@ -1155,7 +1144,7 @@ Friend Class Logistic
                                 Loop
                                 reader.Close()
                                 writer.WriteEndElement()
-                                writer.WriteElementString("portrait", cat)
+                                writer.WriteElementString("portrait", portraitname)
                                 writer.WriteEndElement()
                             Next
                         Next
@@ -1184,10 +1173,10 @@ Friend Class Logistic
         disloc.load(appdomain.currentdomain.basedirectory & "mods\vanilla_mod_for_SPC\Infantry.xml")
         Dim path As String = "soldiers/soldier[@id='mp/" & Me.nazioni.SelectedItem.ToString.Substring(0,3).tolower() & "/" & tipi.SelectedItem & "']"
         Dim nodes As Xml.XmlNodeList = disloc.SelectSingleNode(path).ChildNodes
-        Dim node As Xml.XmlNodeList = nodes.Item(2).ChildNodes
+        Dim items As Xml.XmlNodeList = nodes.Item(2).ChildNodes
         sold_equip.Text = ""
-        For i As Integer = 0 To node.Count - 1
-            sold_equip.Text += node.Item(i).InnerText & ControlChars.CrLf
+        For i As Integer = 0 To items.Count - 1
+            sold_equip.Text += items.Item(i).InnerText & ControlChars.CrLf
         Next
     End Sub
 
