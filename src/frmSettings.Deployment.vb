@@ -18,8 +18,6 @@ Partial Class frmSettings
     Private vehicles As System.Windows.Forms.Button
     Private squads As System.Windows.Forms.Button
 
-#Region "Save_deplMouseDown (deployment)"
-
     ''' <summary>
     ''' Left click without Ctrl saves the deployment after a confirmation. With resetoob checked it
     ''' resets, with randgen checked it fills at random, and otherwise it saves what is in the tree.
@@ -101,7 +99,7 @@ Partial Class frmSettings
                     If MessageBox.Show("ALL Orders of Battle will be changed randomly!" & Chr(13) & "Confirm?", "Intelligence Report", MessageBoxButtons.YesNo) = Windows.Forms.DialogResult.Yes Then
                         Dim force, dtype As String
                         Dim count, i, x, z As Integer
-                        Dim a, b As Boolean
+                        Dim has_artillery, has_air As Boolean
                         Dim reg_val As String
                         Dim rnd As New Random()
 
@@ -165,15 +163,15 @@ Partial Class frmSettings
                                             ' tacticals.
                                             Select Case rnd.Next(0, 2)
                                                 Case 0
-                                                    a = False
+                                                    has_artillery = False
                                                 Case 1
-                                                    a = True
+                                                    has_artillery = True
                                             End Select
                                             Select Case 0
                                                 Case 0
-                                                    b = False
+                                                    has_air = False
                                                 Case 1
-                                                    b = True
+                                                    has_air = True
                                             End Select
 
                                             writer.WriteStartElement("tactical")
@@ -189,8 +187,8 @@ Partial Class frmSettings
                                             ' The Boolean becomes "True" or "False". The roster
                                             ' step compares with "True", so that spelling must be
                                             ' kept.
-                                            writer.WriteElementString("artillery", a)
-                                            writer.WriteElementString("air", b)
+                                            writer.WriteElementString("artillery", has_artillery)
+                                            writer.WriteElementString("air", has_air)
                                             writer.WriteEndElement()
                                         Next count
                                         writer.WriteEndElement()
@@ -295,7 +293,7 @@ Partial Class frmSettings
                 Dim dlNode, odbNode, tatNode As System.Xml.XmlNode
                 Dim xmlEl As System.Xml.XmlElement
                 Dim xmlAtt As System.Xml.XmlAttribute
-                Dim reggi, unit_name, concerto As String
+                Dim typeid, unit_name, idtext As String
                 Dim odbNodes As System.Xml.XmlNodeList
                 Dim dbz As Integer
                 Dim squadriglie As ArrayList
@@ -362,18 +360,18 @@ Partial Class frmSettings
 
                     For count As Integer = 0 To squadriglie.Count - 1
                         If squadriglie(count)._name IsNot Nothing Then
-                            concerto = CStr(squadriglie(count)._id)
+                            idtext = CStr(squadriglie(count)._id)
                             ' The squad name minus the digits of its id, e.g. _name "g1tank5" with
                             ' _id 5 gives "g1tank". _name must be at least as long as the id text.
-                            reggi = squadriglie(count)._name.Substring(0, squadriglie(count)._name.Length - concerto.Length)
+                            typeid = squadriglie(count)._name.Substring(0, squadriglie(count)._name.Length - idtext.Length)
                             If squadriglie(count).crew Then
-                                Dim po As String = ""
+                                Dim typename As String = ""
 
-                                ' po stays empty when no vehicle type id matches reggi, so desc is
-                                ' written empty.
+                                ' typename stays empty when no vehicle type id matches typeid, so
+                                ' desc is written empty.
                                 For x As Integer = 0 To squadriglie(count).player.vehicletypes.count - 1
-                                    If squadriglie(count).player.vehicletypes.item(x).id = (reggi) Then
-                                        po = squadriglie(count).player.vehicletypes.item(x).name
+                                    If squadriglie(count).player.vehicletypes.item(x).id = (typeid) Then
+                                        typename = squadriglie(count).player.vehicletypes.item(x).name
                                         Exit For
                                     End If
                                 Next
@@ -384,31 +382,31 @@ Partial Class frmSettings
                                 ' Squads without crew go to infantry.
                                 If squadriglie(count)._name.Substring(1, 1) = 0 Then
                                     xmlEl = xmlDoc_sav.CreateElement("artillery")
-                                    xmlEl.InnerText = reggi
+                                    xmlEl.InnerText = typeid
                                     xmlAtt = xmlDoc_sav.CreateAttribute("desc")
-                                    xmlAtt.Value() = po
+                                    xmlAtt.Value() = typename
                                     xmlEl.Attributes.Append(xmlAtt)
                                     tatNode.AppendChild(xmlEl)
                                 ElseIf squadriglie(count)._name.Substring(1, 1) = 8 Then
                                     xmlEl = xmlDoc_sav.CreateElement("airforce")
-                                    xmlEl.InnerText = reggi
+                                    xmlEl.InnerText = typeid
                                     xmlAtt = xmlDoc_sav.CreateAttribute("desc")
-                                    xmlAtt.Value = po
+                                    xmlAtt.Value = typename
                                     xmlEl.Attributes.Append(xmlAtt)
                                     tatNode.AppendChild(xmlEl)
                                 ElseIf squadriglie(count)._name.Substring(1, 1) = 7 Then
                                     'nient'altro che un treno...
                                 Else
                                     xmlEl = xmlDoc_sav.CreateElement("vehicle")
-                                    xmlEl.InnerText = reggi
+                                    xmlEl.InnerText = typeid
                                     xmlAtt = xmlDoc_sav.CreateAttribute("desc")
-                                    xmlAtt.Value = po
+                                    xmlAtt.Value = typename
                                     xmlEl.Attributes.Append(xmlAtt)
                                     tatNode.AppendChild(xmlEl)
                                 End If
                             Else
                                 xmlEl = xmlDoc_sav.CreateElement("infantry")
-                                xmlEl.InnerText = reggi
+                                xmlEl.InnerText = typeid
                                 tatNode.AppendChild(xmlEl)
                             End If
                         End If
@@ -442,9 +440,7 @@ Partial Class frmSettings
         End If
     End Sub
 
-#End Region
 
-#Region "DislocamentiNodeMouseClick"
 
     Sub DislocamentiNodeMouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.TreeNodeMouseClickEventArgs)
         'click navigazione odb
@@ -503,9 +499,6 @@ Partial Class frmSettings
 
     End Sub
     
-#End Region
-
-#Region "Nuova Mappa; ScanMod"
 
     Sub nuova_mappaClick(ByVal sender As System.Object, ByVal e As System.EventArgs)
     End Sub
@@ -571,6 +564,5 @@ Partial Class frmSettings
         End If
     End Sub
 
-#End Region
 
 End Class

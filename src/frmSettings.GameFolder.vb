@@ -3,14 +3,12 @@ Partial Friend Class frmSettings
 	Inherits System.Windows.Forms.Form
 
 	Private folderBrowser As System.Windows.Forms.FolderBrowserDialog
-#Region " SIAI "
 	
 	Sub CaptureTimeAITextChanged(ByVal sender As Object, ByVal e As EventArgs)
         ' Late-bound: sender must expose a Text property.
         _capturetimeai = sender.Text
 	End Sub
 	
-#End Region
 	
 	Sub BtnFolderFowClick(ByVal sender As Object, ByVal e As EventArgs)
 		
@@ -227,12 +225,12 @@ Partial Friend Class frmSettings
                         ' mappa_add stays True through the Mapper confirmation and the map reload,
                         ' and is cleared before the message.
                         mappa_add = True
-                        Dim sc As New Mapper
-                        sc.Tag = mods_list.SelectedItem
-                        sc.mappe.Tag = folderBrowser.SelectedPath
-                        sc.mappe.Items.Add(folderBrowser.SelectedPath.Substring(folderBrowser.SelectedPath.LastIndexOfAny("\/") + 1))
-                        sc.mappe.SelectedItem = folderBrowser.SelectedPath.Substring(folderBrowser.SelectedPath.LastIndexOfAny("\/") + 1)
-                        sc.ConfermaClick(Nothing, Nothing)
+                        Dim mapdialog As New Mapper
+                        mapdialog.Tag = mods_list.SelectedItem
+                        mapdialog.mappe.Tag = folderBrowser.SelectedPath
+                        mapdialog.mappe.Items.Add(folderBrowser.SelectedPath.Substring(folderBrowser.SelectedPath.LastIndexOfAny("\/") + 1))
+                        mapdialog.mappe.SelectedItem = folderBrowser.SelectedPath.Substring(folderBrowser.SelectedPath.LastIndexOfAny("\/") + 1)
+                        mapdialog.ConfermaClick(Nothing, Nothing)
                         ' A fresh MapManager is built and loaded so the newly copied map is picked
                         ' up.
                         MainForm._mapmanager = New MapManager(Nothing, _missionfolder & "\map", _mowfolder, "\resource\game.pak")
@@ -258,27 +256,4 @@ Partial Friend Class frmSettings
 
 
     End Sub
-End Class
-
-Public Class Local
-    ''' <summary>
-    ''' A comma is read as the decimal separator, as a dot is: "1.5" and "1,5" both give 1.5 with
-    ''' the invariant culture. The retry only runs when that parse throws: it swaps dots for commas
-    ''' and parses with the current culture.
-    ''' </summary>
-    Public Shared Function StringToFloat(ByVal floatstring As String) As Single
-        Try
-            Return Convert.ToSingle(floatstring.Replace(",", "."), System.Globalization.CultureInfo.InvariantCulture)
-
-        Catch
-
-            Return Convert.ToSingle(floatstring.Replace(".", ","))
-        End Try
-
-    End Function
-    Public Shared Function FloatToString(ByVal value As Single) As String
-        ' Uses the current culture, then forces a dot. On a comma-decimal culture, 1.5 prints
-        ' "1,5" and comes back as "1.5".
-        Return value.ToString().Replace(",", ".")
-    End Function
 End Class

@@ -143,13 +143,13 @@ ritorno:
                     Dim trovato_def As Boolean = False
                     Dim cartella_cat As New IO.DirectoryInfo(arr_dir(f))
                     Dim array_cat As IO.DirectoryInfo() = cartella_cat.GetDirectories
-                    Dim g As IO.DirectoryInfo
-                    Dim h As IO.DirectoryInfo
+                    Dim dir_cat As IO.DirectoryInfo
+                    Dim dir_nat As IO.DirectoryInfo
 
-                    For Each g In array_cat
-                        Dim array_nat As IO.DirectoryInfo() = g.GetDirectories
-                        For Each h In array_nat
-                            If IO.File.Exists(arr_dir(f) & g.Name & "\" & h.Name & "\" & veicolo_letto & ".def") Then
+                    For Each dir_cat In array_cat
+                        Dim array_nat As IO.DirectoryInfo() = dir_cat.GetDirectories
+                        For Each dir_nat In array_nat
+                            If IO.File.Exists(arr_dir(f) & dir_cat.Name & "\" & dir_nat.Name & "\" & veicolo_letto & ".def") Then
                                 trovato_def = True
 
                                 Dim categoriona_letta As String = Nothing
@@ -158,9 +158,9 @@ ritorno:
                                 ' In the mod folder the category is the first-level folder; in the
                                 ' application directory it is the second-level folder.
                                 If f = 0 Then
-                                    cartella_scambiata = g.Name
+                                    cartella_scambiata = dir_cat.Name
                                 Else
-                                    cartella_scambiata = h.Name
+                                    cartella_scambiata = dir_nat.Name
                                 End If
                                 ' Types listed in truckers.xml are skipped here, because every
                                 ' truckers.xml vehicle is appended after the writer closes.
@@ -390,15 +390,15 @@ ritorno:
                                     ' generated cache under mods\<mod>\-vehicle\<folder> is
                                     ' overwritten on every run.
                                     If Not IO.File.Exists(arr_dir(1) & "-vehicle\" & cartella_scambiata & "\" & veicolo_letto & ".def") Then
-                                        If Not IO.Directory.Exists(arr_dir(1) & "mods\" & MODS & "\-vehicle\" & g.Name) Then
-                                            IO.Directory.CreateDirectory(arr_dir(1) & "mods\" & MODS & "\-vehicle\" & g.Name)
+                                        If Not IO.Directory.Exists(arr_dir(1) & "mods\" & MODS & "\-vehicle\" & dir_cat.Name) Then
+                                            IO.Directory.CreateDirectory(arr_dir(1) & "mods\" & MODS & "\-vehicle\" & dir_cat.Name)
                                         End If
 
-                                        Dim tempfile_def As New IO.StreamReader(arr_dir(0) & g.Name & "\" & h.Name & "\" & veicolo_letto & ".def")
+                                        Dim tempfile_def As New IO.StreamReader(arr_dir(0) & dir_cat.Name & "\" & dir_nat.Name & "\" & veicolo_letto & ".def")
                                         Dim text_temp As String
                                         Dim crew_scritto As New ArrayList
 
-                                        Dim tempo As Boolean = False
+                                        Dim crew_trovato As Boolean = False
                                         Do Until tempfile_def.EndOfStream
 
                                             ' Only the line that selects a branch is lowercased.
@@ -407,8 +407,8 @@ ritorno:
                                             text_temp = tempfile_def.ReadLine.ToLower
 
                                             If text_temp.Contains("crew_human") Then
-                                                tempo = True
-                                                Dim file_crew_scritto As New IO.StreamWriter(arr_dir(1) & "mods\" & MODS & "\-vehicle\" & g.Name & "\" & veicolo_letto & ".def")
+                                                crew_trovato = True
+                                                Dim file_crew_scritto As New IO.StreamWriter(arr_dir(1) & "mods\" & MODS & "\-vehicle\" & dir_cat.Name & "\" & veicolo_letto & ".def")
 
                                                 Do Until tempfile_def.EndOfStream
 
@@ -432,8 +432,8 @@ ritorno:
 
                                             ElseIf text_temp.Contains("crew_3_human") Or text_temp.Contains("crew_3_human_2") Or text_temp.Contains("crew_4_human_2") Or text_temp.Contains("crew_4_human_extender") Or text_temp.Contains("crew_4_human") Or text_temp.Contains("crew_5_human") Or text_temp.Contains("crew_6_human") Then
 
-                                                tempo = True
-                                                Dim file_crew_scritto As New IO.StreamWriter(arr_dir(1) & "mods\" & MODS & "\-vehicle\" & g.Name & "\" & veicolo_letto & ".def")
+                                                crew_trovato = True
+                                                Dim file_crew_scritto As New IO.StreamWriter(arr_dir(1) & "mods\" & MODS & "\-vehicle\" & dir_cat.Name & "\" & veicolo_letto & ".def")
 
                                                 file_crew_scritto.WriteLine("gunner,")
                                                 file_crew_scritto.WriteLine("driver,")
@@ -461,12 +461,12 @@ ritorno:
 
                                                 Exit Do
                                             ElseIf text_temp.Contains("crew_2_human") Then
-                                                tempo = True
-                                                Dim file_crew_scritto As New IO.StreamWriter(arr_dir(1) & "mods\" & MODS & "\-vehicle\" & g.Name & "\" & veicolo_letto & ".def")
+                                                crew_trovato = True
+                                                Dim file_crew_scritto As New IO.StreamWriter(arr_dir(1) & "mods\" & MODS & "\-vehicle\" & dir_cat.Name & "\" & veicolo_letto & ".def")
 
                                                 ' For the car folder, the gunner is left out of this
                                                 ' preset.
-                                                If g.Name = "car" Then
+                                                If dir_cat.Name = "car" Then
                                                     file_crew_scritto.WriteLine("driver,")
                                                 Else
                                                     file_crew_scritto.WriteLine("gunner,")
@@ -497,13 +497,13 @@ ritorno:
                                                 ' If crew.ext is missing, the .def scan continues.
                                                 ' If nothing else matches, the folder defaults below
                                                 ' apply.
-                                                If IO.File.Exists(arr_dir(0) & g.Name & "\" & h.Name & "\crew.ext") Then
+                                                If IO.File.Exists(arr_dir(0) & dir_cat.Name & "\" & dir_nat.Name & "\crew.ext") Then
 
-                                                    tempo = True
-                                                    Dim file_crew_scritto As New IO.StreamWriter(arr_dir(1) & "mods\" & MODS & "\-vehicle\" & g.Name & "\" & veicolo_letto & ".def")
+                                                    crew_trovato = True
+                                                    Dim file_crew_scritto As New IO.StreamWriter(arr_dir(1) & "mods\" & MODS & "\-vehicle\" & dir_cat.Name & "\" & veicolo_letto & ".def")
 
 
-                                                    Dim file_crew_letto As New IO.StreamReader(arr_dir(0) & g.Name & "\" & h.Name & "\crew.ext")
+                                                    Dim file_crew_letto As New IO.StreamReader(arr_dir(0) & dir_cat.Name & "\" & dir_nat.Name & "\crew.ext")
 
                                                     Do Until file_crew_letto.EndOfStream
 
@@ -526,7 +526,7 @@ ritorno:
                                                             Exit Do
                                                         ElseIf text_temp.Contains("crew_2_human") Then
 
-                                                            If g.Name = "car" Then
+                                                            If dir_cat.Name = "car" Then
                                                                 file_crew_scritto.WriteLine("driver,")
                                                             Else
                                                                 file_crew_scritto.WriteLine("gunner,")
@@ -542,8 +542,8 @@ ritorno:
                                                 End If
 
                                             ElseIf text_temp.Contains("crew_wheeled_gun") Then
-                                                tempo = True
-                                                Dim file_crew_scritto As New IO.StreamWriter(arr_dir(1) & "mods\" & MODS & "\-vehicle\" & g.Name & "\" & veicolo_letto & ".def")
+                                                crew_trovato = True
+                                                Dim file_crew_scritto As New IO.StreamWriter(arr_dir(1) & "mods\" & MODS & "\-vehicle\" & dir_cat.Name & "\" & veicolo_letto & ".def")
 
                                                 file_crew_scritto.WriteLine("gunner,")
                                                 file_crew_scritto.WriteLine("commander,")
@@ -551,7 +551,7 @@ ritorno:
                                                 file_crew_scritto.Close()
                                                 Exit Do
                                             ElseIf text_temp.Contains("{placer") Then
-                                                tempo = True
+                                                crew_trovato = True
                                                 crew_scritto.Clear()
                                                 Do Until tempfile_def.EndOfStream
 
@@ -600,7 +600,7 @@ ritorno:
                                                 ' The cache is written even when the list is empty,
                                                 ' and an empty cache gives a vehicle with no crew
                                                 ' elements.
-                                                Dim file_crew_scritto As New IO.StreamWriter(arr_dir(1) & "mods\" & MODS & "\-vehicle\" & g.Name & "\" & veicolo_letto & ".def")
+                                                Dim file_crew_scritto As New IO.StreamWriter(arr_dir(1) & "mods\" & MODS & "\-vehicle\" & dir_cat.Name & "\" & veicolo_letto & ".def")
 
                                                 For Each temp_crew As String In crew_scritto
                                                     file_crew_scritto.WriteLine(temp_crew)
@@ -619,32 +619,32 @@ ritorno:
                                         ' When no crew marker was found, the crew comes from the
                                         ' folder name. Folders not listed here get an empty cache
                                         ' file.
-                                        If Not tempo Then
-                                            Dim file_crew_scritto As New IO.StreamWriter(arr_dir(1) & "mods\" & MODS & "\-vehicle\" & g.Name & "\" & veicolo_letto & ".def")
+                                        If Not crew_trovato Then
+                                            Dim file_crew_scritto As New IO.StreamWriter(arr_dir(1) & "mods\" & MODS & "\-vehicle\" & dir_cat.Name & "\" & veicolo_letto & ".def")
 
-                                            If g.Name = "airborne" Then
+                                            If dir_cat.Name = "airborne" Then
                                                 file_crew_scritto.WriteLine("driver,")
                                             Else
-                                                If g.Name = "car" Then
+                                                If dir_cat.Name = "car" Then
                                                     file_crew_scritto.WriteLine("driver,")
                                                     file_crew_scritto.WriteLine("commander,")
-                                                ElseIf g.Name = "btr" Then
-                                                    file_crew_scritto.WriteLine("driver,")
-                                                    file_crew_scritto.WriteLine("gunner,")
-                                                    file_crew_scritto.WriteLine("commander,")
-                                                ElseIf g.Name = "cannon" Then
-                                                    file_crew_scritto.WriteLine("gunner,")
-                                                    file_crew_scritto.WriteLine("commander,")
-                                                ElseIf g.Name = "tank_light" Then
+                                                ElseIf dir_cat.Name = "btr" Then
                                                     file_crew_scritto.WriteLine("driver,")
                                                     file_crew_scritto.WriteLine("gunner,")
                                                     file_crew_scritto.WriteLine("commander,")
-                                                ElseIf g.Name = "tank_medium" Then
+                                                ElseIf dir_cat.Name = "cannon" Then
+                                                    file_crew_scritto.WriteLine("gunner,")
+                                                    file_crew_scritto.WriteLine("commander,")
+                                                ElseIf dir_cat.Name = "tank_light" Then
+                                                    file_crew_scritto.WriteLine("driver,")
+                                                    file_crew_scritto.WriteLine("gunner,")
+                                                    file_crew_scritto.WriteLine("commander,")
+                                                ElseIf dir_cat.Name = "tank_medium" Then
                                                     file_crew_scritto.WriteLine("driver,")
                                                     file_crew_scritto.WriteLine("gunner,")
                                                     file_crew_scritto.WriteLine("charger,")
                                                     file_crew_scritto.WriteLine("commander,")
-                                                ElseIf g.Name = "tank_heavy" Then
+                                                ElseIf dir_cat.Name = "tank_heavy" Then
                                                     file_crew_scritto.WriteLine("driver,")
                                                     file_crew_scritto.WriteLine("gunner,")
                                                     file_crew_scritto.WriteLine("charger,")
@@ -658,7 +658,7 @@ ritorno:
 
                                     ' A type is logged as "not found" only when neither the
                                     ' prebuilt file nor the generated crew file exists.
-                                    If IO.File.Exists(arr_dir(1) & "-vehicle\" & cartella_scambiata & "\" & veicolo_letto & ".def") Or IO.File.Exists(arr_dir(1) & "mods\" & MODS & "\-vehicle\" & g.Name & "\" & veicolo_letto & ".def") Then
+                                    If IO.File.Exists(arr_dir(1) & "-vehicle\" & cartella_scambiata & "\" & veicolo_letto & ".def") Or IO.File.Exists(arr_dir(1) & "mods\" & MODS & "\-vehicle\" & dir_cat.Name & "\" & veicolo_letto & ".def") Then
                                         ' A truck is written only once per nation. Its key joins
                                         ' the nation code, "739" and the truck name, so nation "4"
                                         ' with truck "abc" gives "4739abc". Any vehicle whose name
@@ -748,7 +748,7 @@ ritorno:
                                             If IO.File.Exists(arr_dir(1) & "-vehicle\" & cartella_scambiata & "\" & veicolo_letto & ".def") Then
                                                 crew_xml = New IO.StreamReader(arr_dir(1) & "-vehicle\" & cartella_scambiata & "\" & veicolo_letto & ".def")
                                             Else
-                                                crew_xml = New IO.StreamReader(arr_dir(1) & "mods\" & MODS & "\-vehicle\" & g.Name & "\" & veicolo_letto & ".def")
+                                                crew_xml = New IO.StreamReader(arr_dir(1) & "mods\" & MODS & "\-vehicle\" & dir_cat.Name & "\" & veicolo_letto & ".def")
                                             End If
                                             Dim split_crew_xml As String()
 
@@ -804,7 +804,7 @@ ritorno:
                                         End If
                                     Else
                                         anomalies.WriteLine(veicolo_letto & vbTab & "not found")
-                                        MsgBox("Vehicle not found!", MsgBoxStyle.Exclamation, g.Name & "\" & veicolo_letto)
+                                        MsgBox("Vehicle not found!", MsgBoxStyle.Exclamation, dir_cat.Name & "\" & veicolo_letto)
                                     End If
 
 

@@ -15,7 +15,6 @@ Partial Friend Class frmSettings
     Dim mines As System.Windows.Forms.CheckBox
     Dim spare As System.Windows.Forms.CheckBox
     Dim medicines As System.Windows.Forms.CheckBox
-    Dim elreriaes As System.Windows.Forms.CheckBox
     ''' <summary>
     ''' Rows run from 1 to ctr. Column 1 is the region name, 2 the nation, 4 the force limit, 6 the
     ''' faction code, and 11 and 12 the resource letters.
@@ -35,7 +34,7 @@ Partial Friend Class frmSettings
         mines.Checked = False
         spare.Checked = False
         medicines.Checked = False
-        elreriaes.Checked = False
+        factories.Checked = False
         For c = 1 To ctr
             If regioni2(c, 2) = sender.Text Then
                 regioni.Items.Add(regioni2(c, 1))
@@ -61,7 +60,7 @@ Partial Friend Class frmSettings
                 If regioni2(c, 11) = "M" Then mines.Checked = True Else mines.Checked = False
                 If regioni2(c, 12) = "S" Then spare.Checked = True Else spare.Checked = False
                 If regioni2(c, 12) = "H" Then medicines.Checked = True Else medicines.Checked = False
-                If regioni2(c, 12) = "I" Then elreriaes.Checked = True Else elreriaes.Checked = False
+                If regioni2(c, 12) = "I" Then factories.Checked = True Else factories.Checked = False
 
                 'truppe dislocate
                 odb.Items.Clear()
@@ -84,7 +83,7 @@ Partial Friend Class frmSettings
         Next c
     End Sub
     Sub SalvaClick(ByVal sender As System.Object, ByVal e As System.EventArgs)
-        Dim pippo() As String
+        Dim fields() As String
         Dim type As String
         If odb.Items.Count > 0 Then
             ' Saving replaces the region's saved forces with the whole list rather than merging.
@@ -99,14 +98,14 @@ Partial Friend Class frmSettings
                 ' Entries have the form "strength force type ART|- AIR|-", e.g. "12 Infantry Light
                 ' ART -", so fields 3 and 4 are the support flags. Force and type names must hold
                 ' no spaces or the fields shift.
-                pippo = odb.Items(i).Split(" ")
+                fields = odb.Items(i).Split(" ")
                 type = ""
-                If pippo(3) = "ART" Then type &= " + Artillery"
-                If pippo(4) = "AIR" Then type &= " + AirForce"
+                If fields(3) = "ART" Then type &= " + Artillery"
+                If fields(4) = "AIR" Then type &= " + AirForce"
                 ' The node key is the full entry text, its label is the support suffix, and its
                 ' image key is force plus type joined, e.g. "InfantryLight".
                 dislocamenti.Nodes(fazione.Text).Nodes.Item(nazioni.SelectedItem). _
-                    Nodes.Item(regioni.SelectedItem).Nodes.Add(odb.Items(i), type, pippo(1) + pippo(2), pippo(1) + pippo(2))
+                    Nodes.Item(regioni.SelectedItem).Nodes.Add(odb.Items(i), type, fields(1) + fields(2), fields(1) + fields(2))
 
                 dislocamenti.Nodes(fazione.Text).Nodes.Item(nazioni.SelectedItem). _
                     Nodes.Item(regioni.SelectedItem).Nodes.Item(odb.Items(i)).ToolTipText = odb.Items(i)
