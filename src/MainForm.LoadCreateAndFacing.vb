@@ -96,11 +96,11 @@ Partial Friend Class MainForm
 				ElseIf File.Exists(AppDomain.CurrentDomain.BaseDirectory & "icon\" & a(4) & "(" & a(1).Substring(0, 3) & ")" & "_01" & ".jpg") Then
 					bmp = DevIL.DevIL.LoadBitmap(AppDomain.CurrentDomain.BaseDirectory & "icon\" & a(4) & "(" & a(1).Substring(0, 3) & ")" & "_01" & ".jpg")
 				ElseIf File.Exists(_mowfolder & "\mods\" & _active_mod & "\resource\interface\scene\unit_icon\" & a(4) & ".ebm") Then
-					Dim a1 As New StreamReader(_mowfolder & "\mods\" & _active_mod & "\resource\interface\scene\unit_icon\" & a(4) & ".ebm")
-					Dim line2 As String = a1.ReadLine
-					line2 = a1.ReadLine
-					line2 = a1.ReadLine
-					a1.Close()
+					Dim ebm As New StreamReader(_mowfolder & "\mods\" & _active_mod & "\resource\interface\scene\unit_icon\" & a(4) & ".ebm")
+					Dim line2 As String = ebm.ReadLine
+					line2 = ebm.ReadLine
+					line2 = ebm.ReadLine
+					ebm.Close()
 					' An empty string also equals Nothing here, so an .ebm with fewer than three
 					' lines or a blank third line is skipped.
 					If line2 <> Nothing Then
@@ -116,11 +116,11 @@ Partial Friend Class MainForm
 						End If
 					End If
 				ElseIf File.Exists(_mowfolder & "\mods\" & _active_mod & "\resource\interface\scene\unit_icon\" & a(4) & "(" & a(1).Substring(0, 3) & ")" & ".ebm") Then
-					Dim a1 As New StreamReader(_mowfolder & "\mods\" & _active_mod & "\resource\interface\scene\unit_icon\" & a(4) & "(" & a(1).Substring(0, 3) & ")" & ".ebm")
-					Dim line2 As String = a1.ReadLine
-					line2 = a1.ReadLine
-					line2 = a1.ReadLine
-					a1.Close()
+					Dim ebm As New StreamReader(_mowfolder & "\mods\" & _active_mod & "\resource\interface\scene\unit_icon\" & a(4) & "(" & a(1).Substring(0, 3) & ")" & ".ebm")
+					Dim line2 As String = ebm.ReadLine
+					line2 = ebm.ReadLine
+					line2 = ebm.ReadLine
+					ebm.Close()
 					If line2 <> Nothing Then
 						line2 = line2.Substring(line2.IndexOf(""""c))
 						line2 = line2.Substring(1, line2.Length - 6)

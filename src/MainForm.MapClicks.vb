@@ -16,11 +16,11 @@ Partial Friend Class MainForm
             ' trovo allievo attivo
             For Each c As Control In panel4.Controls
                 If TypeOf c Is PictureBox Then
-                    Dim l As PictureBox = CType(c, PictureBox)
+                    Dim pic As PictureBox = CType(c, PictureBox)
 
                     ' A non-zero border marks the selected unit. Only the first selected unit gets
                     ' the segment, because of Exit For.
-                    If l.BorderStyle > 0 Then
+                    If pic.BorderStyle > 0 Then
                         ' controll sullo spostamento waypoint del mezzo
                         For index = 0 To 1
                             For i As Integer = 0 To mezzi_simulati(index).Count - 1
@@ -28,11 +28,11 @@ Partial Friend Class MainForm
                                 ' A record with more than 9 fields has a waypoint path in field 8.
                                 ' Field 5 holds the name of the unit's PictureBox.
                                 If mezzo.Length > 9 Then
-                                    If mezzo(5) = l.Name Then
+                                    If mezzo(5) = pic.Name Then
                                         ' A unit that already has a path gets no new segment. It
                                         ' is deselected, and the handler stops.
                                         MsgBox("Delete first the waypoint path...")
-                                        l.BorderStyle = BorderStyle.None
+                                        pic.BorderStyle = BorderStyle.None
                                         Exit Sub
                                     End If
                                 End If
@@ -40,35 +40,35 @@ Partial Friend Class MainForm
                         Next
 
                         ' aggiunta percorso
-                        Dim Line17 As New LineShape
-                        Dim Line8() As String = percorsi(0).split(":")
+                        Dim linea As New LineShape
+                        Dim inizio() As String = percorsi(0).split(":")
                         ' The segment name is field 1 of the first entry plus the entry count, so
                         ' "A" with 3 entries gives "A3". Waypoint records later find their line
                         ' through this name with IndexOfKey.
-                        Line17.Name = Line8(1) & percorsi.Count.ToString
-                        Line17.Parent = canvas
-                        Line17.BorderWidth = 2
+                        linea.Name = inizio(1) & percorsi.Count.ToString
+                        linea.Parent = canvas
+                        linea.BorderWidth = 2
                         Dim posizione() As String = percorsi.Item(percorsi.Count - 1).split(":")
                         ' The first percorsi entry carries one extra leading field, so its
                         ' coordinates sit at indexes 2 and 3 instead of 1 and 2. Stored points are
                         ' unzoomed and are multiplied by the zoom factor in panel4.Tag.
-                        Line17.StartPoint = New Point(posizione(1 + IIf(percorsi.Count = 1, 1, 0)) * panel4.Tag, posizione(2 + IIf(percorsi.Count = 1, 1, 0)) * panel4.Tag)
+                        linea.StartPoint = New Point(posizione(1 + IIf(percorsi.Count = 1, 1, 0)) * panel4.Tag, posizione(2 + IIf(percorsi.Count = 1, 1, 0)) * panel4.Tag)
                         ' The end point is the click position, which is already in zoomed panel
                         ' pixels and is not scaled.
-                        Line17.EndPoint = New Point(e.X, e.Y)
+                        linea.EndPoint = New Point(e.X, e.Y)
 
                         ' A first character of "0" marks a blue path. Any other value draws the
                         ' segment red.
                         If percorsi(0).substring(0, 1) = 0 Then ' percorso esclusivo sto+san in un waypoint
-                            Line17.BorderColor = Color.Blue
+                            linea.BorderColor = Color.Blue
                         Else ' percorso manovra
-                            Line17.BorderColor = Color.Red
+                            linea.BorderColor = Color.Red
                         End If
 
-                        AddHandler Line17.MouseDoubleClick, AddressOf lineaMouseDoubleClick
-                        AddHandler Line17.MouseClick, AddressOf lineaMouseClick
+                        AddHandler linea.MouseDoubleClick, AddressOf lineaMouseDoubleClick
+                        AddHandler linea.MouseClick, AddressOf lineaMouseClick
 
-                        l.BringToFront()
+                        pic.BringToFront()
                         sender.BringToFront()
 
                         traccio = True

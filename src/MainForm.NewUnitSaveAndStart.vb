@@ -10,7 +10,7 @@ Imports System.Linq
 Partial Class MainForm
 	Inherits System.Windows.Forms.Form
 	Public sub crea_nuovo(icona as Object,coord as Point)
-		Dim ne As Integer, i As Integer, el() As String,ee As String, elements() As String, num_el As Integer,s As Microsoft.VisualBasic.PowerPacks.LineShape
+		Dim ne As Integer, el() As String
 		' Only the palette icon, named "icona", spawns a new unit; any other icon passed in is an
 		' existing unit being moved.
 		If icona.name="icona" Then
@@ -90,7 +90,7 @@ Partial Class MainForm
 						el(7)=coord.Y
 						If el.length > 8 then
 							'abbiamo un gurppo!!
-							Dim gruppo As String=Nothing,g() as String,subelements as string() , sub_el as microsoft.visualbasic.powerpacks.lineshape
+							Dim gruppo As String=Nothing,g() as String, sub_el as microsoft.visualbasic.powerpacks.lineshape
 							' In a "#" group field, the part before the first "#" is rebuilt from
 							' this unit's side, name and new position; the group name is taken
 							' from the part after it, up to ":".

@@ -4,9 +4,6 @@ Imports Microsoft.VisualBasic.PowerPacks
 Partial Class MainForm
     Inherits System.Windows.Forms.Form
 
-#Region "*fazione*"
-#End Region
-
 
     Sub ElencoSelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs)
         Dim descr() As String
@@ -196,19 +193,19 @@ Partial Class MainForm
             sender.BorderStyle = BorderStyle.FixedSingle
             Me.percorsi.Clear()
             For num_vett As Integer = 0 To 1
-                For apina As Integer = 0 To mezzi_simulati(num_vett).Count - 1
-                    Dim mare() As String = mezzi_simulati(num_vett)(apina).Split(";")
-                    If sender.name = mare(5) Then
+                For idx As Integer = 0 To mezzi_simulati(num_vett).Count - 1
+                    Dim fields() As String = mezzi_simulati(num_vett)(idx).Split(";")
+                    If sender.name = fields(5) Then
                         ' Stores fields 0, 5, 6 and 7 joined by colons, for the one unit found.
-                        Me.percorsi.Add(mare(0) & ":" & mare(5) & ":" & mare(6).ToString & ":" & mare(7).ToString)
+                        Me.percorsi.Add(fields(0) & ":" & fields(5) & ":" & fields(6).ToString & ":" & fields(7).ToString)
                         ' A record whose field 0 begins with "0" drives the first set of direction
                         ' buttons, any other record drives the second set.
-                        If mare(0).StartsWith(0) Then
+                        If fields(0).StartsWith(0) Then
                             panel2.Enabled = True 'Il pannello dei movimenti veicolo pur essendo Disabiltato viene colorato
                             panel3.Enabled = False
                             ' A trailing "-" in field 0 means no direction is set, so every button
                             ' of that set is cleared.
-                            If mare(0).EndsWith("-") Then
+                            If fields(0).EndsWith("-") Then
                                 up0.Checked = False
                                 ne0.Checked = False
                                 right0.Checked = False
@@ -221,7 +218,7 @@ Partial Class MainForm
                         Else
                             panel2.Enabled = False
                             panel3.Enabled = True
-                            If mare(0).EndsWith("-") Then
+                            If fields(0).EndsWith("-") Then
                                 up1.Checked = False
                                 ne1.Checked = False
                                 right1.Checked = False
@@ -254,31 +251,31 @@ Partial Class MainForm
                         roster_h.Items.Remove(istr)
                         panel4.Controls.Remove(sender)
                         For Each riga As String In mezzi_simulati(0)
-                            Dim emme() As String = riga.Split(";")
-                            If emme(5) = sender.name Then
+                            Dim fields() As String = riga.Split(";")
+                            If fields(5) = sender.name Then
                                 ' The collection is changed while it is being enumerated, so the
                                 ' loop must exit right after the removal.
                                 mezzi_simulati(0).Remove(riga)
-                                If emme.Length > 8 Then
-                                    Dim AA() As String = Nothing
+                                If fields.Length > 8 Then
+                                    Dim lines() As String = Nothing
                                     ' Field 8 is either one line name or a list split on "#" whose
                                     ' first element is skipped; every later element is "name:..."
                                     ' and only the part before the colon names a line.
-                                    If emme(8).Contains("#") Then
-                                        AA = emme(8).Split("#")
-                                        For m As Integer = 1 To AA.Length - 1
-                                            Dim pina() As String = AA(m).Split(":")
-                                            For Each la_bella As LineShape In canvas.Shapes
-                                                If la_bella.Name = pina(0) Then
-                                                    canvas.Shapes.Remove(la_bella)
+                                    If fields(8).Contains("#") Then
+                                        lines = fields(8).Split("#")
+                                        For m As Integer = 1 To lines.Length - 1
+                                            Dim lineparts() As String = lines(m).Split(":")
+                                            For Each shape As LineShape In canvas.Shapes
+                                                If shape.Name = lineparts(0) Then
+                                                    canvas.Shapes.Remove(shape)
                                                     Exit For
                                                 End If
                                             Next
                                         Next
                                     Else
-                                        For Each la_bella As LineShape In canvas.Shapes
-                                            If la_bella.Name = emme(8) Then
-                                                canvas.Shapes.Remove(la_bella)
+                                        For Each shape As LineShape In canvas.Shapes
+                                            If shape.Name = fields(8) Then
+                                                canvas.Shapes.Remove(shape)
                                                 Exit For
                                             End If
                                         Next
@@ -286,8 +283,8 @@ Partial Class MainForm
                                 End If
                                 ' The extra shape named after the unit with an "F" suffix is
                                 ' removed by key, separately from the path lines.
-                                If canvas.Shapes.ContainsKey(emme(5) & "F") Then
-                                    canvas.Shapes.RemoveAt(canvas.Shapes.IndexOfKey(emme(5) & "F"))
+                                If canvas.Shapes.ContainsKey(fields(5) & "F") Then
+                                    canvas.Shapes.RemoveAt(canvas.Shapes.IndexOfKey(fields(5) & "F"))
                                 End If
                                 Exit For
                             End If
@@ -308,31 +305,31 @@ Partial Class MainForm
                 ' Units not found in the first roster are searched in the second, paired with the
                 ' second set of simulated records.
                 For Each ista As String In roster_c.Items
-                    Dim eleme() As String = ista.Split(",")
-                    If eleme(1) = sender.name Then
+                    Dim elem() As String = ista.Split(",")
+                    If elem(1) = sender.name Then
                         roster_c.Items.Remove(ista)
                         panel4.Controls.Remove(sender)
                         For Each riga As String In mezzi_simulati(1)
-                            Dim mimma() As String = riga.Split(";")
-                            If mimma(5) = sender.name Then
+                            Dim fields() As String = riga.Split(";")
+                            If fields(5) = sender.name Then
                                 mezzi_simulati(1).Remove(riga)
-                                If mimma.Length > 8 Then
-                                    Dim BB() As String = Nothing
-                                    If mimma(8).Contains("#") Then
-                                        BB = mimma(8).Split("#")
-                                        For v As Integer = 1 To BB.Length - 1
-                                            Dim pina2() As String = BB(v).Split(":")
-                                            For Each la_bella2 As LineShape In canvas.Shapes
-                                                If la_bella2.Name = pina2(0) Then
-                                                    canvas.Shapes.Remove(la_bella2)
+                                If fields.Length > 8 Then
+                                    Dim lines() As String = Nothing
+                                    If fields(8).Contains("#") Then
+                                        lines = fields(8).Split("#")
+                                        For v As Integer = 1 To lines.Length - 1
+                                            Dim lineparts() As String = lines(v).Split(":")
+                                            For Each shape As LineShape In canvas.Shapes
+                                                If shape.Name = lineparts(0) Then
+                                                    canvas.Shapes.Remove(shape)
                                                     Exit For
                                                 End If
                                             Next
                                         Next
                                     Else
-                                        For Each la_bella2 As LineShape In canvas.Shapes
-                                            If la_bella2.Name = mimma(8) Then
-                                                canvas.Shapes.Remove(la_bella2)
+                                        For Each shape As LineShape In canvas.Shapes
+                                            If shape.Name = fields(8) Then
+                                                canvas.Shapes.Remove(shape)
                                                 Exit For
                                             End If
                                         Next

@@ -360,8 +360,8 @@ Partial Friend Class Mission
         If vind = 0 Then
             For do_vist1 = 0 To _entitymanager._squadmanager._squads.Count - 1
                 If _entitymanager._squadmanager._squads(do_vist1)._player.index = 0 And _entitymanager._squadmanager._squads(do_vist1)._name.substring(1, 1) <> 6 And _entitymanager._squadmanager._squads(do_vist1).Crew = False Then
-                    Dim Hex As String = _squadmanager._squads(do_vist1)._members(0).hex
-                    Dim Mid As String = _squadmanager._squads(do_vist1)._members(0).mid
+                    Dim hexid As String = _squadmanager._squads(do_vist1)._members(0).hex
+                    Dim mids As String = _squadmanager._squads(do_vist1)._members(0).mid
                     FileArray.Add(StrDup(3, vbTab) & "{" & Chr(34) & "vista" & vind & Chr(34))
                     FileArray.Add(StrDup(4, vbTab) & "{condition")
                     FileArray.Add(StrDup(5, vbTab) & "{terms")
@@ -376,14 +376,14 @@ Partial Friend Class Mission
                     FileArray.Add(StrDup(6, vbTab) & "{condition")
                     FileArray.Add(StrDup(7, vbTab) & "{type entities}")
                     FileArray.Add(StrDup(7, vbTab) & "{selector")
-                    FileArray.Add(StrDup(8, vbTab) & "{mids " & Mid & "}")
+                    FileArray.Add(StrDup(8, vbTab) & "{mids " & mids & "}")
 
                     FileArray.Add(StrDup(8, vbTab) & "{state " & Chr(34) & "not dead" & Chr(34) & "}")
                     FileArray.Add(StrDup(7, vbTab) & "}")
                     FileArray.Add(StrDup(6, vbTab) & "}")
 
                     FileArray.Add(StrDup(6, vbTab) & "{" & Chr(34) & "camera_follow_bone" & Chr(34))
-                    FileArray.Add(StrDup(7, vbTab) & "{entity " & Hex & "}")
+                    FileArray.Add(StrDup(7, vbTab) & "{entity " & hexid & "}")
                     FileArray.Add(StrDup(7, vbTab) & "{bone foresight2rot}")
                     FileArray.Add(StrDup(7, vbTab) & "{fov 0}")
 
@@ -408,7 +408,7 @@ Partial Friend Class Mission
                     FileArray.Add(StrDup(6, vbTab) & "{condition")
                     FileArray.Add(StrDup(7, vbTab) & "{type entities}")
                     FileArray.Add(StrDup(7, vbTab) & "{selector")
-                    FileArray.Add(StrDup(8, vbTab) & "{mids " & Mid & "}")
+                    FileArray.Add(StrDup(8, vbTab) & "{mids " & mids & "}")
 
                     FileArray.Add(StrDup(8, vbTab) & "{state dead}")
                     FileArray.Add(StrDup(7, vbTab) & "}")
@@ -416,7 +416,7 @@ Partial Friend Class Mission
 
 
                     FileArray.Add(StrDup(6, vbTab) & "{" & Chr(34) & "camera_follow_bone" & Chr(34))
-                    FileArray.Add(StrDup(7, vbTab) & "{entity " & Hex & "}")
+                    FileArray.Add(StrDup(7, vbTab) & "{entity " & hexid & "}")
                     FileArray.Add(StrDup(7, vbTab) & "{bone foresight2rot}")
                     FileArray.Add(StrDup(7, vbTab) & "{fov 0}")
 

@@ -1,8 +1,6 @@
 Imports System.Collections
 Imports System.Xml
 
-#Region "Mission"
-
 Partial Class Mission
     Inherits FileHandler
 
@@ -203,7 +201,7 @@ Partial Class Mission
             i6 = 0
             Dim i7, i8 As Integer
             Dim indexx As Integer = 0
-            Dim riccio As Integer
+            Dim idx As Integer
 
             i7 = pl.SquadTypes.Count
             i8 = pl.tipoveicoli.Count
@@ -242,14 +240,14 @@ Partial Class Mission
 
             For k As Integer = 1 To i2
 
-                riccio = 0
-                riccio = k - 1
+                idx = 0
+                idx = k - 1
 
                 ' Category 0 units are made here, with their transport truck when the type names
                 ' one.
-                If pl.tipoveicoli(riccio).category = 0 Then
+                If pl.tipoveicoli(idx).category = 0 Then
 
-                    Dim tipo As EntityType = pl.tipoveicoli(riccio)
+                    Dim tipo As EntityType = pl.tipoveicoli(idx)
                     Dim v As Entity = Me._entitymanager.AddVehicle(tipo, pl)
 
                     If tipo.truck IsNot Nothing Then
@@ -289,19 +287,19 @@ Partial Class Mission
 
             For ss As Integer = 1 To i3
 
-                Dim roccio As Integer = 0
-                roccio = ss - 1
+                Dim air_idx As Integer = 0
+                air_idx = ss - 1
 
                 ' Category 8 and 88 types get a radio operator, unless riferimenti already names a
                 ' Marconist.
-                If (pl.tipoveicoli(roccio).category = 8 Or pl.tipoveicoli(roccio).category = 88) _
-                    And Not pl.tipoveicoli(roccio).riferimenti.Contains("Marconist") Then
+                If (pl.tipoveicoli(air_idx).category = 8 Or pl.tipoveicoli(air_idx).category = 88) _
+                    And Not pl.tipoveicoli(air_idx).riferimenti.Contains("Marconist") Then
 
-                    Dim tappo As EntityType = pl.tipoveicoli(roccio)
+                    Dim tipo As EntityType = pl.tipoveicoli(air_idx)
                     Dim v2 As Entity = Nothing
 
                     'creo il radiomarconista 
-                    v2 = Me._entitymanager.AddVehicle(tappo, pl)
+                    v2 = Me._entitymanager.AddVehicle(tipo, pl)
 
                 End If
 
@@ -318,5 +316,3 @@ Partial Class Mission
     End Sub
 
 End Class
-
-#End Region
