@@ -220,12 +220,12 @@ Partial Class Mission
         Dim r As ArrayList = _waypoints(player.Index)
         Dim off As Integer = getWaypointOffset(player)
         Dim wpindex As Integer = off + Index
-        newwaypoint = StrDup(3, CType(vbTab, Char)) + "{""" + wpindex.ToString + """" + vbCrLf
+        newwaypoint = StrDup(3, vbTab) + "{""" + wpindex.ToString + """" + vbCrLf
         Dim p As Point3D
         ' Entries read here must be Point3D. A PointF entry in this player's list fails this
         ' conversion.
         p = CType(r(Index), Point3D)
-        newwaypoint += StrDup(4, CType(vbTab, Char)) + "{position " + Local.FloatToString(p.X).ToString + " " + Local.FloatToString(p.Y).ToString + " 0}" + vbCrLf
+        newwaypoint += StrDup(4, vbTab) + "{position " + Local.FloatToString(p.X).ToString + " " + Local.FloatToString(p.Y).ToString + " 0}" + vbCrLf
 
         found = False
         For i As Integer = 0 To _squadmanager.getCount - 1
@@ -235,8 +235,8 @@ Partial Class Mission
                 ' 6 gets transport point "106", which the transition line refers to by that
                 ' number.
                 Dim waypointTransport As Integer = wpindex + 100
-                newwaypoint += StrDup(4, CType(vbTab, Char)) + "{transition""" + waypointTransport.ToString + """}" + vbCrLf
-                newwaypoint += StrDup(3, CType(vbTab, Char)) + "}" + vbCrLf
+                newwaypoint += StrDup(4, vbTab) + "{transition""" + waypointTransport.ToString + """}" + vbCrLf
+                newwaypoint += StrDup(3, vbTab) + "}" + vbCrLf
                 Dim xbase As Single = ds._transport.Position.X
                 Dim ybase As Single = ds._transport.Position.Y
                 Dim xsize As Single = Math.Abs(_map._bounds(0)) + Math.Abs(_map._bounds(2))
@@ -249,17 +249,17 @@ Partial Class Mission
                 Dim ny As Single = ybase + ((ysize) And (ybase < 0)) + (((-ysize) And (ybase >= 0)))
 
 
-                newwaypoint += StrDup(3, CType(vbTab, Char)) + "{""" + waypointTransport.ToString + """" + vbCrLf
-                newwaypoint += StrDup(4, CType(vbTab, Char)) + "{position " + Local.FloatToString(nx).ToString + " " + Local.FloatToString(ny).ToString + " 0" + "}" + vbCrLf
-                newwaypoint += StrDup(4, CType(vbTab, Char)) + "{radius 50}" + vbCrLf
-                newwaypoint += StrDup(3, CType(vbTab, Char)) + "}"
+                newwaypoint += StrDup(3, vbTab) + "{""" + waypointTransport.ToString + """" + vbCrLf
+                newwaypoint += StrDup(4, vbTab) + "{position " + Local.FloatToString(nx).ToString + " " + Local.FloatToString(ny).ToString + " 0" + "}" + vbCrLf
+                newwaypoint += StrDup(4, vbTab) + "{radius 50}" + vbCrLf
+                newwaypoint += StrDup(3, vbTab) + "}"
                 found = True
                 Exit For
             End If
         Next i
         If Not found Then
-            newwaypoint += StrDup(4, CType(vbTab, Char)) + "{radius 50}" + vbCrLf
-            newwaypoint += StrDup(3, CType(vbTab, Char)) + "}"
+            newwaypoint += StrDup(4, vbTab) + "{radius 50}" + vbCrLf
+            newwaypoint += StrDup(3, vbTab) + "}"
         End If
 
         Return newwaypoint
@@ -314,33 +314,33 @@ Partial Class Mission
             ' Eight or more path fields give a movement state. Nine or more also give waypoint
             ' handling, which reads fields 8 and 9.
             If percorso.Length > 7 Then
-                action += StrDup(5, CType(vbTab, Char)) + "{""squad_state""" + vbCrLf
-                action += StrDup(6, CType(vbTab, Char)) + "{squad """ + nomesq + """}" + vbCrLf
-                action += StrDup(6, CType(vbTab, Char)) + "{movement" + vbCrLf
+                action += StrDup(5, vbTab) + "{""squad_state""" + vbCrLf
+                action += StrDup(6, vbTab) + "{squad """ + nomesq + """}" + vbCrLf
+                action += StrDup(6, vbTab) + "{movement" + vbCrLf
                 Dim mode As String = "normal"
 
-                action += StrDup(7, CType(vbTab, Char)) + "{mode " + mode + "}" + vbCrLf
-                action += StrDup(7, CType(vbTab, Char)) + "{type normal}" + vbCrLf
-                action += StrDup(6, CType(vbTab, Char)) + "}" + vbCrLf
+                action += StrDup(7, vbTab) + "{mode " + mode + "}" + vbCrLf
+                action += StrDup(7, vbTab) + "{type normal}" + vbCrLf
+                action += StrDup(6, vbTab) + "}" + vbCrLf
 
-                action += StrDup(5, CType(vbTab, Char)) + "}" + vbCrLf
+                action += StrDup(5, vbTab) + "}" + vbCrLf
                 If percorso.Length > 9 Then
                     If category <> 7 And Not nomesq.Contains("paratroop") Then
                         ' This opens a waypoint block that is closed only by the matching lines
                         ' below. Both places must test the same condition, or the braces in the
                         ' script will not balance.
-                        action += StrDup(5, CType(vbTab, Char)) + "{""waypoint""" + vbCrLf
-                        action += StrDup(6, CType(vbTab, Char)) + "{""who""" + vbCrLf
-                        action += StrDup(7, CType(vbTab, Char)) + "{type actor}" + vbCrLf
-                        action += StrDup(7, CType(vbTab, Char)) + "{actors" + vbCrLf
-                        action += StrDup(8, CType(vbTab, Char)) + "{mids " + MIDs + "}" + vbCrLf
-                        action += StrDup(7, CType(vbTab, Char)) + "}" + vbCrLf
-                        action += StrDup(6, CType(vbTab, Char)) + "}" + vbCrLf
-                        action += StrDup(6, CType(vbTab, Char)) + "{action" + vbCrLf
-                        action += StrDup(7, CType(vbTab, Char)) + "{type start}" + vbCrLf
+                        action += StrDup(5, vbTab) + "{""waypoint""" + vbCrLf
+                        action += StrDup(6, vbTab) + "{""who""" + vbCrLf
+                        action += StrDup(7, vbTab) + "{type actor}" + vbCrLf
+                        action += StrDup(7, vbTab) + "{actors" + vbCrLf
+                        action += StrDup(8, vbTab) + "{mids " + MIDs + "}" + vbCrLf
+                        action += StrDup(7, vbTab) + "}" + vbCrLf
+                        action += StrDup(6, vbTab) + "}" + vbCrLf
+                        action += StrDup(6, vbTab) + "{action" + vbCrLf
+                        action += StrDup(7, vbTab) + "{type start}" + vbCrLf
                     End If
                     'local percorso
-                    Dim waypointstring As String() = percorso(8).Split(CType("#", Char))
+                    Dim waypointstring As String() = percorso(8).Split("#"c)
 
 
                     ' A value of -1 means the squad has no target waypoint and follows its own
@@ -381,7 +381,7 @@ Partial Class Mission
                                     wp_path += 2
                                 Else
                                     If ds._percorso.Length > 9 Then
-                                        Dim waypointstring3 As String() = ds._percorso(8).Split(CType("#", Char))
+                                        Dim waypointstring3 As String() = ds._percorso(8).Split("#"c)
 
 
                                         If Not ds._name.Contains("paratroop") And Not ds._name.Substring(1, 1) = 7 Then
@@ -444,9 +444,9 @@ Partial Class Mission
                         ' closing braces are skipped for the same squads.
                         If category <> 7 And Not nomesq.Contains("paratroop") Then
 
-                            action += StrDup(7, CType(vbTab, Char)) + "{waypoint """ + Trim(waypoint) + """}" + vbCrLf
-                            action += StrDup(6, CType(vbTab, Char)) + "}" + vbCrLf
-                            action += StrDup(5, CType(vbTab, Char)) + "}" + vbCrLf
+                            action += StrDup(7, vbTab) + "{waypoint """ + Trim(waypoint) + """}" + vbCrLf
+                            action += StrDup(6, vbTab) + "}" + vbCrLf
+                            action += StrDup(5, vbTab) + "}" + vbCrLf
                         End If
                     End If
 
@@ -487,29 +487,29 @@ Partial Class Mission
 
                 ' Two triggers are made per truck. The first attaches, waits 2 seconds and sends
                 ' the truck to its waypoint. The second unlinks once the condition below holds.
-                truckcond = StrDup(3, CType(vbTab, Char)) + "{""Gun truck/traina_" + MIDs + """" + vbCrLf
-                truckcond += StrDup(4, CType(vbTab, Char)) + "{actions" + vbCrLf
-                truckcond += StrDup(5, CType(vbTab, Char)) + "{""delay""" + vbCrLf
+                truckcond = StrDup(3, vbTab) + "{""Gun truck/traina_" + MIDs + """" + vbCrLf
+                truckcond += StrDup(4, vbTab) + "{actions" + vbCrLf
+                truckcond += StrDup(5, vbTab) + "{""delay""" + vbCrLf
                 ' Random.Next excludes the upper bound, so the attach waits 10 to 19 seconds.
-                truckcond += StrDup(6, CType(vbTab, Char)) + "{time " + (_map.rand.Next(10, 20)).ToString + "}" + vbCrLf
-                truckcond += StrDup(5, CType(vbTab, Char)) + "}" + vbCrLf
-                truckcond += StrDup(5, CType(vbTab, Char)) + "{""action""" + vbCrLf
-                truckcond += StrDup(6, CType(vbTab, Char)) + "{selector" + vbCrLf
-                truckcond += StrDup(7, CType(vbTab, Char)) + "{mids " + MIDs + "}" + vbCrLf
-                truckcond += StrDup(6, CType(vbTab, Char)) + "}" + vbCrLf
-                truckcond += StrDup(6, CType(vbTab, Char)) + "{action attach}" + vbCrLf
-                truckcond += StrDup(6, CType(vbTab, Char)) + "{target" + vbCrLf
-                truckcond += StrDup(7, CType(vbTab, Char)) + "{mids " + parent.MID.ToString + "}" + vbCrLf
-                truckcond += StrDup(6, CType(vbTab, Char)) + "}" + vbCrLf
-                truckcond += StrDup(5, CType(vbTab, Char)) + "}" + vbCrLf
-                truckcond += StrDup(5, CType(vbTab, Char)) + "{""delay""" + vbCrLf
-                truckcond += StrDup(6, CType(vbTab, Char)) + "{time 2}" + vbCrLf
-                truckcond += StrDup(5, CType(vbTab, Char)) + "}" + vbCrLf
-                truckcond += StrDup(5, CType(vbTab, Char)) + "{""actor_to_waypoint""" + vbCrLf
-                truckcond += StrDup(6, CType(vbTab, Char)) + "{selector" + vbCrLf
-                truckcond += StrDup(7, CType(vbTab, Char)) + "{mids " + MIDs + "}" + vbCrLf
+                truckcond += StrDup(6, vbTab) + "{time " + (_map.rand.Next(10, 20)).ToString + "}" + vbCrLf
+                truckcond += StrDup(5, vbTab) + "}" + vbCrLf
+                truckcond += StrDup(5, vbTab) + "{""action""" + vbCrLf
+                truckcond += StrDup(6, vbTab) + "{selector" + vbCrLf
+                truckcond += StrDup(7, vbTab) + "{mids " + MIDs + "}" + vbCrLf
+                truckcond += StrDup(6, vbTab) + "}" + vbCrLf
+                truckcond += StrDup(6, vbTab) + "{action attach}" + vbCrLf
+                truckcond += StrDup(6, vbTab) + "{target" + vbCrLf
+                truckcond += StrDup(7, vbTab) + "{mids " + parent.MID.ToString + "}" + vbCrLf
+                truckcond += StrDup(6, vbTab) + "}" + vbCrLf
+                truckcond += StrDup(5, vbTab) + "}" + vbCrLf
+                truckcond += StrDup(5, vbTab) + "{""delay""" + vbCrLf
+                truckcond += StrDup(6, vbTab) + "{time 2}" + vbCrLf
+                truckcond += StrDup(5, vbTab) + "}" + vbCrLf
+                truckcond += StrDup(5, vbTab) + "{""actor_to_waypoint""" + vbCrLf
+                truckcond += StrDup(6, vbTab) + "{selector" + vbCrLf
+                truckcond += StrDup(7, vbTab) + "{mids " + MIDs + "}" + vbCrLf
                 'local percorso
-                Dim waypointstring As String() = percorso(8).Split(CType("#", Char))
+                Dim waypointstring As String() = percorso(8).Split("#"c)
                 Dim wp_id2 As Integer
                 If percorso(9) <> -1 Then
 
@@ -540,7 +540,7 @@ Partial Class Mission
                                 wp_path += 2
                             Else
                                 If ds._percorso.Length > 9 Then
-                                    Dim waypointstring3 As String() = ds._percorso(8).Split(CType("#", Char))
+                                    Dim waypointstring3 As String() = ds._percorso(8).Split("#"c)
 
 
                                     If Not ds._name.Contains("paratroop") And Not ds._name.Substring(1, 1) = 7 Then
@@ -589,53 +589,53 @@ Partial Class Mission
                 End If
 
 
-                truckcond += StrDup(6, CType(vbTab, Char)) + "}" + vbCrLf
+                truckcond += StrDup(6, vbTab) + "}" + vbCrLf
 
-                truckcond += StrDup(6, CType(vbTab, Char)) + "{waypoint """ + Trim(waypoint) + """}" + vbCrLf
-                truckcond += StrDup(5, CType(vbTab, Char)) + "}" + vbCrLf
-                truckcond += StrDup(4, CType(vbTab, Char)) + "}" + vbCrLf
-                truckcond += StrDup(3, CType(vbTab, Char)) + "}" + vbCrLf
+                truckcond += StrDup(6, vbTab) + "{waypoint """ + Trim(waypoint) + """}" + vbCrLf
+                truckcond += StrDup(5, vbTab) + "}" + vbCrLf
+                truckcond += StrDup(4, vbTab) + "}" + vbCrLf
+                truckcond += StrDup(3, vbTab) + "}" + vbCrLf
 
-                truckcond += StrDup(3, CType(vbTab, Char)) + "{""Gun truck/sgancia_" + MIDs + """" + vbCrLf
-                truckcond += StrDup(4, CType(vbTab, Char)) + "{condition" + vbCrLf
-                truckcond += StrDup(5, CType(vbTab, Char)) + "{type 1}" + vbCrLf
-                truckcond += StrDup(5, CType(vbTab, Char)) + "{terms" + vbCrLf
-                truckcond += StrDup(6, CType(vbTab, Char)) + "{""1.entities""" + vbCrLf
-                truckcond += StrDup(7, CType(vbTab, Char)) + "{selector" + vbCrLf
-                truckcond += StrDup(8, CType(vbTab, Char)) + "{mids " + parent.MID.ToString + "}" + vbCrLf
+                truckcond += StrDup(3, vbTab) + "{""Gun truck/sgancia_" + MIDs + """" + vbCrLf
+                truckcond += StrDup(4, vbTab) + "{condition" + vbCrLf
+                truckcond += StrDup(5, vbTab) + "{type 1}" + vbCrLf
+                truckcond += StrDup(5, vbTab) + "{terms" + vbCrLf
+                truckcond += StrDup(6, vbTab) + "{""1.entities""" + vbCrLf
+                truckcond += StrDup(7, vbTab) + "{selector" + vbCrLf
+                truckcond += StrDup(8, vbTab) + "{mids " + parent.MID.ToString + "}" + vbCrLf
                 ' The release zone name is "obj" followed by wp_id2, so wp_id2 must match an
                 ' objective zone written elsewhere.
-                truckcond += StrDup(8, CType(vbTab, Char)) + "{zone ""obj" + wp_id2.ToString + """}" + vbCrLf
+                truckcond += StrDup(8, vbTab) + "{zone ""obj" + wp_id2.ToString + """}" + vbCrLf
 
-                truckcond += StrDup(7, CType(vbTab, Char)) + "}" + vbCrLf
-                truckcond += StrDup(6, CType(vbTab, Char)) + "}" + vbCrLf
-                truckcond += StrDup(6, CType(vbTab, Char)) + "{""2.entities""" + vbCrLf
-                truckcond += StrDup(7, CType(vbTab, Char)) + "{selector" + vbCrLf
-                truckcond += StrDup(8, CType(vbTab, Char)) + "{mids " + MIDs + "}" + vbCrLf
+                truckcond += StrDup(7, vbTab) + "}" + vbCrLf
+                truckcond += StrDup(6, vbTab) + "}" + vbCrLf
+                truckcond += StrDup(6, vbTab) + "{""2.entities""" + vbCrLf
+                truckcond += StrDup(7, vbTab) + "{selector" + vbCrLf
+                truckcond += StrDup(8, vbTab) + "{mids " + MIDs + "}" + vbCrLf
                 ' The unlink fires only when the parent is in that zone and no entity with these
                 ' MIDs is inhabited.
-                truckcond += StrDup(8, CType(vbTab, Char)) + "{state inhabited}" + vbCrLf
-                truckcond += StrDup(7, CType(vbTab, Char)) + "}" + vbCrLf
-                truckcond += StrDup(7, CType(vbTab, Char)) + "{count" + vbCrLf
-                truckcond += StrDup(8, CType(vbTab, Char)) + "{op ""==""}" + vbCrLf
-                truckcond += StrDup(8, CType(vbTab, Char)) + "{value 0}" + vbCrLf
-                truckcond += StrDup(7, CType(vbTab, Char)) + "}" + vbCrLf
-                truckcond += StrDup(6, CType(vbTab, Char)) + "}" + vbCrLf
+                truckcond += StrDup(8, vbTab) + "{state inhabited}" + vbCrLf
+                truckcond += StrDup(7, vbTab) + "}" + vbCrLf
+                truckcond += StrDup(7, vbTab) + "{count" + vbCrLf
+                truckcond += StrDup(8, vbTab) + "{op ""==""}" + vbCrLf
+                truckcond += StrDup(8, vbTab) + "{value 0}" + vbCrLf
+                truckcond += StrDup(7, vbTab) + "}" + vbCrLf
+                truckcond += StrDup(6, vbTab) + "}" + vbCrLf
 
-                truckcond += StrDup(5, CType(vbTab, Char)) + "}" + vbCrLf
-                truckcond += StrDup(4, CType(vbTab, Char)) + "}" + vbCrLf
-                truckcond += StrDup(4, CType(vbTab, Char)) + "{actions" + vbCrLf
-                truckcond += StrDup(5, CType(vbTab, Char)) + "{""linker""" + vbCrLf
-                truckcond += StrDup(6, CType(vbTab, Char)) + "{selector" + vbCrLf
-                truckcond += StrDup(7, CType(vbTab, Char)) + "{mids " + MIDs + "}" + vbCrLf
-                truckcond += StrDup(6, CType(vbTab, Char)) + "}" + vbCrLf
-                truckcond += StrDup(6, CType(vbTab, Char)) + "{action unlink}" + vbCrLf
-                truckcond += StrDup(6, CType(vbTab, Char)) + "{entities" + vbCrLf
-                truckcond += StrDup(7, CType(vbTab, Char)) + "{mids " + parent.MID.ToString + "}" + vbCrLf
-                truckcond += StrDup(6, CType(vbTab, Char)) + "}" + vbCrLf
-                truckcond += StrDup(5, CType(vbTab, Char)) + "}" + vbCrLf
-                truckcond += StrDup(4, CType(vbTab, Char)) + "}" + vbCrLf
-                truckcond += StrDup(3, CType(vbTab, Char)) + "}" + vbCrLf
+                truckcond += StrDup(5, vbTab) + "}" + vbCrLf
+                truckcond += StrDup(4, vbTab) + "}" + vbCrLf
+                truckcond += StrDup(4, vbTab) + "{actions" + vbCrLf
+                truckcond += StrDup(5, vbTab) + "{""linker""" + vbCrLf
+                truckcond += StrDup(6, vbTab) + "{selector" + vbCrLf
+                truckcond += StrDup(7, vbTab) + "{mids " + MIDs + "}" + vbCrLf
+                truckcond += StrDup(6, vbTab) + "}" + vbCrLf
+                truckcond += StrDup(6, vbTab) + "{action unlink}" + vbCrLf
+                truckcond += StrDup(6, vbTab) + "{entities" + vbCrLf
+                truckcond += StrDup(7, vbTab) + "{mids " + parent.MID.ToString + "}" + vbCrLf
+                truckcond += StrDup(6, vbTab) + "}" + vbCrLf
+                truckcond += StrDup(5, vbTab) + "}" + vbCrLf
+                truckcond += StrDup(4, vbTab) + "}" + vbCrLf
+                truckcond += StrDup(3, vbTab) + "}" + vbCrLf
             End If
         End If
 

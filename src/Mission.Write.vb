@@ -243,7 +243,7 @@ Partial Friend Class Mission
             ' counting through gettrucks and the win and loss messages, so each text gets its own
             ' number.
             ctr2 = ctr2 + 1
-            If getFirstPlayer.Tactics = 0 Then
+            If getFirstPlayer.Tactics = Defend Then
                 FileArray.Add(StrDup(3, vbTab) & "{" & Chr(34) & "t" & o.ToString & Chr(34))
 
                 FileArray.Add(StrDup(4, vbTab) & "{desc " & Chr(34) & "Defend " & _objectives.Item(o).description & Chr(34) & "}")
@@ -252,7 +252,7 @@ Partial Friend Class Mission
                 ' Refers to the "pointer"+o entity written in the mission block.
                 FileArray.Add(StrDup(4, vbTab) & "{point pointer" & o.ToString & "}")
                 FileArray.Add(StrDup(3, vbTab) & "}")
-            ElseIf getFirstPlayer.Tactics = 1 Then
+            ElseIf getFirstPlayer.Tactics = Probe Then
                 FileArray.Add(StrDup(3, vbTab) & "{" & Chr(34) & "t" & o.ToString & Chr(34))
 
                 FileArray.Add(StrDup(4, vbTab) & "{desc " & Chr(34) & "Move " & _objectives.Item(o).description & Chr(34) & "}")
@@ -260,7 +260,7 @@ Partial Friend Class Mission
                 FileArray.Add(StrDup(4, vbTab) & "{primary}")
                 FileArray.Add(StrDup(4, vbTab) & "{point pointer" & o.ToString & "}")
                 FileArray.Add(StrDup(3, vbTab) & "}")
-            ElseIf getFirstPlayer.Tactics = 2 Then
+            ElseIf getFirstPlayer.Tactics = Flank Then
                 FileArray.Add(StrDup(3, vbTab) & "{" & Chr(34) & "t" & o.ToString & Chr(34))
 
                 FileArray.Add(StrDup(3, vbTab) & "{desc " & Chr(34) & "Around " & _objectives.Item(o).description & Chr(34) & "}")
@@ -268,7 +268,7 @@ Partial Friend Class Mission
                 FileArray.Add(StrDup(4, vbTab) & "{primary}")
                 FileArray.Add(StrDup(4, vbTab) & "{point pointer" & o.ToString & "}")
                 FileArray.Add(StrDup(3, vbTab) & "}")
-            ElseIf getFirstPlayer.Tactics = 3 Then
+            ElseIf getFirstPlayer.Tactics = Attack Then
                 FileArray.Add(StrDup(3, vbTab) & "{" & Chr(34) & "t" & o.ToString & Chr(34))
 
                 FileArray.Add(StrDup(4, vbTab) & "{desc " & Chr(34) & "Attack " & _objectives.Item(o).description & Chr(34) & "}")
@@ -276,7 +276,7 @@ Partial Friend Class Mission
                 FileArray.Add(StrDup(4, vbTab) & "{primary}")
                 FileArray.Add(StrDup(4, vbTab) & "{point pointer" & o.ToString & "}")
                 FileArray.Add(StrDup(3, vbTab) & "}")
-            ElseIf getFirstPlayer.Tactics = 4 Then
+            ElseIf getFirstPlayer.Tactics = Assault Then
                 FileArray.Add(StrDup(3, vbTab) & "{" & Chr(34) & "t" & o.ToString & Chr(34))
 
                 FileArray.Add(StrDup(4, vbTab) & "{desc " & Chr(34) & "Assault " & _objectives.Item(o).description & Chr(34) & "}")
