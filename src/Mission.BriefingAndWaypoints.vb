@@ -1,4 +1,4 @@
-Imports mow.Module1
+Imports mow.Globals
 Imports System.Drawing.Drawing2D
 
 Partial Class Mission

@@ -142,7 +142,7 @@ Partial Class Mission
         Dim c As Point3D
         ' This runs over the two simulated vehicle lists, at indexes 0 and 1.
         Do
-            For Each s In Module1.mezzi_simulati(i)
+            For Each s In Globals.mezzi_simulati(i)
                 temp = s.Split(";")
                 ' Field 9 of each record holds an objective index, and -1 means the vehicle has
                 ' none.

@@ -281,7 +281,7 @@ Partial Class frmSettings
 
                 ' genera_odb stays True only while the roster is being built and is set back to
                 ' False at the end.
-                Module1.genera_odb = True
+                Globals.genera_odb = True
                 etichetta.Visible = False
                 gruppo_tattico.Visible = False
                 pannello_odb.Visible = True
@@ -431,7 +431,7 @@ Partial Class frmSettings
                 _computernation = MainForm.cboComputer.SelectedIndex + 1
                 Me.Cursor = Cursors.Arrow
                 MessageBox.Show("Deployment saved and Order of Battle created")
-                Module1.genera_odb = False
+                Globals.genera_odb = False
                 pannello_odb.Visible = False
                 etichetta.Visible = True
                 gruppo_tattico.Visible = True
@@ -520,7 +520,7 @@ Partial Class frmSettings
                         ' yet. A mod added again with its folder in place is just listed.
                         If Not Directory.Exists(AppDomain.CurrentDomain.BaseDirectory & "mods\" & mod_path.Name) Then
                             Directory.CreateDirectory(AppDomain.CurrentDomain.BaseDirectory & "mods\" & mod_path.Name)
-                            Module1.MODS = mod_path.Name
+                            Globals.MODS = mod_path.Name
                             _active_mod = mod_path.Name
                             crea_xml()
 
@@ -530,20 +530,20 @@ Partial Class frmSettings
                             ' If crea_xml left the folder empty, the item and the folder are both
                             ' removed.
                             If files.Length = 0 Then
-                                mods_list.Items.Remove(Module1.MODS)
+                                mods_list.Items.Remove(Globals.MODS)
                                 Directory.Delete(AppDomain.CurrentDomain.BaseDirectory & "mods\" & mod_path.Name)
                             Else
                                 ' The mod becomes active only when maps.xml, vehicles.xml and
                                 ' squads.xml all exist. Missing any one leaves _active_mod as
                                 ' Nothing.
-                                If Not System.IO.File.Exists(AppDomain.CurrentDomain.BaseDirectory & "mods\" & Module1.MODS & "\Maps.xml") Then
+                                If Not System.IO.File.Exists(AppDomain.CurrentDomain.BaseDirectory & "mods\" & Globals.MODS & "\Maps.xml") Then
                                     _active_mod = Nothing
-                                ElseIf Not System.IO.File.Exists(AppDomain.CurrentDomain.BaseDirectory & "mods\" & Module1.MODS & "\Vehicles.xml") Then
+                                ElseIf Not System.IO.File.Exists(AppDomain.CurrentDomain.BaseDirectory & "mods\" & Globals.MODS & "\Vehicles.xml") Then
                                     _active_mod = Nothing
-                                ElseIf Not System.IO.File.Exists(AppDomain.CurrentDomain.BaseDirectory & "mods\" & Module1.MODS & "\Squads.xml") Then
+                                ElseIf Not System.IO.File.Exists(AppDomain.CurrentDomain.BaseDirectory & "mods\" & Globals.MODS & "\Squads.xml") Then
                                     _active_mod = Nothing
                                 Else
-                                    _active_mod = Module1.MODS
+                                    _active_mod = Globals.MODS
                                 End If
                             End If
                         End If
@@ -554,7 +554,7 @@ Partial Class frmSettings
                     ' Editing reruns crea_xml on the selected mod without the file checks made
                     ' when adding.
                     If msgRisp = MsgBoxResult.Yes Then
-                        Module1.MODS = mod_path.Name
+                        Globals.MODS = mod_path.Name
                         crea_xml()
                     End If
                 End If

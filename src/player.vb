@@ -28,7 +28,6 @@ Friend Class Player
     ''' </summary>
     Public Sub AddTypes(ByVal vehicletypes As ArrayList, ByVal squadtypes As ArrayList, ByVal datetime As Date, ByVal _gruppo_tattico As ArrayList)
 
-        Dim defaultdate As New Date(1900, 1, 1)
         Dim s As String
         Dim riferimenti() As String
         Dim tipoveicolo As EntityType

@@ -1,6 +1,6 @@
 Imports System.Math
 
-Public Module Module1
+Public Module Globals
     Public AI_attivata As Boolean
     Public genera_odb As Boolean = False
 
